@@ -1,0 +1,14 @@
+Namespace Configuration
+''' <summary>
+''' Untyped key contract. GlobalKey passes Type to the serializer when it writes a value.
+''' </summary>
+Public Interface IKey
+    ReadOnly Property Type As Type
+
+    ReadOnly Property HasValue As Boolean
+
+    ReadOnly Property DefaultValue As Object
+
+    Sub Delete()
+End Interface
+End Namespace

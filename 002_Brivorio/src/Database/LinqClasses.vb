@@ -1,0 +1,304 @@
+Imports System.ComponentModel.DataAnnotations
+Imports System.Data.Linq.Mapping
+
+Namespace Database
+
+#Region "ProduitNumero"
+''' <summary>
+''' The table is named with its database, so queries go to that database whatever the connection's
+''' default is.
+''' </summary>
+<Table(Name:="dramefen.dbo.ProduitNumero")>
+Public Class ProduitNumero
+    ''' <summary>
+    ''' Storage names the backing field Visual Basic creates for an auto-property, so LINQ to SQL
+    ''' writes the field directly and skips the setter. ID stays 0 until SubmitChanges, which fills
+    ''' it from the database.
+    ''' </summary>
+    <Column(Name:="ID", Storage:="_ID", IsPrimaryKey:=True, IsDbGenerated:=True, CanBeNull:=False)>
+    Public Property ID As Integer
+
+    <Column(Name:="FK_ProduitID", Storage:="_FK_ProduitID", CanBeNull:=False)>
+    Public Property FK_ProduitID As Guid
+
+    ''' <summary>
+    ''' Empty strings stay empty rather than becoming null, which fits a column that cannot be null.
+    ''' </summary>
+    <Column(Name:="Numero", Storage:="_Numero", CanBeNull:=False)> <DisplayFormat(ConvertEmptyStringToNull:=False)>
+    Public Property Numero As String
+
+#Region "Table Functions"
+
+    Public Shared ReadOnly Property Table As System.Data.Linq.Table(Of ProduitNumero)
+        Get
+            Return BrivorioDataContext.I.GetTable(Of ProduitNumero)()
+        End Get
+    End Property
+
+    Public Shared Function GetByID(ID As Integer) As ProduitNumero
+        Return Table.FirstOrDefault(Function(p) p.ID = ID)
+    End Function
+
+    ''' <summary>
+    ''' Nothing orders the rows, so if several share a Numero, which one comes back is not defined.
+    ''' </summary>
+    Public Shared Function GetByNumero(Numero As String) As ProduitNumero
+        Return Table.FirstOrDefault(Function(p) p.Numero = Numero)
+    End Function
+
+    ''' <summary>
+    ''' Without submit, the row stays queued on the shared context. Any later SubmitChanges on that
+    ''' context, from any caller, commits it.
+    ''' </summary>
+    Public Sub Insert(Optional submit As Boolean = False)
+        Table.InsertOnSubmit(Me)
+        If submit Then
+            Table.Context.SubmitChanges()
+        End If
+    End Sub
+
+    Public Event Deleting(sender As Object)
+
+    ''' <summary>
+    ''' Handlers run before the delete is queued, and they run even if the delete is never submitted
+    ''' or the submit fails.
+    ''' </summary>
+    Public Sub Delete(Optional submit As Boolean = False)
+        RaiseEvent Deleting(Me)
+        Table.DeleteOnSubmit(Me)
+        If submit Then
+            Table.Context.SubmitChanges()
+        End If
+    End Sub
+
+#End Region
+
+    Public Function GetProduit() As Produit
+        Return Produit.GetByProduitID(Me.FK_ProduitID)
+    End Function
+End Class
+#End Region
+
+#Region "Provenance"
+<Table(Name:="dramefen.dbo.Provenance")>
+Public Class Provenance
+    <Column(Name:="ID", Storage:="_ID", IsPrimaryKey:=True, IsDbGenerated:=True, CanBeNull:=False)>
+    Public Property ID As Integer
+
+    <Column(Name:="Provenance", Storage:="_Provenance", CanBeNull:=False)> <DisplayFormat(ConvertEmptyStringToNull:=False)>
+    Public Property Provenance As String
+
+    <Column(Name:="Origin", Storage:="_Origin", CanBeNull:=False)> <DisplayFormat(ConvertEmptyStringToNull:=False)>
+    Public Property Origin As String
+
+    <Column(Name:="DeterminantFr", Storage:="_DeterminantFr", CanBeNull:=False)> <DisplayFormat(ConvertEmptyStringToNull:=False)>
+    Public Property DeterminantFr As String
+
+    <Column(Name:="DeterminantAn", Storage:="_DeterminantAn", CanBeNull:=False)> <DisplayFormat(ConvertEmptyStringToNull:=False)>
+    Public Property DeterminantAn As String
+
+    <Column(Name:="Locale", Storage:="_Locale", CanBeNull:=False)>
+    Public Property Locale As Boolean
+
+    <Column(Name:="Actif", Storage:="_Actif", CanBeNull:=False)>
+    Public Property Actif As Boolean
+
+#Region "Table Functions"
+
+    Public Shared ReadOnly Property Table As System.Data.Linq.Table(Of Provenance)
+        Get
+            Return BrivorioDataContext.I.GetTable(Of Provenance)()
+        End Get
+    End Property
+
+    Public Shared Function GetByID(ID As Integer) As Provenance
+        Return Table.FirstOrDefault(Function(p) p.ID = ID)
+    End Function
+
+    Public Sub Insert(Optional submit As Boolean = False)
+        Table.InsertOnSubmit(Me)
+        If submit Then
+            Table.Context.SubmitChanges()
+        End If
+    End Sub
+
+    Public Event Deleting(sender As Object)
+
+    Public Sub Delete(Optional submit As Boolean = False)
+        RaiseEvent Deleting(Me)
+        Table.DeleteOnSubmit(Me)
+        If submit Then
+            Table.Context.SubmitChanges()
+        End If
+    End Sub
+
+#End Region
+End Class
+#End Region
+
+#Region "Rapports"
+<Table(Name:="dramefen.dbo.Rapport")>
+Public Class Rapport
+    ''' <summary>
+    ''' The key is not generated by the database, so ID must be set before Insert.
+    ''' </summary>
+    <Column(Name:="ID", Storage:="_ID", IsPrimaryKey:=True, CanBeNull:=False)> <DisplayFormat(ConvertEmptyStringToNull:=False)>
+    Public Property ID As String
+
+    <Column(Name:="Enabled", Storage:="_Enabled", CanBeNull:=False)>
+    Public Property Enabled As Boolean = True
+
+    <Column(Name:="DestinataireSecondaire", Storage:="_DestinataireSecondaire", CanBeNull:=False)> <DisplayFormat(ConvertEmptyStringToNull:=False)>
+    Public Property DestinataireSecondaire As String
+
+    <Column(Name:="FrequencyType", Storage:="_FrequencyType", CanBeNull:=False)>
+    Public Property FrequencyType As Byte = 0
+
+    <Column(Name:="FrequencyParam", Storage:="_FrequencyParam", CanBeNull:=True)> <DisplayFormat(ConvertEmptyStringToNull:=False)>
+    Public Property FrequencyParam As String
+
+#Region "Table Functions"
+
+    Public Shared ReadOnly Property Table As System.Data.Linq.Table(Of Rapport)
+        Get
+            Return BrivorioDataContext.I.GetTable(Of Rapport)()
+        End Get
+    End Property
+
+    Public Shared Function GetByID(ID As String) As Rapport
+        Return Table.FirstOrDefault(Function(r) r.ID = ID)
+    End Function
+
+    Public Sub Insert(Optional submit As Boolean = False)
+        Table.InsertOnSubmit(Me)
+        If submit Then
+            Table.Context.SubmitChanges()
+        End If
+    End Sub
+
+    Public Event Deleting(sender As Object)
+
+    Public Sub Delete(Optional submit As Boolean = False)
+        RaiseEvent Deleting(Me)
+        Table.DeleteOnSubmit(Me)
+        If submit Then
+            Table.Context.SubmitChanges()
+        End If
+    End Sub
+
+#End Region
+
+    ''' <summary>
+    ''' The column is written only through this setter. Editing the returned array changes nothing
+    ''' until a whole array is assigned back.
+    ''' </summary>
+    Public Property DestinataireSecondaireList As String()
+        Get
+            Return Brivorio.Serialization.Serialization.DeserializeArray(Of String)(Me.DestinataireSecondaire)
+        End Get
+        Set(value As String())
+            Me.DestinataireSecondaire = Brivorio.Serialization.Serialization.Serialize(Of String())(value)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Call SubmitChanges before calling again with the same ID. The lookup queries the database
+    ''' and does not see rows still waiting for insert, so a second call would queue another row
+    ''' with the same key.
+    ''' </summary>
+    Public Shared Function GetByIDOrNew(ID As String, Optional submit As Boolean = False) As Rapport
+        Dim r = GetByID(ID)
+        If r Is Nothing Then
+            r = New Rapport
+            With r
+                .ID = ID
+                ' The column cannot be null, so a new row gets an empty serialized list instead.
+                .DestinataireSecondaireList = New String() {}
+                .Insert(submit)
+            End With
+        End If
+        Return r
+    End Function
+End Class
+#End Region
+
+#Region "RapportAchatsVentes"
+<Table(Name:="dramefen.dbo.RapportAchatsVentes")>
+Public Class RapportAchatsVentes
+    <Column(Name:="ID", Storage:="_ID", IsPrimaryKey:=True, IsDbGenerated:=True, CanBeNull:=False)>
+    Public Property ID As Integer
+
+    <Column(Name:="FK_FournisseurID", Storage:="_FK_FournisseurID", CanBeNull:=False)>
+    Public Property FK_FournisseurID As Guid
+
+    <Column(Name:="NbSem", Storage:="_NbSem", CanBeNull:=False)>
+    Public Property NbSem As Integer
+
+    <Column(Name:="MoyenneOuTotal", Storage:="_MoyenneOuTotal", CanBeNull:=False)>
+    Public Property MoyenneOuTotal As Byte
+
+    <Column(Name:="ExclureProduitsVendusAvecRabais", Storage:="_ExclureProduitsVendusAvecRabais", CanBeNull:=False)>
+    Public Property ExclureProduitsVendusAvecRabais As Boolean
+
+    <Column(Name:="InclureQteWeb", Storage:="_InclureQteWeb", CanBeNull:=False)>
+    Public Property InclureQteWeb As Boolean
+
+    <Column(Name:="JourEnvoi", Storage:="_JourEnvoi", CanBeNull:=False)>
+    Public Property JourEnvoi As Byte
+
+    <Column(Name:="AchatOuVentes", Storage:="_AchatOuVentes", CanBeNull:=False)>
+    Public Property AchatOuVentes As Byte
+
+#Region "Table Functions"
+
+    Public Shared ReadOnly Property Table As System.Data.Linq.Table(Of RapportAchatsVentes)
+        Get
+            Return BrivorioDataContext.I.GetTable(Of RapportAchatsVentes)()
+        End Get
+    End Property
+
+    Public Shared Function GetByID(ID As Integer) As RapportAchatsVentes
+        Return Table.FirstOrDefault(Function(r) r.ID = ID)
+    End Function
+
+    Public Sub Insert(Optional submit As Boolean = False)
+        Table.InsertOnSubmit(Me)
+        If submit Then
+            Table.Context.SubmitChanges()
+        End If
+    End Sub
+
+    Public Event Deleting(sender As Object)
+
+    Public Sub Delete(Optional submit As Boolean = False)
+        RaiseEvent Deleting(Me)
+        Table.DeleteOnSubmit(Me)
+        If submit Then
+            Table.Context.SubmitChanges()
+        End If
+    End Sub
+
+#End Region
+
+    ''' <summary>
+    ''' MoyenneEtTotal works as Moyenne Or Total: 1 Or 2 = 3. A new instance holds 0, which is not a
+    ''' member.
+    ''' </summary>
+    Public Enum MoyOuTot As Byte
+        Moyenne = 1
+        Total = 2
+        MoyenneEtTotal = 3
+    End Enum
+
+    ''' <summary>
+    ''' AchatsEtVentes is Achats Or Ventes: 1 Or 2 = 3.
+    ''' </summary>
+    Public Enum AchatsOuVentes As Byte
+        Achats = 1
+        Ventes = 2
+        AchatsEtVentes = 3
+    End Enum
+End Class
+#End Region
+
+End Namespace
