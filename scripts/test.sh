@@ -10,6 +10,22 @@ PIDS=()
 cleanup() { for p in "${PIDS[@]}"; do kill "$p" 2>/dev/null; done; wait 2>/dev/null; }
 trap cleanup EXIT
 # --- stand-ins (stubs/) started for the tests ---
+# SQL Server stand-in: instance BRIVORIO (SQL Server Browser on UDP 1434) on 127.0.0.1:1433, the CNF port 1202,
+# the installer's schema (001_Installateur/src/sql) loaded. The tests take the logins from these settings.
+export SQL_INSTANCE='127.0.0.1\BRIVORIO'
+export SQL_CONNECTION_STRING="Data Source=$SQL_INSTANCE;User ID=brivorio;Password=Brivorio-Test1"
+export SQL_LIMITED_CONNECTION_STRING="Data Source=$SQL_INSTANCE;User ID=caissier;Password=Caissier-Test1"
+mono stubs/SqlServerStub/bin/Debug/net48/SqlServerStub.exe --data "$RUN/sql" --instance BRIVORIO --port 1433 --port 1202 \
+  --sysadmin brivorio:Brivorio-Test1 --login caissier:Caissier-Test1 --login guest: --schema 001_Installateur/src/sql >"$RUN/sql.log" 2>&1 &
+PIDS+=($!)
+for _ in $(seq 300); do (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null && break; sleep 0.1; done
+# Central server stand-in, also the activation (licence) server stand-in that refuses: 127.0.0.1:1204 and 1205.
+export CENTRAL_SERVER_TOKEN=test-token
+CENTRAL_ARGS=(--token "$CENTRAL_SERVER_TOKEN" --data "$RUN/central" --files "$RUN/central/files")
+[ -n "${SQL_CONNECTION_STRING:-}" ] && CENTRAL_ARGS+=(--sql "$SQL_CONNECTION_STRING")
+mono stubs/CentralServerStub/bin/Debug/net48/CentralServerStub.exe "${CENTRAL_ARGS[@]}" >"$RUN/central.log" 2>&1 &
+PIDS+=($!)
+for _ in $(seq 100); do (exec 3<>/dev/tcp/127.0.0.1/1204) 2>/dev/null && break; sleep 0.1; done
 # --- end of stand-ins ---
 XUNIT=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 xvfb-run -a mono "$XUNIT" tests/Brivorio.Tests/bin/Debug/net48/Brivorio.Tests.dll -noshadow -xml "$RUN/results.xml" "$@"

@@ -32,7 +32,7 @@ Public Class BrivorioAJour
         If DemarrerServeurCheckBox.Checked Then
             Using sc = ServeurCentralService.GetServeurCentralServiceController
                 Log.Information("Starting service")
-                sc.Start()
+                InstallUtil.WindowsOnly(AddressOf sc.Start)
             End Using
         End If
         If DemarrerLanceurCheckBox.Checked Then

@@ -88,7 +88,7 @@ Public Class CompteBrivorio
             AuthenticationSuccessLabel.Visible = True
 
         Catch ex As Exception
-            Log.MsgBox("Erreur de l'authentification: {0}", ex, LogLevel.Warn)
+            Log.MsgBox("Erreur de l'authentification: {0}", ex, LogLevel.Warning)
         End Try
     End Sub
 

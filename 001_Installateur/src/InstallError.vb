@@ -39,7 +39,7 @@ Public Class InstallError
         If DemarrerServeurCheckBox.Checked Then
             Using sc = ServeurCentralService.GetServeurCentralServiceController
                 Log.Information("Starting service")
-                sc.Start()
+                InstallUtil.WindowsOnly(AddressOf sc.Start)
             End Using
         End If
     End Sub

@@ -113,6 +113,7 @@ Module InstallationConfig
             Dir.Create()
         End If
 
+        InstallUtil.WindowsOnly(Sub()
         Dim ACL As DirectorySecurity = Dir.GetAccessControl
         Dim AllUserAccessRule As New FileSystemAccessRule(
                 New SecurityIdentifier(WellKnownSidType.WorldSid, Nothing),
@@ -122,6 +123,7 @@ Module InstallationConfig
 
         ACL.AddAccessRule(AllUserAccessRule)
         Dir.SetAccessControl(ACL)
+                                End Sub)
 
     End Sub
 

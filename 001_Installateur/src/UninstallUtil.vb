@@ -86,16 +86,16 @@ Module UninstallUtil
     Private Sub UninstallService()
         Log.Information("Uninstalling service ...")
         Dim serviceInstaller = New ServiceInstaller()
-        Dim installContext = New InstallContext(Path.GetTempFileName, Nothing)
+        Dim installContext = New InstallContext(Path.GetTempFileName, {})
         serviceInstaller.Context = installContext
         serviceInstaller.ServiceName = "BrivorioServeurCentral"
-        serviceInstaller.Uninstall(Nothing)
+        InstallUtil.WindowsOnly(Sub() serviceInstaller.Uninstall(Nothing))
     End Sub
 
     Private Sub StartService()
         Using serviceController = ServeurCentralService.GetServeurCentralServiceController()
             Log.Information("Restarting service ...")
-            serviceController.Start()
+            InstallUtil.WindowsOnly(AddressOf serviceController.Start)
         End Using
     End Sub
 

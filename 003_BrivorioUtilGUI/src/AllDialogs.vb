@@ -104,7 +104,7 @@ Public Class PermissionFilter
             If Permissions.Length > 1 Then
                 message = "L'utilisateur n'a pas une des permissions suivantes:"
 
-                Dim missingPermissionListCopy() As String = Permissions.Select(Function(p) p.Nom).ToArray()
+                Dim missingPermissionListCopy() As String = missingPermissions.Select(Function(p) p.Nom).ToArray()
                 message += String.Format("{0}{1}{2}",
                               vbNewLine,
                               vbNewLine,

@@ -16,7 +16,7 @@ Public Class Authentification
         Me.InitializeComponent()
 
         If Not NullableUtil.IsNullOrEmpty(Configuration.Config.CurrentApplicationID) Then
-            SetApplicationIcon(Me)
+            Util.SetApplicationIcon(Me)
         End If
 
         ' Routes through the base dialog's Enter button, so this button and Enter share one

@@ -14,12 +14,14 @@ Public Module ColorUtil
 
 #Region "Conversion"
 
+       <Runtime.CompilerServices.Extension()>
        Public Function ToMediaColor(source As Color) As System.Windows.Media.Color
            ' The four 8-bit channels are copied one-to-one. A known color's name is not carried
            ' over.
            Return System.Windows.Media.Color.FromArgb(source.A, source.R, source.G, source.B)
        End Function
 
+       <Runtime.CompilerServices.Extension()>
        Public Function ToDrawingColor(source As System.Windows.Media.Color) As Color
            Return Color.FromArgb(source.A, source.R, source.G, source.B)
        End Function

@@ -30,13 +30,13 @@ Partial Public Class RechercheProduit
         Set(value As Object)
             ' Nothing, or an ID with no product, leaves the list unchanged.
             Dim li = DirectCast(value, ListItem(Of Guid))
-            If IsNull(li) Then
+            If NullableUtil.IsNull(li) Then
                 Exit Property
             End If
 
             Using Database.Context.OpenBrivorioDB(False)
                 Dim found As Produit = Produit.GetByProduitID(li.Value)
-                If IsNull(found) Then
+                If NullableUtil.IsNull(found) Then
                     Exit Property
                 End If
                 ListView.Items.Clear()
@@ -79,7 +79,7 @@ Partial Public Class RechercheProduit
     ''' keystroke in a pause reaches the search.
     ''' </summary>
     Private Async Sub RefreshResults() Handles SearchTextBox.TextChanged
-        If IsNotNull(Me.cancelTokenSource) Then
+        If NullableUtil.IsNotNull(Me.cancelTokenSource) Then
             Me.cancelTokenSource.Cancel()
         End If
 

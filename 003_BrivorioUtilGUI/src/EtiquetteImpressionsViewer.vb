@@ -272,7 +272,7 @@ Public Class EtiquetteImpressionsViewer
             Dim etqs = Me.DataGridView.SelectedRows.
                 Cast(Of DataGridViewRow).
                 Select(Function(r) EtiquetteImpression.GetByID(CType(r.Tag, Integer))).
-                Dictionarize(Of EtiquetteImpression, Integer)(Function(ei) ei.FK_EtiquetteID)
+                Dictionarize(Of Integer)(Function(ei) ei.FK_EtiquetteID)
 
             For Each etqID In etqs.Keys
 

@@ -74,13 +74,13 @@ Public Class OkCancelApply
 
         ' Cleared before DialogResult is set, so the Closing check does not ask to discard.
         HasChanges = False
-        If Not IsNull(_Form) Then
+        If Not NullableUtil.IsNull(_Form) Then
             _Form.DialogResult = DialogResult.OK
         End If
     End Sub
 
     Private Sub CancelButton_Click() Handles CancelButton.Click
-        If Not IsNull(_Form) Then
+        If Not NullableUtil.IsNull(_Form) Then
             ' Tells the Closing check to skip the discard prompt; this is set only when a form is
             ' bound.
             cancelClicked = True

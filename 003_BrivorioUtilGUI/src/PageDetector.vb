@@ -20,7 +20,7 @@ Public Class PageDetector
 
     Public Function GetPageArea() As Rectangle?
         ' The pixel lock lives only inside this Using, and the border searches read through it.
-        pixels = Util.GUI.ColorPixelArray.FromBitmap(image, ImageLockMode.ReadOnly)
+        pixels = GUI.ColorPixelArray.FromBitmap(image, ImageLockMode.ReadOnly)
         Using pixels
             Dim minX = GetMinX()
             If Not minX.HasValue Then Return Nothing

@@ -17,7 +17,7 @@ Public Class ParametresImprimantes
             Next
             PrintersComboBox.Key = Config.Hardware.LabelPrinterName
             Using DB = Context.OpenBrivorioDB(False)
-                For Each et In From e In Etiquette.Table Order By e.Nom
+                For Each et In From e In Database.Etiquette.Table Order By e.Nom
                     ' With no Sections every template is listed; otherwise only templates sharing
                     ' at least one section with it.
                     If Not NullableUtil.IsNotNull(Sections) OrElse Sections.Intersect(et.SectionsList).Any() Then
@@ -70,6 +70,6 @@ Public Class ParametresImprimantes
     End Sub
 
     Private Sub ConfigPosPrinterButton_Click(sender As Object, e As EventArgs) Handles ConfigPosPrinterButton.Click
-        Util.Eval(Of ConfigPosPrinter)(New ConfigPosPrinter()).ShowDialog(Me)
+        Brivorio.Util.Util.Eval(Of ConfigPosPrinter)(New ConfigPosPrinter()).ShowDialog(Me)
     End Sub
 End Class

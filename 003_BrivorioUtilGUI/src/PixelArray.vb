@@ -45,9 +45,9 @@ Public Class PixelArray
     Public Shared Function FromBitmap(image As Bitmap, Optional mode As ImageLockMode = ImageLockMode.ReadWrite) As PixelArray
         Select Case image.PixelFormat
             Case PixelFormat.Format1bppIndexed
-                Return Util.GUI.IndexPixelArray.FromBitmap(image, mode)
+                Return GUI.IndexPixelArray.FromBitmap(image, mode)
             Case Else
-                Return Util.GUI.ColorPixelArray.FromBitmap(image, mode)
+                Return GUI.ColorPixelArray.FromBitmap(image, mode)
         End Select
     End Function
 

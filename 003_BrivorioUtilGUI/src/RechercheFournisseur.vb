@@ -30,7 +30,7 @@ Partial Public Class RechercheFournisseur
             ' used.
             Dim fournisseurID = DirectCast(ListView.SelectedItems(0).Tag, Guid)
             Return Database.Context.OpenBrivorioDB(Of FournisseurListItem)(
-                Function() New FournisseurListItem(fournisseurID))
+                Function() New FournisseurListItem(Database.Fournisseur.GetByFournisseurID(fournisseurID)))
         End Get
         Set(value As Object)
             Dim item As ListItem(Of Guid) = value

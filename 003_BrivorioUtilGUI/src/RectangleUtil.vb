@@ -5,10 +5,12 @@ Public Module RectangleUtil
     ''' <summary>
     ''' Calculates a rectangle which is specified by its ratio to a new container.
     ''' </summary>
+    <Runtime.CompilerServices.Extension()>
     Public Function Scale(rect As RectangleF, size As Size) As Rectangle
         Return Scale(rect, New Rectangle(New Point(), size))
     End Function
 
+    <Runtime.CompilerServices.Extension()>
     Public Function Scale(rect As RectangleF, rect2 As Rectangle) As Rectangle
         ' Example: (0.25, 0.5, 0.5, 0.25) in a 200×100 container at (10, 20) gives (60, 70, 100,
         ' 25). Width and height skip Math.Round and use implicit conversion, which rounds half to
@@ -16,6 +18,7 @@ Public Module RectangleUtil
         Return New Rectangle(Math.Round(rect.X * rect2.Width) + rect2.X, Math.Round(rect.Y * rect2.Height) + rect2.Y, rect.Width * rect2.Width, rect.Height * rect2.Height)
     End Function
 
+    <Runtime.CompilerServices.Extension()>
     Public Function Scale(rect As RectangleF, size As SizeF) As RectangleF
         Return New Rectangle(rect.X * size.Width, rect.Y * size.Height, rect.Width * size.Width, rect.Height * size.Height)
     End Function
@@ -23,6 +26,7 @@ Public Module RectangleUtil
     ''' <summary>
     ''' Rounds the location and size of a rectangle.
     ''' </summary>
+    <Runtime.CompilerServices.Extension()>
     Public Function Round(rect As RectangleF) As Rectangle
         ' Implicit conversion to Integer rounds each value half to even, so 2.5 becomes 2.
         Return New Rectangle(rect.X, rect.Y, rect.Width, rect.Height)

@@ -23,9 +23,9 @@ Public Class ValeurNutritiveDialogSelectConversionFactor
                                 Catch ex As IncompatibleUnitsException
                                 End Try
                             End Sub
-        ajouterUnites(Unit.UnitType.Mass)
+        ajouterUnites(Unit.UnitType.Weight)
         ajouterUnites(Unit.UnitType.Volume)
-        ajouterUnites(Unit.UnitType.Count)
+        ajouterUnites(Unit.UnitType.Unit)
         ajouterUnites(Unit.UnitType.Length)
         ajouterUnites(Unit.UnitType.Energy)
 

@@ -5,6 +5,7 @@ Public Module WPFUtil
     ''' <summary>
     ''' Creates a source image from the specified image.
     ''' </summary>
+    <Runtime.CompilerServices.Extension()>
     Public Function ToSource(source As Image) As System.Windows.Media.ImageSource
         ' PNG keeps the alpha channel. Properties must be set between BeginInit and EndInit.
         Dim bitmap As New System.Windows.Media.Imaging.BitmapImage

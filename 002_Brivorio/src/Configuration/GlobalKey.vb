@@ -8,6 +8,13 @@ Namespace Configuration
 Public Class GlobalKey
     Inherits Key
 
+    ' Where the rows live: the Database.ConfigurationEntry mapping.
+    Public Const DatabaseName As String = Database.Context.BrivorioDatabaseName
+    Public Const TableName As String = "ConfigurationEntry"
+    Public Const KeyColumn As String = "Key"
+    Public Const ApplicationColumn As String = "Application"
+    Public Const ValueColumn As String = "Value"
+
     Public Sub New(type As Type, name As String, applicationScope As KeyApplicationScope, defaultAction As KeyDefaultAction, defaultValue As Object)
         MyBase.New(type, name, applicationScope, defaultAction, defaultValue)
     End Sub
@@ -106,5 +113,9 @@ Public Class GlobalKey(Of T)
             MyBase.Value = value
         End Set
     End Property
+
+    Public Shared Widening Operator CType(key As GlobalKey(Of T)) As T
+        Return key.Value
+    End Operator
 End Class
 End Namespace

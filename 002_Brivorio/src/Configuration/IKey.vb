@@ -11,4 +11,13 @@ Public Interface IKey
 
     Sub Delete()
 End Interface
+
+''' <summary>
+''' Typed key contract: Value reads or writes the stored value as a T.
+''' </summary>
+Public Interface IKey(Of T)
+    Inherits IKey
+
+    Property Value As T
+End Interface
 End Namespace

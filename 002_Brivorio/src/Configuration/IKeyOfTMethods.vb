@@ -6,6 +6,7 @@ Public Module IKeyOfTMethods
     ''' <summary>
     ''' Retrieves the value of the key, or the default value if the key has no value or if there was an error retrieving it.
     ''' </summary>
+    <Runtime.CompilerServices.Extension>
     Public Function TryGetValueOrDefault(Of T)(key As IKey(Of T), Optional ByRef ex As Exception = Nothing) As T
         ' The key's own DefaultValue is the fallback. The cast throws if DefaultValue is not a T.
         Return TryGetValueOrDefault(Of T)(key, DirectCast(key.DefaultValue, T), ex)
@@ -14,6 +15,7 @@ Public Module IKeyOfTMethods
     ''' <summary>
     ''' Retrieves the value of the key, or the default value if the key has no value or if there was an error retrieving it.
     ''' </summary>
+    <Runtime.CompilerServices.Extension>
     Public Function TryGetValueOrDefault(Of T)(key As IKey(Of T), defaultValue As T, Optional ByRef ex As Exception = Nothing) As T
         Try
             ' Every exception is caught here, KeyNotSetException included, and passed back through

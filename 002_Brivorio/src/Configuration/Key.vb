@@ -59,6 +59,11 @@ Public MustInherit Class Key
     Public MustOverride ReadOnly Property HasSetValue As Boolean
 
     ''' <summary>
+    ''' The stored value, or the default action's result when nothing is stored.
+    ''' </summary>
+    Public MustOverride Property Value As Object
+
+    ''' <summary>
     ''' Deletes the entry of this key.
     ''' </summary>
     Public MustOverride Sub Delete() Implements IKey.Delete

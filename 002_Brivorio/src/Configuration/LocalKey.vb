@@ -36,7 +36,7 @@ Public Class LocalKey
         End Get
     End Property
 
-    Public Overridable Property Value As Object
+    Public Overrides Property Value As Object
         Get
             If Not File.Exists(Config.LocalSettingsFile) Then
                 Return DoDefaultAction()
@@ -185,5 +185,9 @@ Public Class LocalKey(Of T)
             MyBase.Value = value
         End Set
     End Property
+
+    Public Shared Widening Operator CType(key As LocalKey(Of T)) As T
+        Return key.Value
+    End Operator
 End Class
 End Namespace

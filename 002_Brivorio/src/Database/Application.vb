@@ -121,7 +121,7 @@ Namespace Database
         ''' </summary>
         Private _ApplicationFiles As New EntitySet(Of ApplicationFile)
         '<summary>Relation to table of relations of application to files.</summary>
-        <Association(Storage:="_ApplicationFiles", OtherKey:="FK_ApplicationID")> _
+        <Mapping.Association(Storage:="_ApplicationFiles", OtherKey:="FK_ApplicationID")> _
         Public Property ApplicationFiles As EntitySet(Of ApplicationFile)
             Get
                 Return Me._ApplicationFiles
@@ -137,7 +137,7 @@ Namespace Database
         ''' </summary>
         Private _MainExecutableFile As New EntityRef(Of ApplicationFileInfo)
         '<summary>The main executable file of the application.</summary>
-        <Association(Storage:="_MainExecutableFile", ThisKey:="FK_MainExecutableFileID")> _
+        <Mapping.Association(Storage:="_MainExecutableFile", ThisKey:="FK_MainExecutableFileID")> _
         Public Property MainExecutableFile As ApplicationFileInfo
             Get
                 Return Me._MainExecutableFile.Entity

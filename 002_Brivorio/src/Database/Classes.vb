@@ -140,10 +140,10 @@ Namespace Database
                 FK_ProduitID = p.ProduitID
                 Nom = p.Nom
                 QteC = 0
-                ' Every mode other than Ajout, Consigne included, gives a negative quantity of
+                ' Every mode other than Vente, Consigne included, gives a negative quantity of
                 ' one.
-                QteE = If(mode = LivraisonBoutonMode.Ajout, 1, -1)
-                Qte = If(mode = LivraisonBoutonMode.Ajout, 1, -1)
+                QteE = If(mode = LivraisonBoutonMode.Vente, 1, -1)
+                Qte = If(mode = LivraisonBoutonMode.Vente, 1, -1)
                 Statut = 1
                 Prix = p.GetPrixDeVente(New PrixDeVenteConfig With {.Type = PrixDeVenteType.Actif, .Round = True})
                 ' A Consigne line carries no selling price, only the deposit set further down.
@@ -165,7 +165,7 @@ Namespace Database
                 Dim provenanceID As Integer? = p.GetDefaultProduitFournisseur.FK_ProvenanceID
                 If provenanceID.HasValue Then
                     With Brivorio.Database.Provenance.GetByID(provenanceID.Value)
-                        Provenance = .Description
+                        Provenance = .Provenance
                         Origin = .Origin
                     End With
                 Else

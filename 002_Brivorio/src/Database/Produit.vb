@@ -216,10 +216,10 @@ Public Class Produit
 	Public Function GetPrixDeVente(ByVal config As PrixDeVenteConfig) As Decimal
 		Dim pdv As Decimal
 		Dim l_PrixDeVente, l_PctFournisseur As Double
-		' Actif resolves to BeauPlot when BPT is set and to Regulier otherwise. The recursive call
+		' Actif resolves to BPT when BPT is set and to Regulier otherwise. The recursive call
 		' then takes the Else branch, so it cannot recurse again.
 		If config.Type = PrixDeVenteType.Actif Then
-			config.Type = If(Me.BPT, PrixDeVenteType.BeauPlot, PrixDeVenteType.Regulier)
+			config.Type = If(Me.BPT, PrixDeVenteType.BPT, PrixDeVenteType.Regulier)
 			pdv = GetPrixDeVente(config)
 		Else
 			Select Case config.Caisse

@@ -110,6 +110,7 @@ Public Class Unit
         Length
         Time
         Unit
+        Energy
     End Enum
 End Class
 

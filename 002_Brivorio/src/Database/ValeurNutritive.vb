@@ -71,7 +71,7 @@ Public Class ValeurNutritive
 
 #Region " Associations "
 
-    <Association(Storage:="_Items", OtherKey:="FK_ValeurNutritiveID")>
+    <Mapping.Association(Storage:="_Items", OtherKey:="FK_ValeurNutritiveID")>
     Public Property Items As New EntitySet(Of ValeurNutritiveItem)
 
 #End Region

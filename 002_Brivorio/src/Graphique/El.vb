@@ -357,7 +357,7 @@ Public Class El
                                                                       Select e.LocPrin
                                                                       Distinct)
                         End If
-                        For Each loc In listeLocalisations
+                        For Each loc As String In listeLocalisations
                             Yield New El(ElType.Localisation, CStr(loc), Table) _
                                 With {.YProperty = Me.YProperty}
                         Next

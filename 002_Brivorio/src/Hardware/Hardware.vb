@@ -151,6 +151,8 @@ Namespace Hardware
 
         Sub CloseSingleHardware(device As HW)
             Select Case device
+                Case HW.Scanner
+                    Scanner.Close()
                 Case HW.LineDisplay
                     LineDisplay.Close()
                 Case HW.CashDrawer
@@ -165,6 +167,8 @@ Namespace Hardware
                     FingerprintSensor.Close()
                 Case HW.BalanceEtiqueteuse
                     BalanceEtiqueteuse.Close()
+                Case HW.TPV
+                    TPV.Close()
                 Case HW.Camera
                     Camera.Dispose()
             End Select

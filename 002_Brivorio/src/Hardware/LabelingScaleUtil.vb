@@ -22,7 +22,7 @@ Namespace Hardware
             Dim produitIngredients = Ingredients.GetByProduitID(source.ProduitID)
             If produitIngredients IsNot Nothing Then
                 ' Empty ingredient text is sent as Nothing.
-                ret.Ingredients = produitIngredients.Texte.NullIfEmpty
+                ret.Ingredients = produitIngredients.Ingredients.NullIfEmpty
             End If
 
             Return ret

@@ -98,7 +98,7 @@ Namespace Hardware
         Property Resolution As Size
             Get
                 ' Reports what the device actually uses, which can differ from the requested size.
-                Return New Size(CInt(capture.Get(CaptureProperty.FrameWidth)), CInt(capture.Get(CaptureProperty.FrameHeight)))
+                Return New Size(CInt(capture.Get(VideoCaptureProperties.FrameWidth)), CInt(capture.Get(VideoCaptureProperties.FrameHeight)))
             End Get
             Set(value As Size)
                 ' Comparing with an unset nullable yields Nothing, which becomes False, so the
@@ -112,8 +112,8 @@ Namespace Hardware
 
         Private Sub SetResolution()
             If _Resolution IsNot Nothing Then
-                capture.Set(CaptureProperty.FrameWidth, _Resolution.Value.Width)
-                capture.Set(CaptureProperty.FrameHeight, _Resolution.Value.Height)
+                capture.Set(VideoCaptureProperties.FrameWidth, _Resolution.Value.Width)
+                capture.Set(VideoCaptureProperties.FrameHeight, _Resolution.Value.Height)
             End If
         End Sub
 

@@ -6,5 +6,8 @@ Namespace Installateur
 ''' </summary>
 Public Interface IInstallerResource
     ReadOnly Property Type As InstallerResourceType
+    ReadOnly Property Name As String
+    ReadOnly Property Checksum As String
+    ReadOnly Property Version As Version
 End Interface
 End Namespace

@@ -72,9 +72,9 @@ Public Class InstallData
         Implements IInstallerResource
 
         Public ReadOnly Property Type As InstallerResourceType = InstallerResourceType.File Implements IInstallerResource.Type
-        Public Property Name As String
-        Public Property Checksum As String
-        Public Property Version As Version
+        Public Property Name As String Implements IInstallerResource.Name
+        Public Property Checksum As String Implements IInstallerResource.Checksum
+        Public Property Version As Version Implements IInstallerResource.Version
     End Class
 
     <XmlType("sqlscript")>
@@ -82,7 +82,7 @@ Public Class InstallData
         Implements IInstallerResource
 
         Public ReadOnly Property Type As InstallerResourceType = InstallerResourceType.SqlScript Implements IInstallerResource.Type
-        Public Property Name As String
+        Public Property Name As String Implements IInstallerResource.Name
 
         <XmlElement("order")>
         Public Property Order As Integer
@@ -90,8 +90,8 @@ Public Class InstallData
         <XmlElement("failonerror")>
         Public Property FailOnError As Boolean
 
-        Public Property Checksum As String
-        Public Property Version As Version
+        Public Property Checksum As String Implements IInstallerResource.Checksum
+        Public Property Version As Version Implements IInstallerResource.Version
     End Class
 
     <XmlType("dacpac")>
@@ -99,9 +99,9 @@ Public Class InstallData
         Implements IInstallerResource
 
         Public ReadOnly Property Type As InstallerResourceType = InstallerResourceType.Dacpac Implements IInstallerResource.Type
-        Public Property Name As String
-        Public Property Checksum As String
-        Public Property Version As Version
+        Public Property Name As String Implements IInstallerResource.Name
+        Public Property Checksum As String Implements IInstallerResource.Checksum
+        Public Property Version As Version Implements IInstallerResource.Version
     End Class
 
     <XmlType("extension")>
@@ -113,9 +113,9 @@ Public Class InstallData
         <XmlElement("id")>
         Public Property ID As Integer
 
-        Public Property Name As String
-        Public Property Checksum As String
-        Public Property Version As Version
+        Public Property Name As String Implements IInstallerResource.Name
+        Public Property Checksum As String Implements IInstallerResource.Checksum
+        Public Property Version As Version Implements IInstallerResource.Version
     End Class
 
     <XmlType("etiquette")>
@@ -127,7 +127,7 @@ Public Class InstallData
         <XmlElement("id")>
         Public Property ID As Integer
 
-        Public Property Name As String
+        Public Property Name As String Implements IInstallerResource.Name
 
         <XmlArray("sections")>
         <XmlArrayItem("id")>
@@ -145,8 +145,8 @@ Public Class InstallData
         <XmlElement("demanderqte")>
         Public Property DemanderQte As Boolean
 
-        Public Property Checksum As String
-        Public Property Version As Version
+        Public Property Checksum As String Implements IInstallerResource.Checksum
+        Public Property Version As Version Implements IInstallerResource.Version
     End Class
 
 End Class

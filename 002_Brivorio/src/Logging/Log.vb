@@ -4,7 +4,7 @@ Public Class Log
     ''' Starts with the shared BrivorioLogger. Removing it stops the console, file and database
     ''' output.
     ''' </summary>
-    Private Shared Property Loggers As List(Of ILogger) = {LogUtil.BrivorioLogger}.ToList
+    Private Shared Property Loggers As New List(Of ILogger) From {LogUtil.BrivorioLogger}
 
     Private Sub New()
     End Sub

@@ -136,6 +136,4 @@ Namespace REST
 
     End Module
 
-    Friend Delegate Function ResponseExceptionMaker(response As HttpResponseMessage) As Task(Of HttpException)
-
 End Namespace

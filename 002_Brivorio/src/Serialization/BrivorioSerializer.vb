@@ -354,10 +354,10 @@ Public Class BrivorioSerializer : Inherits Serializer(Of String)
     ''' </summary>
     Private Function SerializeNullable(source As Object, _
                                        underlyingType As Type) As String
-        If Not GetProperty(Of Boolean)(source, "HasValue") Then _
+        ' A boxed Nullable is either Nothing or the underlying value itself.
+        If source Is Nothing Then _
         Return (NullStr)
-        Return (NotNullChar & Serialize(CObj(GetProperty(source, "Value")), _
-                                        underlyingType))
+        Return (NotNullChar & Serialize(source, underlyingType))
     End Function
 
     Private Function DeserializeNullable(source As String, _
@@ -512,7 +512,7 @@ Public Class BrivorioSerializer : Inherits Serializer(Of String)
             mode As EnumerableDeserializationMode) As IEnumerable
 
         Dim itemStr As String
-        Dim sb As New Text.StringBuilder
+        Dim sb As New StringBuilder
         Dim escaping As Boolean = False
 
         Dim s = source

@@ -162,9 +162,10 @@ Public Module CSVUtil
             ' A Do loop runs at least once, so an empty line yields one empty field.
             Yield ItemFromCSV(line, i)
 
-            ' This steps over the comma that ended the previous field.
+            ' This steps over the comma that ended the previous field. A comma at the very end
+            ' leaves i on Length, so the empty last field is read too.
             i += 1
-        Loop While i < line.Length
+        Loop While i <= line.Length
     End Function
 
 End Module

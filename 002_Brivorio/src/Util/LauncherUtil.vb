@@ -42,6 +42,7 @@ Public Module LauncherUtil
         shortcut.Save()
     End Sub
 
+    <Runtime.CompilerServices.Extension>
     Public Sub SetArguments(startInfo As ProcessStartInfo, ParamArray arguments As String())
         arguments = arguments.Select(Function(a) a.Replace("""", """""")).ToArray()
         arguments = arguments.Select(Function(a) If(String.IsNullOrWhiteSpace(a) Or a.Contains(" ") Or a.Contains(""""), String.Format("""{0}""", a), a)).ToArray()

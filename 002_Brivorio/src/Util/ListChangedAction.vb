@@ -1,8 +1,19 @@
 Namespace Util
 ''' <summary>
+''' Kinds of list change. ItemAdded is 0, the default value.
 ''' ItemSwapped is the only action whose event arguments carry Index2.
 ''' </summary>
 Public Enum ListChangedAction
+    ''' <summary>
+    ''' An item has been added
+    ''' </summary>
+    ''' <remarks></remarks>
+    ItemAdded
+    ''' <summary>
+    ''' An item has been removed
+    ''' </summary>
+    ''' <remarks></remarks>
+    ItemRemoved
     ''' <summary>
     ''' An item has been set
     ''' (usually its value changed)
@@ -14,15 +25,5 @@ Public Enum ListChangedAction
     ''' </summary>
     ''' <remarks></remarks>
     ItemSwapped
-    ''' <summary>
-    ''' An item has been added
-    ''' </summary>
-    ''' <remarks></remarks>
-    ItemAdded
-    ''' <summary>
-    ''' An item has been removed
-    ''' </summary>
-    ''' <remarks></remarks>
-    ItemRemoved
 End Enum
 End Namespace

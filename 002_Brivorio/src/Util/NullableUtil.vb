@@ -23,6 +23,7 @@ Public Module NullableUtil
     ''' <param name="source">Value</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
+    <Runtime.CompilerServices.Extension>
     Public Function IsNull(Of T As Class)(source As T) As Boolean
         Return source Is Nothing
     End Function
@@ -34,6 +35,7 @@ Public Module NullableUtil
     ''' <param name="source">Value</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
+    <Runtime.CompilerServices.Extension>
     Public Function IsNotNull(Of T As Class)(source As T) As Boolean
         Return Not source Is Nothing
     End Function
@@ -44,6 +46,7 @@ Public Module NullableUtil
     ''' <param name="source"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
+    <Runtime.CompilerServices.Extension>
     Public Function IsNullOrEmpty(source As String) As Boolean
         Return String.IsNullOrEmpty(source)
     End Function
@@ -55,6 +58,7 @@ Public Module NullableUtil
     ''' <param name="source">The value</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
+    <Runtime.CompilerServices.Extension>
     Public Function NullIfEmpty(source As String) As String
         If source Is Nothing Then Return Nothing
         ' Only the zero-length string becomes Nothing. Whitespace is returned unchanged.
@@ -67,6 +71,7 @@ Public Module NullableUtil
     ''' <param name="source">The value</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
+    <Runtime.CompilerServices.Extension>
     Public Function EmptyIfNull(source As String) As String
         ' Non-empty strings pass through as they are.
         Return If(source Is Nothing, String.Empty, source)

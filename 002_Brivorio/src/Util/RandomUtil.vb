@@ -42,7 +42,7 @@ Public Module RandomUtil
 
         Do
             Generator.GetBytes(buffer)
-            value = BitConverter.ToInt32(buffer, 0) And Integer.MaxValue
+            value = System.BitConverter.ToInt32(buffer, 0) And Integer.MaxValue
         Loop While value >= max * (Integer.MaxValue / max)
 
         Return value Mod max

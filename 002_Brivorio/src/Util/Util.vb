@@ -103,6 +103,7 @@ Public Module Util
         Return [object]
     End Function
 
+    <Runtime.CompilerServices.Extension>
     Public Function [Me](Of T)(ByVal [object] As Object) As T
         Return DirectCast([object], T)
     End Function

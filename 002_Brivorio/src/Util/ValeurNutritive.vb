@@ -53,7 +53,7 @@ Namespace Util
             End Get
             Set(ByVal value As IEnumerable(Of KeyValuePair(Of String, Decimal)))
                 ' Setting Nothing clears the map; the next read rebuilds the all-zero default.
-                _Nutrients = If(IsNull(value), Nothing, ToDictionary(value))
+                _Nutrients = If(NullableUtil.IsNull(value), Nothing, ToDictionary(value))
                 RaiseEvent Changed(Me)
             End Set
         End Property

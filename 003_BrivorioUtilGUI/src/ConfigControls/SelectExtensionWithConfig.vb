@@ -56,7 +56,7 @@ Namespace ConfigControls
                 Log.Warning(ex)
             Finally
                 ' Unset in Finally so that a failed load does not leave later edits ignored.
-                Me.SettingValue.Unset()
+                Me.SettingValue.Dispose()
             End Try
         End Sub
 

@@ -29,7 +29,7 @@ Friend Module BackwardsCompatibility
     Private Sub ChangeAuPoids(ByRef document As XDocument)
         For Each infoElement As XElement In document.Root.Descendants("info")
             Dim typeAttribute As XAttribute = infoElement.Attribute("type")
-            If typeAttribute IsNot Nothing AndAlso typeAttribute.Value = (New Etiquette.InfoTypes.PrixDeVente().Name) Then
+            If typeAttribute IsNot Nothing AndAlso typeAttribute.Value = (New InfoTypes.PrixDeVente().Name) Then
                 Dim auPoidsAttribute As XAttribute = infoElement.Attribute("aupoids")
                 If auPoidsAttribute IsNot Nothing Then
                     Dim val As Boolean = CBool(auPoidsAttribute.Value)
@@ -47,7 +47,7 @@ Friend Module BackwardsCompatibility
         Dim pageElement As XElement = document.Root.Element("page")
         If Not IsNull(pageElement) Then
             Dim scaleValue As String = Nothing 'Default
-            If Util.TryGetAttributeValue(pageElement, "scale", scaleValue, False) Then
+            If Brivorio.Util.Util.TryGetAttributeValue(pageElement, "scale", scaleValue, False) Then
                 document.Root.Add(New XAttribute("scale", scaleValue))
             End If
         End If
@@ -59,25 +59,25 @@ Friend Module BackwardsCompatibility
         Dim rotation As Integer = Nothing 'Default
 
         If Not IsNull(pageElement) Then
-            If Util.TryGetAttributeValue(pageElement, "rotation", rotation, False) Then
+            If Brivorio.Util.Util.TryGetAttributeValue(pageElement, "rotation", rotation, False) Then
                 ' Odd rotations exchange width and height before they are copied below; a negative
                 ' odd rotation gives -1 here and is not swapped.
                 If CInt(rotation) Mod 2 = 1 Then
                     Dim heightAttribute As XAttribute = pageElement.Attribute("height")
                     Dim widthAttribute As XAttribute = pageElement.Attribute("width")
-                    If IsNotNull(widthAttribute) AndAlso IsNotNull(heightAttribute) Then Util.Swap(heightAttribute.Value, widthAttribute.Value)
+                    If IsNotNull(widthAttribute) AndAlso IsNotNull(heightAttribute) Then Brivorio.Util.Util.Swap(heightAttribute.Value, widthAttribute.Value)
                 End If
             End If
 
             'Ajouter un attribut pageheight au XDocument.
-            If (Util.TryGetAttributeValue(pageElement, "height", attributeValue, False)) Then
+            If (Brivorio.Util.Util.TryGetAttributeValue(pageElement, "height", attributeValue, False)) Then
                 ' The root gets pageheight and pagewidth, while the page element keeps its own
                 ' height and width.
                 document.Root.Add(New XAttribute("pageheight", attributeValue))
             End If
 
             'Ajouter un attribut pagewidth au XDocument.
-            If (Util.TryGetAttributeValue(pageElement, "width", attributeValue, False)) Then
+            If (Brivorio.Util.Util.TryGetAttributeValue(pageElement, "width", attributeValue, False)) Then
                 document.Root.Add(New XAttribute("pagewidth", attributeValue))
             End If
         End If
@@ -102,11 +102,11 @@ Friend Module BackwardsCompatibility
 
             Dim affix As String = String.Empty
 
-            If Util.TryGetAttributeValue(infoTextElement, "prefix", affix, False) AndAlso affix <> String.Empty Then infoTextElement.Add((New InfoTypes.TexteFixe(affix).ToXml))
+            If Brivorio.Util.Util.TryGetAttributeValue(infoTextElement, "prefix", affix, False) AndAlso affix <> String.Empty Then infoTextElement.Add((New InfoTypes.TexteFixe(affix).ToXml))
 
             infoTextElement.Add(infoElement)
 
-            If Util.TryGetAttributeValue(infoTextElement, "suffix", affix, False) AndAlso affix <> String.Empty Then infoTextElement.Add((New InfoTypes.TexteFixe(affix).ToXml))
+            If Brivorio.Util.Util.TryGetAttributeValue(infoTextElement, "suffix", affix, False) AndAlso affix <> String.Empty Then infoTextElement.Add((New InfoTypes.TexteFixe(affix).ToXml))
         Next
     End Sub
 End Module

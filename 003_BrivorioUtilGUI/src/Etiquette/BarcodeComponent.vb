@@ -98,10 +98,10 @@ Partial Public Class BarcodeComponent : Implements IEtiquetteComponent
         If rotation Mod 2 = 1 Then
             ' For odd rotation values, the code is drawn unrotated in the swapped box and then
             ' turned by BitmapUtil.Rotate at the end.
-            Util.Swap(width, height)
+            Brivorio.Util.Util.Swap(width, height)
         End If
 
-        Dim font = FontFamily.GenericMonospace
+        Dim font = System.Drawing.FontFamily.GenericMonospace
 
         ' Twelve digits are drawn here module by module; every other code goes through BarcodeLib.
         If code.Length = 12 And code.All(AddressOf Char.IsDigit) Then
@@ -212,7 +212,7 @@ Partial Public Class BarcodeComponent : Implements IEtiquetteComponent
         Dim img = New Bitmap(width * 2, width * 4)
         Using g = Graphics.FromImage(img)
             g.Clear(Color.White)
-            Dim font = FontFamily.GenericMonospace
+            Dim font = System.Drawing.FontFamily.GenericMonospace
             Dim fontObj = New Font(font, (width * 1.321929379740882) / 2.096354 * 1.7)
             g.DrawString(c, fontObj, Brushes.Black, New PointF)
             ' Keeps a cell width wide and 1.7 widths tall, offset 15% across and 5% down on a 2w ×
@@ -300,10 +300,10 @@ Partial Public Class BarcodeComponent : Implements IEtiquetteComponent
 
     Public Shared Function FromXml(element As XElement) As BarcodeComponent
         Dim result As New BarcodeComponent()
-        Util.TryGetAttributeValue(element, "numerotype", result.BarcodeType, True)
-        Util.TryGetAttributeValue(element, "upcwithprice", result.UPCWithPrice, False)
-        Util.TryGetAttributeValue(element, "rotation", result.Rotation, False)
-        Util.TryGetAttributeValue(element, "aligntopixels", result.AlignToPixels, False)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "numerotype", result.BarcodeType, True)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "upcwithprice", result.UPCWithPrice, False)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "rotation", result.Rotation, False)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "aligntopixels", result.AlignToPixels, False)
         Return result
     End Function
 
@@ -334,7 +334,7 @@ Partial Public Class BarcodeComponent : Implements IEtiquetteComponent
                             Throw New EtiquetteInfoLoadException("Un poids doit être donné pour déterminer le prix d'un produit au poids")
                         End If
                     End If
-                    prix = produit.GetPrixDeVente(New Database.PrixDeVenteConfig() With {.Type = Database.PrixDeVenteType.Voulu, .Caisse = value.Caisse, .Unit = If(produit.AuPoids, Database.Unit.Kilograms, Nothing), .Quantity = If(produit.AuPoids, value.Weight, Nothing), .Round = True})
+                    prix = produit.GetPrixDeVente(New Database.PrixDeVenteConfig() With {.Type = Database.PrixDeVenteType.Actif, .Caisse = value.Caisse, .Unit = If(produit.AuPoids, Database.Unit.Kilograms, Nothing), .Quantity = If(produit.AuPoids, value.Weight, Nothing), .Round = True})
                     If prix < 0 Then
                         Throw New EtiquetteInfoLoadException("Le prix ne doit pas être négatif")
                     ElseIf prix >= 1000 Then

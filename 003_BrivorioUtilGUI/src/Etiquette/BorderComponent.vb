@@ -67,18 +67,18 @@ Namespace Etiquette
             ' thickness attributes gives no visible line. Missing colours fall back to black and
             ' transparent, as in the constructor.
             Dim borderThickness As New Thickness(0)
-            Dim borderColor As Drawing.Color = Drawing.Color.Black,
-                backgroundColor As Drawing.Color = Drawing.Color.Transparent
+            Dim borderColor As System.Drawing.Color = System.Drawing.Color.Black,
+                backgroundColor As System.Drawing.Color = System.Drawing.Color.Transparent
 
-            element.TryGetAttributeValue(XmlName, borderColor)
-            element.TryGetAttributeValue("background", backgroundColor)
+            Brivorio.Util.Util.TryGetAttributeValue(element, XmlName, borderColor)
+            Brivorio.Util.Util.TryGetAttributeValue(element, "background", backgroundColor)
             border.BorderBrush = New SolidColorBrush(borderColor.ToMediaColor)
             border.Background = New SolidColorBrush(backgroundColor.ToMediaColor)
 
-            element.TryGetAttributeValue("left", borderThickness.Left)
-            element.TryGetAttributeValue("right", borderThickness.Right)
-            element.TryGetAttributeValue("top", borderThickness.Top)
-            element.TryGetAttributeValue("bottom", borderThickness.Bottom)
+            Brivorio.Util.Util.TryGetAttributeValue(element, "left", borderThickness.Left)
+            Brivorio.Util.Util.TryGetAttributeValue(element, "right", borderThickness.Right)
+            Brivorio.Util.Util.TryGetAttributeValue(element, "top", borderThickness.Top)
+            Brivorio.Util.Util.TryGetAttributeValue(element, "bottom", borderThickness.Bottom)
             ' Thickness is a structure, so the sides are set on a local and the whole value is
             ' assigned once. Setting a side through border.BorderThickness would change only a
             ' copy.

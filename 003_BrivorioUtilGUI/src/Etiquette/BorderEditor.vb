@@ -13,8 +13,8 @@ Public Class BorderEditor
         InitializeComponent()
         Me.GroupBox = GroupBox1
 
-        Me.BorderColorPicker.InitialColor = Drawing.Color.Black
-        Me.BackgroundColorPicker.InitialColor = Drawing.Color.Transparent
+        Me.BorderColorPicker.InitialColor = System.Drawing.Color.Black
+        Me.BackgroundColorPicker.InitialColor = System.Drawing.Color.Transparent
 
         ' Both brushes must be non-null SolidColorBrush instances, otherwise the constructor
         ' throws.

@@ -48,7 +48,7 @@ Partial Public Class ByWeightLabelDataControl
                 Me.PoidsNet.Text = value.Weight.Value.ToString("0.000")
 
                 Dim prixDeVenteConfig As New PrixDeVenteConfig
-                prixDeVenteConfig.Type = PrixDeVenteType.StaticPriceHT
+                prixDeVenteConfig.Type = PrixDeVenteType.Actif
                 prixDeVenteConfig.Caisse = value.Caisse
                 prixDeVenteConfig.Unit = Unit.Kilograms
                 prixDeVenteConfig.Round = True

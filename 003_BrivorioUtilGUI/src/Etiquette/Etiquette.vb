@@ -13,18 +13,6 @@ Imports Brivorio.Extensions
 
 Namespace Etiquette
 
-    Public Enum RectoVersoBinding
-        VerticalEdge = 0
-        HorizontalEdge = 1
-    End Enum
-
-    Public Enum GridOrder
-        LeftToRight = 0
-        TopToBottom = 1
-        RightToLeft = 2
-        BottomToTop = 3
-    End Enum
-
     Public Class Etiquette
 
         ''' <summary>
@@ -47,7 +35,7 @@ Namespace Etiquette
             Using OpenBrivorioDB()
                 With Database.Etiquette.GetByID(etiquetteID)
                     ' A label with no stored content loads as Nothing instead of throwing.
-                    If IsNull(.Content) Then Return Nothing
+                    If NullableUtil.IsNull(.Content) Then Return Nothing
                     Using MemStream As New MemoryStream(.Content.ToArray)
                         Return FromXml(MemStream)
                     End Using
@@ -59,7 +47,7 @@ Namespace Etiquette
                 With Database.Etiquette.GetByID(etiquetteID)
                     Using MemStream As New MemoryStream
                         ToXml.Save(MemStream)
-                        .Content = Util.ToBinary(MemStream.ToArray)
+                        .Content = Brivorio.Util.Util.ToBinary(MemStream.ToArray)
                     End Using
                     ' The version stamp changes on every save, even if the content is the same.
                     .Version = Now
@@ -77,7 +65,7 @@ Namespace Etiquette
                 If MsgBox("Aucune table de valeur nutritive n'est associée au produit sélectionné. Sélectionner une table de valeur nutritive maintenant?",
                           MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical) <> MsgBoxResult.Yes Then
                     Return False
-                ElseIf Util.Eval(New ValeurNutritiveDialog(ex.ProduitID)).ShowDialog = DialogResult.OK Then
+                ElseIf Brivorio.Util.Util.Eval(New ValeurNutritiveDialog(ex.ProduitID)).ShowDialog = DialogResult.OK Then
                     ' Renders again after the user picks a table. This repeats for as long as the
                     ' product still has no table and the user keeps agreeing.
                     Return TryRender(infos, result)
@@ -111,7 +99,7 @@ Namespace Etiquette
                 For Each info As EtiquetteInfo In infos
                     Dim impression As New EtiquetteImpression
                     impression.FK_EtiquetteID = etiquetteID
-                    impression.Application = Config.CurrentApplicationID
+                    impression.Application = Configuration.Config.CurrentApplicationID
                     impression.FK_UtilisateurID = Utilisateur?.ID
                     info.ToEtiquetteImpression(impression)
                     impression.DateCreation = Now
@@ -191,24 +179,24 @@ Namespace Etiquette
         ''' </summary>
         Public Sub Pages_ListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs(Of EtiquettePage))
             Select Case e.Action
-                Case ListChangedAction.Add
+                Case ListChangedAction.ItemAdded
                     Me.SetPageSize(e.NewItem)
                     AddHandler e.NewItem.RotationChanged, AddressOf SetPageSize
                     AddHandler e.NewItem.SelectedComponentsChanged, AddressOf RaiseEvent_SelectedComponentsChanged
                     AddHandler e.NewItem.PageNameChanged, AddressOf RaiseEvent_PageNameChanged
-                Case ListChangedAction.Remove
+                Case ListChangedAction.ItemRemoved
                     ' Clearing the selection raises SelectedPageChanged before the handlers are
                     ' detached.
                     If e.OldItem Is Me.SelectedPage Then Me.SelectedPage = Nothing
                     RemoveHandler e.OldItem.RotationChanged, AddressOf SetPageSize
                     RemoveHandler e.OldItem.SelectedComponentsChanged, AddressOf RaiseEvent_SelectedComponentsChanged
                     RemoveHandler e.OldItem.PageNameChanged, AddressOf RaiseEvent_PageNameChanged
-                Case ListChangedAction.Replace
+                Case ListChangedAction.ItemSet
                     ' Replace is handled as a Remove followed by an Add. PagesChanged is
                     ' suppressed during both, so it fires only once, at the end.
                     Using Stop_PagesChanged.Set
-                        Me.Pages_ListChanged(sender, New ListChangedEventArgs(Of EtiquettePage)(ListChangedAction.Remove, e.Index, Nothing, e.OldItem, Nothing))
-                        Me.Pages_ListChanged(sender, New ListChangedEventArgs(Of EtiquettePage)(ListChangedAction.Add, e.Index, Nothing, Nothing, e.NewItem))
+                        Me.Pages_ListChanged(sender, New ListChangedEventArgs(Of EtiquettePage)(ListChangedAction.ItemRemoved, e.Index, Nothing, e.OldItem, Nothing))
+                        Me.Pages_ListChanged(sender, New ListChangedEventArgs(Of EtiquettePage)(ListChangedAction.ItemAdded, e.Index, Nothing, Nothing, e.NewItem))
                     End Using
             End Select
             If Not Me.Stop_PagesChanged Then RaiseEvent PagesChanged(Me)
@@ -243,7 +231,7 @@ Namespace Etiquette
         Public Shared Function FromXml(ByVal document As XDocument) As Etiquette
             Dim result As New Etiquette
             Dim versionText As String = String.Empty
-            Util.TryGetAttributeValue(document.Root, "version", versionText)
+            Brivorio.Util.Util.TryGetAttributeValue(document.Root, "version", versionText)
 
             ' A missing or malformed version attribute makes New Version throw. That is logged as
             ' a warning, and the document is then read without patching. Patching must happen
@@ -255,19 +243,19 @@ Namespace Etiquette
 
             ' Sizes are set before any page is added. Pages added below get sized through
             ' Pages_ListChanged.
-            Util.TryGetAttributeValue(Of Integer)(document.Root, "pageheight", result.PageHeight)
-            Util.TryGetAttributeValue(Of Integer)(document.Root, "pagewidth", result.PageWidth)
-            Util.TryGetAttributeValue(Of Integer)(document.Root, "repeatx", result.RepeatX)
-            Util.TryGetAttributeValue(Of Integer)(document.Root, "repeaty", result.RepeatY)
-            Util.TryGetAttributeValue(Of Integer)(document.Root, "scale", result.Scale)
-            Util.TryGetAttributeValue(Of Integer)(document.Root, "marginl", result.MarginL)
-            Util.TryGetAttributeValue(Of Integer)(document.Root, "marginr", result.MarginR)
-            Util.TryGetAttributeValue(Of Integer)(document.Root, "marginu", result.MarginU)
-            Util.TryGetAttributeValue(Of Integer)(document.Root, "margind", result.MarginD)
-            Util.TryGetAttributeValue(Of Boolean)(document.Root, "rectoverso", result.RectoVerso)
-            Util.TryGetAttributeValue(Of RectoVersoBinding)(document.Root, "rectoversobinding", result.RectoVersoBinding, True)
-            Util.TryGetAttributeValue(Of GridOrder)(document.Root, "gridorder", result.GridOrder, True)
-            Util.TryGetAttributeValue(Of Boolean)(document.Root, "cuttingguides", result.CuttingGuides)
+            Brivorio.Util.Util.TryGetAttributeValue(Of Integer)(document.Root, "pageheight", result.PageHeight)
+            Brivorio.Util.Util.TryGetAttributeValue(Of Integer)(document.Root, "pagewidth", result.PageWidth)
+            Brivorio.Util.Util.TryGetAttributeValue(Of Integer)(document.Root, "repeatx", result.RepeatX)
+            Brivorio.Util.Util.TryGetAttributeValue(Of Integer)(document.Root, "repeaty", result.RepeatY)
+            Brivorio.Util.Util.TryGetAttributeValue(Of Integer)(document.Root, "scale", result.Scale)
+            Brivorio.Util.Util.TryGetAttributeValue(Of Integer)(document.Root, "marginl", result.MarginL)
+            Brivorio.Util.Util.TryGetAttributeValue(Of Integer)(document.Root, "marginr", result.MarginR)
+            Brivorio.Util.Util.TryGetAttributeValue(Of Integer)(document.Root, "marginu", result.MarginU)
+            Brivorio.Util.Util.TryGetAttributeValue(Of Integer)(document.Root, "margind", result.MarginD)
+            Brivorio.Util.Util.TryGetAttributeValue(Of Boolean)(document.Root, "rectoverso", result.RectoVerso)
+            Brivorio.Util.Util.TryGetAttributeValue(Of RectoVersoBinding)(document.Root, "rectoversobinding", result.RectoVersoBinding, True)
+            Brivorio.Util.Util.TryGetAttributeValue(Of GridOrder)(document.Root, "gridorder", result.GridOrder, True)
+            Brivorio.Util.Util.TryGetAttributeValue(Of Boolean)(document.Root, "cuttingguides", result.CuttingGuides)
 
             document.Root.Elements("page").ForEach(Sub(pe) result.Pages.Add(EtiquettePage.FromXml(pe)))
             Return result
@@ -311,7 +299,7 @@ Namespace Etiquette
 
             ' Render regular grid
             For Each page In pageImages
-                If IsNull(renderedgrids.Item(locker)) Then renderedgrids.Item(locker) = New EtiquetteGrid(Me, locker)
+                If NullableUtil.IsNull(renderedgrids.Item(locker)) Then renderedgrids.Item(locker) = New EtiquetteGrid(Me, locker)
                 renderedgrids.Item(locker).SetPage(pagenum, page)
                 ' The check runs before the slot index advances, so a grid is yielded as soon as
                 ' its last slot is filled. Its entry is then cleared so the next image starts a
@@ -329,7 +317,7 @@ Namespace Etiquette
             Next
             ' Render pending grids
             For Each locked_grid In renderedgrids.Values
-                If IsNotNull(locked_grid) Then Yield locked_grid.Image
+                If NullableUtil.IsNotNull(locked_grid) Then Yield locked_grid.Image
             Next
             Return
         End Function

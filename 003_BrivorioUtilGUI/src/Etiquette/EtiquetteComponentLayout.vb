@@ -248,11 +248,11 @@ Public Class EtiquetteComponentLayout
         Dim layout = New EtiquetteComponentLayout
         ' A property passed ByRef is written back through its setter, so the Canvas position and
         ' rotation normalization still apply.
-        Util.TryGetAttributeValue(element, "X", layout.X, False)
-        Util.TryGetAttributeValue(element, "Y", layout.Y, False)
-        Util.TryGetAttributeValue(element, "height", layout.Height, False)
-        Util.TryGetAttributeValue(element, "width", layout.Width, False)
-        Util.TryGetAttributeValue(element, "rotation", layout.Rotation, False)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "X", layout.X, False)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "Y", layout.Y, False)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "height", layout.Height, False)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "width", layout.Width, False)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "rotation", layout.Rotation, False)
         ' The child component must be the first child element. First throws when there are none.
         layout.ChildEtiquetteComponent = EtiquetteComponent.FromXml(element.Elements.First)
         Return layout

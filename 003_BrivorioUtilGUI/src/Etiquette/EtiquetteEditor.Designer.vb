@@ -1,7 +1,7 @@
 Namespace Etiquette
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class EtiquetteEditor
-    Inherits Brivorio.Util.GUI.Editor
+    Inherits Brivorio.Util.GUI.Etiquette.Editor
 
     'Masque remplace Dispose pour nettoyer la liste des composants.
     <System.Diagnostics.DebuggerNonUserCode()>

@@ -83,9 +83,9 @@ Namespace Etiquette
                     If .RectoVerso And Me.Verso Then
                         Select Case .RectoVersoBinding
                             Case RectoVersoBinding.VerticalEdge
-                                Util.Swap(marginL, marginR)
+                                Brivorio.Util.Util.Swap(marginL, marginR)
                             Case RectoVersoBinding.HorizontalEdge
-                                Util.Swap(marginU, marginD)
+                                Brivorio.Util.Util.Swap(marginU, marginD)
                         End Select
                     End If
                     ' The inclusive bound gives RepeatX + 1 ticks: margin 10, width 50, 3 repeats

@@ -81,7 +81,7 @@ Public Class EtiquettePage
 
   Private Sub Components_ListChanged(sender As Object, e As ListChangedEventArgs(Of EtiquetteComponentLayout))
     Select Case e.Action
-      Case ListChangedAction.Add
+      Case ListChangedAction.ItemAdded
         Me.Canvas.Children.Add(e.NewItem)
         e.NewItem.EtiquettePage = Me
         AddHandler e.NewItem.MouseDown, AddressOf ComponentClicked
@@ -89,7 +89,7 @@ Public Class EtiquettePage
         ' A selected item joining or leaving the list changes the selected set, so the event is
         ' raised here too.
         If e.NewItem.Selected Then RaiseEvent SelectedComponentsChanged(Me)
-      Case ListChangedAction.Remove
+      Case ListChangedAction.ItemRemoved
         Me.Canvas.Children.Remove(e.OldItem)
         e.OldItem.EtiquettePage = Nothing
         RemoveHandler e.OldItem.MouseDown, AddressOf ComponentClicked
@@ -201,12 +201,12 @@ Public Class EtiquettePage
   Public Shared Function FromXml(element As XElement) As EtiquettePage
     Dim page As New EtiquettePage
     With page
-      Util.TryGetAttributeValue(element, "name", .Name, False)
-      Util.TryGetAttributeValue(element, "repeat", .Repeat, False)
-      Util.TryGetAttributeValue(element, "rotation", .Rotation, False)
+      Brivorio.Util.Util.TryGetAttributeValue(element, "name", .Name, False)
+      Brivorio.Util.Util.TryGetAttributeValue(element, "repeat", .Repeat, False)
+      Brivorio.Util.Util.TryGetAttributeValue(element, "rotation", .Rotation, False)
 
       ' Stays White unless the call overwrites it.
-      Dim color = System.Drawing.Color.White : Util.TryGetAttributeValue(element, "color", color, False)
+      Dim color = System.Drawing.Color.White : Brivorio.Util.Util.TryGetAttributeValue(element, "color", color, False)
       .Background = New SolidColorBrush(ColorUtil.ToMediaColor(color))
 
       For Each e In element.Elements("layout")

@@ -24,7 +24,7 @@ Namespace Etiquette
             ListItemUtil.AddItem(Of ImageComponent.ImageSrc)(Me.SourceComboBox.Items, "Recette Photo Principale", ImageComponent.ImageSrc.Recette)
             ListItemUtil.SetSelectedValue(Of ImageComponent.ImageSrc)(Me.SourceComboBox, Me.ImageComponent.ImageSource)
 
-            Util.SetDropDownWidth(Me.SourceComboBox, 5)
+            GUI.Util.SetDropDownWidth(Me.SourceComboBox, 5)
 
             Me.FailByDefaultCheckBox.Checked = Me.ImageComponent.FailByDefault
 

@@ -1,7 +1,7 @@
 Namespace Etiquette
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class InfoDropDown
-    Inherits Etiquette.ComboBoxDropDown
+    Inherits Brivorio.Util.GUI.ComboBoxDropDown
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

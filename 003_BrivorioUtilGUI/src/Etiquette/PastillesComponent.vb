@@ -217,12 +217,12 @@ Public Class PastillesComponent
     Public Shared Function FromXml(ByVal element As System.Xml.Linq.XElement) As PastillesComponent
         Dim p = New PastillesComponent()
 
-        Util.TryGetAttributeValue(element, "fontsize", p.FontSize, False)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "fontsize", p.FontSize, False)
         ' Setting the grid alignment directly triggers RefreshWidths through the alignment
         ' listener.
-        Util.TryGetAttributeValue(element, "align", p.Grid.HorizontalAlignment, True)
-        Util.TryGetAttributeValue(element, "columnwidth", p.ColumnWidth, False)
-        Util.TryGetAttributeValue(element, "displaymode", p.DisplayMode, True)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "align", p.Grid.HorizontalAlignment, True)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "columnwidth", p.ColumnWidth, False)
+        Brivorio.Util.Util.TryGetAttributeValue(element, "displaymode", p.DisplayMode, True)
 
         Return p
     End Function

@@ -62,7 +62,7 @@ Private Sub ColumnWidthNum_ValueChanged(ByVal sender As System.Object, ByVal e A
 End Sub
 
 Private Sub DisplayModeComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DisplayModeComboBox.SelectedIndexChanged
-    If Not IsNull(_pastillesComponent) Then _pastillesComponent.DisplayMode = ListItemUtil.GetSelectedValue(Of PastillesDisplayMode)(Me.DisplayModeComboBox)
+    If Not NullableUtil.IsNull(_pastillesComponent) Then _pastillesComponent.DisplayMode = ListItemUtil.GetSelectedValue(Of PastillesDisplayMode)(Me.DisplayModeComboBox)
 End Sub
 End Class
 End Namespace

@@ -32,7 +32,7 @@ Partial Class TextEditor
         Me.Label4 = New System.Windows.Forms.Label()
         Me.AllCapsCheckBox = New System.Windows.Forms.CheckBox()
         Me.Label3 = New System.Windows.Forms.Label()
-        Me.ColorPicker = New Brivorio.Util.GUI.Etiquette.ColorPicker()
+        Me.ColorPicker = New Brivorio.Util.GUI.ColorPicker()
         Me.ReduceFontSizeCheckBox = New System.Windows.Forms.CheckBox()
         Me.ItalicCheckBox = New System.Windows.Forms.CheckBox()
         Me.BoldCheckBox = New System.Windows.Forms.CheckBox()
@@ -254,7 +254,7 @@ Partial Class TextEditor
     Friend WithEvents BoldCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents ReduceFontSizeCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents ColorPicker As Brivorio.Util.GUI.Etiquette.ColorPicker
+    Friend WithEvents ColorPicker As Brivorio.Util.GUI.ColorPicker
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents AllCapsCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents FontFamilyComboBox As System.Windows.Forms.ComboBox

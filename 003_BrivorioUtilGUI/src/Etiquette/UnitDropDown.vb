@@ -12,7 +12,7 @@ Public Class UnitDropDown
         ' a ListItem holding Nothing.
         TreeView.Nodes.Add(CreateNode(Nothing))
         TreeView.Nodes.Add(CreateNode("Poids", Database.Unit.UnitType.Weight))
-        TreeView.Nodes.Add(CreateNode("Volume", Database.Unit.UnitType.Liquid))
+        TreeView.Nodes.Add(CreateNode("Volume", Database.Unit.UnitType.Volume))
         TreeView.Nodes.Add(CreateNode("Longueur", Database.Unit.UnitType.Length))
         TreeView.Nodes.Add(CreateNode("Temps", Database.Unit.UnitType.Time))
         TreeView.Nodes.Add(CreateNode("Unité", Database.Unit.UnitType.Unit))

@@ -80,7 +80,7 @@ Namespace Etiquette
         ''' </summary>
         Protected Shared ReadOnly Property NutrientFields(ByVal NutrientID As String) As ValeurNutritiveItemField
             Get
-                Return NutrientFields.Find(Function(i) i.ID = NutrientID)
+                Return ValeurNutritiveComponent.NutrientFields.Find(Function(i) i.ID = NutrientID)
             End Get
         End Property
 

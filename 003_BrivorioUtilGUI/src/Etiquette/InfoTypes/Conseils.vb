@@ -20,7 +20,7 @@ Public Class Conseils
 
     Public Overrides Function GetText(info As EtiquetteInfo) As String
         Using Context.OpenBrivorioDB(False)
-            Dim ingr = Ingredients.GetByProduitID(info.ProduitID)
+            Dim ingr = Database.Ingredients.GetByProduitID(info.ProduitID)
             ' A product without an ingredient record stops the print instead of printing blank
             ' tips.
             If ingr Is Nothing Then

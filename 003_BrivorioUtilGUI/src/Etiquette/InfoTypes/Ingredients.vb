@@ -37,7 +37,7 @@ Namespace Etiquette.InfoTypes
         End Function
 
         Public Overrides Function GetText(info As EtiquetteInfo) As String
-            Using Context.OpenBrivorioDB()
+            Using Database.Context.OpenBrivorioDB()
                 Dim ingredient = Database.Ingredients.GetByProduitID(info.ProduitID)
 
                 ' A product without an ingredients row is reported as a load error instead of
@@ -47,9 +47,9 @@ Namespace Etiquette.InfoTypes
                 End If
 
                 Select Case Language.Value
-                    Case Configuration.Language.Francais
+                    Case Configuration.Language.FR
                         Return ingredient.Ingredients
-                    Case Configuration.Language.English
+                    Case Configuration.Language.EN
                         Return ingredient.IngredientsEn
                     ' Any language other than these two yields Nothing, not an empty string.
                     Case Else

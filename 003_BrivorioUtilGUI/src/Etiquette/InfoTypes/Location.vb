@@ -36,7 +36,7 @@ Namespace Etiquette.InfoTypes
         End Function
 
         Public Overrides Function GetText(info As EtiquetteInfo) As String
-            Using Context.OpenBrivorioDB()
+            Using Database.Context.OpenBrivorioDB()
                 Dim produit = info.GetProduit()
 
                 ' False means secondary: it is read straight from the product, with no lookup.

@@ -27,7 +27,7 @@ Namespace Etiquette.InfoTypes
         Public Overrides Function GetText(info As EtiquetteInfo) As String
             ' The brand is read while the database context is open, since GetProduit goes through
             ' the database.
-            Return Context.OpenBrivorioDB(Function() info.GetProduit().Marque)
+            Return Database.Context.OpenBrivorioDB(Function() info.GetProduit().Marque)
         End Function
     End Class
 End Namespace

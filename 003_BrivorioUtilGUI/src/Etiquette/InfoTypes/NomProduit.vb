@@ -29,9 +29,9 @@ Namespace Etiquette.InfoTypes
 
         Public Overrides Function GetDisplayText() As String
             Select Case Language.Value
-                Case Configuration.Language.Francais
+                Case Configuration.Language.FR
                     Return "Nom du produit"
-                Case Configuration.Language.English
+                Case Configuration.Language.EN
                     Return "Product Name"
                 ' Any language other than these two yields Nothing as the preview text.
                 Case Else
@@ -40,7 +40,7 @@ Namespace Etiquette.InfoTypes
         End Function
 
         Public Overrides Function GetText(info As EtiquetteInfo) As String
-            Using Context.OpenBrivorioDB()
+            Using Database.Context.OpenBrivorioDB()
                 ' The name is looked up for the configured language while the database context is
                 ' open.
                 Return info.GetProduit().Nom(Language.Value)

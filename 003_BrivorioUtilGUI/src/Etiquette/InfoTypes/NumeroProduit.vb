@@ -28,7 +28,7 @@ Namespace Etiquette.InfoTypes
         End Function
 
         Public Overrides Function GetText(info As EtiquetteInfo) As String
-            Using Context.OpenBrivorioDB()
+            Using Database.Context.OpenBrivorioDB()
                 ' The configured number type and info.Caisse are passed along to pick which number
                 ' is printed.
                 Return GetNumero(info.GetProduit(), NumeroType.Value, info.Caisse)

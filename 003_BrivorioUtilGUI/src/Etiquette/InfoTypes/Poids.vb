@@ -8,7 +8,7 @@ Namespace Etiquette.InfoTypes
         ''' Defaults: three decimals, in kilograms.
         ''' </summary>
         Public Property Format As New FormatConfig("0.000")
-        Public Property Unit As New UnitConfig(Database.Unit.UnitType.Kilograms)
+        Public Property Unit As New UnitConfig(Database.Unit.Kilograms)
 
         Dim _Name As String = "POIDS"
         Dim _DisplayName As String = "Poids"

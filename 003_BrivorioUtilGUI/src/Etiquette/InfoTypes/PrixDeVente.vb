@@ -15,7 +15,7 @@ Namespace Etiquette.InfoTypes
         Private _DisplayName As String = "Prix de vente"
 
         Private _PriceFormat As New PriceFormatConfig()
-        Private _PrixDeVenteType As New PrixDeVenteType()
+        Private _PrixDeVenteType As New Config.PrixDeVenteType()
         Private _FailIfBadType As New BooleanConfig("failifbadtype", "Échouer si mauvais type", False)
         Private _AuPoids As New PrixAuPoids()
         Private _Unit As New UnitTreeConfig()
@@ -35,7 +35,7 @@ Namespace Etiquette.InfoTypes
                 Return _PriceFormat
             End Get
         End Property
-        Public ReadOnly Property PrixDeVenteType As PrixDeVenteType
+        Public ReadOnly Property PrixDeVenteType As Config.PrixDeVenteType
             Get
                 Return _PrixDeVenteType
             End Get
@@ -79,7 +79,7 @@ Namespace Etiquette.InfoTypes
                 ' and the requested price type fail the load. Otherwise the requested type is
                 ' priced anyway.
                 If FailIfBadType.Value Then
-                    If produit.BPT AndAlso PrixDeVenteType.Value = Brivorio.Database.PrixDeVenteType.Regular Then _
+                    If produit.BPT AndAlso PrixDeVenteType.Value = Brivorio.Database.PrixDeVenteType.Regulier Then _
                         Throw New EtiquetteInfoLoadException("Un produit en régulier est requis pour afficher un prix de vente régulier")
                     If Not produit.BPT AndAlso PrixDeVenteType.Value = Brivorio.Database.PrixDeVenteType.BPT Then _
                         Throw New EtiquetteInfoLoadException("Un produit en BPT est requis pour afficher un prix de vente BPT")

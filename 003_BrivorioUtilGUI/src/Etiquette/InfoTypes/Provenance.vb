@@ -85,12 +85,12 @@ Namespace Etiquette.InfoTypes
                 If LocalOnly.Value And Not dbProvenance.Locale Then Return ret
 
                 Select Case Language.Value
-                    Case Brivorio.Configuration.Language.French
+                    Case Brivorio.Configuration.Language.FR
                         ' The determiner is set first and the name appended after it. AllCaps
                         ' upper-cases only the name, not the determiner.
                         If Determinant.Value Then ret = dbProvenance.DeterminantFr
                         ret &= ToUpperIfAllCaps(dbProvenance.Provenance)
-                    Case Brivorio.Configuration.Language.English
+                    Case Brivorio.Configuration.Language.EN
                         If Determinant.Value Then ret = dbProvenance.DeterminantAn
                         ret &= ToUpperIfAllCaps(dbProvenance.Origin)
                     ' Any other language gives Nothing, not an empty string.

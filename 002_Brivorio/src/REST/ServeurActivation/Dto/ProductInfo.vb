@@ -14,12 +14,11 @@ Public Class ProductInfo
     ''' </summary>
     Public Shared Function Create() As ProductInfo
         Dim info = New ProductInfo
-        info.ProductKey = Brivorio.Conf.ProductKey.Value
-        info.Version = Brivorio.Conf.Version.Value.ToString()
+        info.ProductKey = Configuration.Config.ProductKey.Value
+        info.Version = Configuration.Config.Version.Value.ToString()
 
-        Dim conf = Brivorio.Conf.Config
-        info.NomCommerce = conf.NomCommerce.Value
-        info.AdresseSuccursale = conf.AdresseSuccursale.Value
+        info.NomCommerce = Configuration.Config.NomCommerce.Value
+        info.AdresseSuccursale = Configuration.Config.AdresseSuccursale.Value
 
         Return info
     End Function

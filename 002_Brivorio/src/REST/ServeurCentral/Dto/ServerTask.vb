@@ -10,4 +10,12 @@ Namespace REST.ServeurCentral.Dto
 
     End Class
 
+    ''' <summary>
+    ''' A task that the central server runs, as GET tasks/{id} reports it.
+    ''' </summary>
+    Public Class ServerTask
+        Public Property Status As ServerTaskStatus
+        Public Property ErrorMessage As String
+    End Class
+
 End Namespace

@@ -44,7 +44,7 @@ Public MustInherit Class ComboBoxConfig(Of T)
             .Items.AddRange(GetComboBoxItems().ToArray())
             ' Value still holds T's default here.
             ListItemUtil.SetSelectedValue(Of T)(ComboBox, Value)
-            Util.SetDropDownWidth(ComboBox, 5)
+            GUI.Util.SetDropDownWidth(ComboBox, 5)
             ' Together with the ValueChanged handler below, this keeps Value and the selection in
             ' step in both directions.
             AddHandler ComboBox.SelectedIndexChanged,

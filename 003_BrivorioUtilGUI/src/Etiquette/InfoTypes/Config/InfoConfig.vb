@@ -51,12 +51,12 @@ Namespace Etiquette.InfoTypes.Config
 		Public Overrides ReadOnly Property DisplayName As String = "Langue"
 
 		Public Sub New()
-			Me.Value = Configuration.Language.French
+			Me.Value = Configuration.Language.FR
 		End Sub
 
 		Public Overrides Iterator Function GetComboBoxItems() As IEnumerable(Of ListItem(Of Configuration.Language))
-			Yield New ListItem(Of Configuration.Language)("Français", Configuration.Language.French)
-			Yield New ListItem(Of Configuration.Language)("Anglais", Configuration.Language.English)
+			Yield New ListItem(Of Configuration.Language)("Français", Configuration.Language.FR)
+			Yield New ListItem(Of Configuration.Language)("Anglais", Configuration.Language.EN)
 		End Function
 	End Class
 
@@ -119,13 +119,13 @@ Namespace Etiquette.InfoTypes.Config
 		Public Overrides ReadOnly Property DisplayName As String = "Type"
 
 		Public Sub New()
-			Me.Value = Database.PrixDeVenteType.Active
+			Me.Value = Database.PrixDeVenteType.Actif
 			Me.SerializeAsInteger = True
 		End Sub
 
 		Public Overrides Iterator Function GetComboBoxItems() As IEnumerable(Of ListItem(Of Database.PrixDeVenteType))
-			Yield New ListItem(Of Database.PrixDeVenteType)("Actif", Database.PrixDeVenteType.Active)
-			Yield New ListItem(Of Database.PrixDeVenteType)("Régulier", Database.PrixDeVenteType.Regular)
+			Yield New ListItem(Of Database.PrixDeVenteType)("Actif", Database.PrixDeVenteType.Actif)
+			Yield New ListItem(Of Database.PrixDeVenteType)("Régulier", Database.PrixDeVenteType.Regulier)
 			Yield New ListItem(Of Database.PrixDeVenteType)("BPT", Database.PrixDeVenteType.BPT)
 		End Function
 	End Class

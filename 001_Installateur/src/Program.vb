@@ -1,0 +1,6 @@
+Module Program
+    <STAThread>
+    Sub Main()
+        StartApplication()
+    End Sub
+End Module

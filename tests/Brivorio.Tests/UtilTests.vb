@@ -1,0 +1,43 @@
+Imports System.Text
+Imports Brivorio.Util
+
+''' <summary> B12: utilities, and the Patchwork rules the installer and labels rest on. </summary>
+Public Class UtilTests
+
+    <Fact>
+    Public Sub CsvBarcodesChecksumsAndCodes()
+        Dim rows = {New String() {"a,b", "say ""hi""", ""}, New String() {"1", "2", "3"}}
+        Dim csv = CSVUtil.ToCSV(rows)
+        Assert.Equal(rows, csv.FromCSV().Select(Function(r) r.ToArray()).ToArray())
+
+        Assert.Equal("2012345012349", BarcodeUtil.GenerateEANWithPrice("12345", 12.345D))
+        Dim upc = BarcodeUtil.GenerateUPCWithPrice("12345", 99.99D)
+        Assert.Matches("^212345\d9999\d$", upc)
+        Assert.Equal(upc(11), BarcodeUtil.ComputeCheckDigitUPC(upc.Substring(0, 11)))
+        Assert.Throws(Of ArgumentException)(Function() BarcodeUtil.GenerateUPCWithPrice("1234", 1D))
+
+        Assert.Equal("900150983cd24fb0d6963f7d28e17f72", ChecksumUtil.GetChecksum(Encoding.ASCII.GetBytes("abc")))
+        Assert.True(ChecksumUtil.CheckPasswordHash("secret", ChecksumUtil.GetPasswordHash("secret")))
+        Assert.False(ChecksumUtil.CheckPasswordHash("Secret", ChecksumUtil.GetPasswordHash("secret")))
+        Dim data = Encoding.UTF8.GetBytes("données")
+        Assert.Equal(data, ChecksumUtil.Decrypt(ChecksumUtil.Encrypt(data, "key"), "key"))
+
+        Dim codes As New _2FACodeGenerator With {.ValidTimeMillis = Long.MaxValue \ 2}
+        Assert.Matches("^\d{6}$", codes.GetCode("token"))
+        Assert.Equal(codes.GetCode("token"), codes.GetCode("token"))
+    End Sub
+
+    <Fact>
+    Public Sub PatchworkRunsNewerPatchesInTheOrderAdded()
+        Dim work As New Patchwork(Of List(Of String)) From {
+            New Patch(Of List(Of String))(New Version("1.0.10"), Sub(ByRef l As List(Of String)) l.Add("1.0.10")),
+            New Patch(Of List(Of String))(New Version("1.0.9"), Sub(ByRef l As List(Of String)) l = New List(Of String)(l) From {"1.0.9"}),
+            New Patch(Of List(Of String))(New Version("1.0.5"), Sub(ByRef l As List(Of String)) l.Add("1.0.5"))}
+        Dim original As New List(Of String)
+        Dim document = original
+        work.Apply(New Version("1.0.5"), document)
+        Assert.Equal({"1.0.10", "1.0.9"}, document.ToArray())
+        Assert.NotSame(original, document)
+        Assert.Equal(New Version("1.0.10"), work.Version)
+    End Sub
+End Class
