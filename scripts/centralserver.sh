@@ -4,6 +4,8 @@
 # Usage: scripts/centralserver.sh [TOKEN]  -- TOKEN defaults to $CENTRAL_SERVER_TOKEN, else "brivorio".
 # SQL_CONNECTION_STRING, when set, is the database that system/backup backs up and restores and that
 # system/connectionstring hands out. Data (certificate, backups, files) is kept in .standins/central.
+# HTTPS (CENTRAL_SERVER_SECURE=True): Mono's TLS reads only its own trust store, so trust the certificate once:
+#   curl -s http://127.0.0.1:1204/system/security/certificate | openssl x509 -inform der -out /tmp/c.pem && cert-sync --user /tmp/c.pem
 set -euo pipefail
 cd "$(dirname "$0")/.."
 dotnet build stubs/CentralServerStub/CentralServerStub.vbproj -nologo -v q >/dev/null

@@ -4,8 +4,13 @@ set -uo pipefail
 cd "$(dirname "$0")/.."
 ROOT=$PWD
 export MONO_IOMAP=all
-dotnet build Brivorio.sln -nologo -v q || exit 1
-RUN=$ROOT/.run; rm -rf "$RUN"; mkdir -p "$RUN"
+if [ -z "${BRIVORIO_NETNS:-}" ]; then
+  dotnet build Brivorio.sln -nologo -v q || exit 1
+  # The stand-ins and the tests run in a network namespace of their own that has only loopback: nothing leaves
+  # the machine, the fixed ports are free, and Mono resolves the machine's name to 127.0.0.1 there.
+  exec env BRIVORIO_NETNS=1 unshare --net bash -c 'ip link set lo up && exec bash "$0" "$@"' "$0" "$@"
+fi
+RUN=$(mktemp -d /tmp/brivorio-run.XXXXXX)
 PIDS=()
 cleanup() { for p in "${PIDS[@]}"; do kill "$p" 2>/dev/null; done; wait 2>/dev/null; }
 trap cleanup EXIT

@@ -6,10 +6,11 @@ Class Conn
     Public ReadOnly Login As String, Admin As Boolean
     Public Database As String = "master"
     Dim sq As SqliteConnection, inTx As Boolean
-    ReadOnly attached As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+    ''' <summary>Attached database -> its generation (CREATE/DROP DATABASE make a new one) when attached.</summary>
+    ReadOnly attached As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
+    Dim mainGen As Integer
     Shared ReadOnly Trace As Boolean = Environment.GetEnvironmentVariable("SQLSTUB_TRACE") = "1"
     Shared ReadOnly CI As StringComparer = StringComparer.OrdinalIgnoreCase
-    ReadOnly Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
 
     Sub New(login As String, admin As Boolean)
         Me.Login = login : Me.Admin = admin
@@ -24,7 +25,7 @@ Class Conn
         Close()
         sq = New SqliteConnection("Data Source=" & FileOf(found))
         sq.Open()
-        Database = found : attached.Clear() : inTx = False
+        Database = found : attached.Clear() : inTx = False : mainGen = Gen(found)
         NonQuery("PRAGMA busy_timeout=30000")
         Sync()
         Return Nothing
@@ -48,11 +49,12 @@ Class Conn
     Sub Sync()
         If inTx Then Return
         Dim dbs = Databases()
-        For Each a In attached.Where(Function(x) Not dbs.Contains(x, CI)).ToList()
+        If Gen(Database) <> mainGen AndAlso dbs.Contains(Database, CI) Then Open(Database) : Return
+        For Each a In attached.Keys.Where(Function(x) Not dbs.Contains(x, CI) OrElse Gen(x) <> attached(x)).ToList()
             NonQuery($"DETACH ""{a}""") : attached.Remove(a)
         Next
-        For Each d In dbs.Where(Function(x) Not x.Equals(Database, StringComparison.OrdinalIgnoreCase) AndAlso Not attached.Contains(x))
-            NonQuery($"ATTACH '{FileOf(d).Replace("'", "''")}' AS ""{d}""") : attached.Add(d)
+        For Each d In dbs.Where(Function(x) Not x.Equals(Database, StringComparison.OrdinalIgnoreCase) AndAlso Not attached.ContainsKey(x))
+            NonQuery($"ATTACH '{FileOf(d).Replace("'", "''")}' AS ""{d}""") : attached(d) = Gen(d)
         Next
     End Sub
 
@@ -159,10 +161,12 @@ Class Conn
                             If u0 = "CREATE" Then
                                 If exists Then Throw New SqlErr(1801, $"Database '{n}' already exists. Choose a different database name.")
                                 CreateFile(n)
+                                Generations.AddOrUpdate(n, 1, Function(k, g) g + 1)
                             Else
                                 If Not exists Then Throw New SqlErr(3701, $"Cannot drop the database '{n}', because it does not exist or you do not have permission.")
                                 If n.Equals(Database, StringComparison.OrdinalIgnoreCase) Then Throw New SqlErr(3702, $"Cannot drop database ""{n}"" because it is currently in use.")
                                 If attached.Remove(n) Then NonQuery($"DETACH ""{n}""")
+                                Generations.AddOrUpdate(n, 1, Function(k, g) g + 1)
                                 For Each suffix In {"", "-wal", "-shm", "-journal"}
                                     File.Delete(FileOf(n) & suffix)
                                 Next
@@ -230,6 +234,10 @@ Class Conn
         If parts.Count = 4 Then parts.RemoveAt(0)
         If parts.Count = 2 AndAlso (parts(0) = "" OrElse parts(0).Equals("dbo", StringComparison.OrdinalIgnoreCase)) Then parts.RemoveAt(0)
         Return Tuple.Create(parts, i)
+    End Function
+
+    Shared Function Gen(db As String) As Integer
+        Return Generations.GetOrAdd(db, 0)
     End Function
 
     Function DbRef(db As String) As String
@@ -328,9 +336,11 @@ Class Conn
                 r.Cols = New List(Of Col)
                 For i = 0 To rd.FieldCount - 1
                     Dim c As Col = If(hints IsNot Nothing AndAlso i < hints.Count AndAlso hints(i) IsNot Nothing, TypeInfo(hints(i)), Nothing)
+                    ' A hint found by column name alone (LINQ to SQL's [value]) gives way to the numbers SQLite returned.
+                    If c IsNot Nothing AndAlso {"nvarchar", "varchar", "nchar", "char", "ntext", "text"}.Contains(c.Kind) AndAlso r.Rows.Any(Function(x) TypeOf x(i) Is Long OrElse TypeOf x(i) Is Double) Then c = Nothing
                     If c Is Nothing Then
                         Dim decl = rd.GetDataTypeName(i), known As String = Nothing
-                        If decl = "INTEGER" Then decl = If(ColumnTypes.TryGetValue(rd.GetName(i), known) AndAlso TypeInfo(known)?.Kind.EndsWith("int"), known, "int")
+                        If decl = "INTEGER" Then decl = If((IdentityTypes.TryGetValue(rd.GetName(i), known) OrElse ColumnTypes.TryGetValue(rd.GetName(i), known)) AndAlso TypeInfo(known)?.Kind.EndsWith("int"), known, "int")
                         c = TypeInfo(decl)
                     End If
                     If c Is Nothing Then c = FromValues(r.Rows.Select(Function(x) x(i)).Where(Function(x) x IsNot Nothing AndAlso Not TypeOf x Is DBNull))
@@ -374,28 +384,35 @@ Class Conn
             If depth = 0 AndAlso (t(e).U = "FROM" OrElse t(e).U = "INTO" OrElse t(e).U = "WHERE" OrElse t(e).U = "UNION" OrElse t(e).U = "ORDER") Then Exit While
             e += 1
         End While
+        ' Aliases of plain columns anywhere in the statement ([t0].[Prix] AS [value]) keep the column's type.
+        Dim aliases As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase), known As String = Nothing
+        For k = 1 To t.Count - 2
+            If t(k).U = "AS" AndAlso t(k - 1).K = "q"c AndAlso ColumnTypes.TryGetValue(t(k - 1).T, known) Then aliases(t(k + 1).T) = known
+        Next
         Dim res As New List(Of String)
         For Each item In SplitArgs(t, i, e)
             If item.Count > 2 AndAlso item(item.Count - 2).U = "AS" Then item = item.Take(item.Count - 2).ToList()
-            While item.Count > 1 AndAlso item(0).T = "(" AndAlso Closing(item, 0) = item.Count - 1
-                item = item.Skip(1).Take(item.Count - 2).ToList()
-            End While
-            Dim h As String = Nothing, f = If(item.Count > 1 AndAlso item(1).T = "(", item(0).U, "")
-            Select Case f
-                Case "CONVERT", "TRY_CONVERT" : h = String.Concat(SplitArgs(item, 2, item.Count - 1)(0).Select(Function(x) x.T))
-                Case "CAST", "TRY_CAST" : h = String.Concat(item.Skip(item.FindLastIndex(Function(x) x.U = "AS") + 1).Take(item.Count - 2 - item.FindLastIndex(Function(x) x.U = "AS")).Select(Function(x) x.T))
-                Case "COUNT" : h = "int"
-                Case "COUNT_BIG", "ROW_NUMBER", "RANK", "DENSE_RANK" : h = "bigint"
-                Case "SUM", "MIN", "MAX", "AVG"
-                    Dim inner = item.Skip(2).Take(item.Count - 3).ToList()
-                    If inner.Count > 0 AndAlso inner.All(Function(x) x.K = "q"c OrElse x.K = "i"c OrElse x.T = ".") Then
-                        Dim known As String = Nothing
-                        If ColumnTypes.TryGetValue(inner.Last().T, known) Then h = If(f = "SUM" AndAlso {"bit", "tinyint", "smallint"}.Contains(TypeInfo(known)?.Kind), "int", known)
-                    End If
-            End Select
-            res.Add(h)
+            res.Add(ItemHint(item, aliases))
         Next
         Return res
+    End Function
+
+    Shared Function ItemHint(item As List(Of Tok), aliases As Dictionary(Of String, String), Optional inAggregate As Boolean = False) As String
+        While item.Count > 1 AndAlso item(0).T = "(" AndAlso Closing(item, 0) = item.Count - 1
+            item = item.Skip(1).Take(item.Count - 2).ToList()
+        End While
+        Dim known As String = Nothing, f = If(item.Count > 1 AndAlso item(1).T = "(" AndAlso Closing(item, 1) = item.Count - 1, item(0).U, "")
+        Select Case f
+            Case "CONVERT", "TRY_CONVERT" : Return String.Concat(SplitArgs(item, 2, item.Count - 1)(0).Select(Function(x) x.T))
+            Case "CAST", "TRY_CAST" : Return String.Concat(item.Skip(item.FindLastIndex(Function(x) x.U = "AS") + 1).Take(item.Count - 2 - item.FindLastIndex(Function(x) x.U = "AS")).Select(Function(x) x.T))
+            Case "COUNT" : Return "int"
+            Case "COUNT_BIG", "ROW_NUMBER", "RANK", "DENSE_RANK" : Return "bigint"
+            Case "SUM", "MIN", "MAX", "AVG"
+                Dim h = ItemHint(item.Skip(2).Take(item.Count - 3).ToList(), aliases, True)
+                Return If(f = "SUM" AndAlso {"bit", "tinyint", "smallint"}.Contains(TypeInfo(h)?.Kind), "int", h)
+        End Select
+        If inAggregate AndAlso item.Count > 0 AndAlso item.All(Function(x) x.K = "q"c OrElse x.K = "i"c OrElse x.T = ".") AndAlso (aliases.TryGetValue(item.Last().T, known) OrElse ColumnTypes.TryGetValue(item.Last().T, known)) Then Return known
+        Return Nothing
     End Function
 
     ''' <summary>CAST/CONVERT to a T-SQL type, in SQLite's terms.</summary>
@@ -406,7 +423,7 @@ Class Conn
             Case "bit" : Return $"(CAST({expr} AS INTEGER) <> 0)"
             Case "decimal", "money", "float", "real" : Return $"CAST({expr} AS REAL)"
             Case "datetime" : Return $"strftime('%Y-%m-%d %H:%M:%f', {expr})"
-            Case "date" : Return $"date({expr})"
+            Case "date" : Return $"strftime('%Y-%m-%d 00:00:00.000', {expr})"
             Case "varbinary" : Return $"CAST({expr} AS BLOB)"
             Case "uniqueidentifier" : Return $"lower({expr})"
             Case Else : Return $"CAST({expr} AS TEXT)"
@@ -418,7 +435,15 @@ Class Conn
         Dim sb As New StringBuilder, i = a, depth = 0
         Dim limits As New List(Of Tuple(Of Integer, String))
         Dim emit = Sub(s As String) sb.Append(s).Append(" "c)
-        Dim isText = Function(k As Integer) k >= a AndAlso k < b AndAlso (t(k).K = "s"c AndAlso Not t(k).T.StartsWith("x") OrElse t(k).K = "v"c AndAlso vars IsNot Nothing AndAlso vars.ContainsKey(t(k).T) AndAlso TypeOf vars(t(k).T) Is String)
+        Dim known As String = Nothing
+        Dim isText = Function(k As Integer) k >= a AndAlso k < b AndAlso (t(k).K = "s"c AndAlso Not t(k).T.StartsWith("x") OrElse
+            t(k).K = "v"c AndAlso vars IsNot Nothing AndAlso vars.ContainsKey(t(k).T) AndAlso TypeOf vars(t(k).T) Is String OrElse
+            (t(k).K = "q"c OrElse t(k).K = "i"c) AndAlso (k + 1 >= b OrElse t(k + 1).T <> ".") AndAlso ColumnTypes.TryGetValue(t(k).T, known) AndAlso TypeInfo(known)?.Kind?.EndsWith("char") OrElse
+            t(k).U.EndsWith("CONVERT") AndAlso k + 2 < b AndAlso If(TypeInfo(t(k + 2).T)?.Kind, "").EndsWith("char"))
+        Dim rightText = Function(k As Integer)
+                            While k + 2 < b AndAlso (t(k).K = "q"c OrElse t(k).K = "i"c) AndAlso t(k + 1).T = "." : k += 2 : End While
+                            Return isText(k)
+                        End Function
         While i < b
             Dim tk = t(i), u = tk.U, nx = If(i + 1 < b, t(i + 1).T, "")
             If (tk.K = "q"c OrElse tk.K = "i"c) AndAlso nx = "." Then
@@ -486,7 +511,7 @@ Class Conn
                         Next
                         depth -= 1
                     End If
-                    emit(If(tk.T = "+" AndAlso (isText(i - 1) OrElse isText(i + 1)), "||", tk.Text()))
+                    emit(If(tk.T = "+" AndAlso (isText(i - 1) OrElse rightText(i + 1)), "||", tk.Text()))
             End Select
             i += 1
         End While
@@ -509,6 +534,7 @@ Class Conn
         Dim sb As New StringBuilder($"""{name}"" /*{type}*/ ")
         If d.Skip(j).Any(Function(x) x.U = "IDENTITY") Then
             identity?.Add(name)
+            IdentityTypes(name) = type
             Return sb.Append("INTEGER PRIMARY KEY AUTOINCREMENT NOT NULL").ToString()
         End If
         sb.Append(Regex.Replace(type, "\(max\)", ""))

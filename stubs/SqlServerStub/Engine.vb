@@ -39,14 +39,23 @@ Module Engine
     Public ReadOnly VersionParts As Integer() = {10, 50, 1600}
     ''' <summary>Column name -> T-SQL type declared by the CREATE TABLE statements run (identity columns and aggregates use it).</summary>
     Public ReadOnly ColumnTypes As New Concurrent.ConcurrentDictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    ''' <summary>Identity columns (SQLite's INTEGER key) by name: their declared type, not hidden by a same-named column elsewhere.</summary>
+    Public ReadOnly IdentityTypes As New Concurrent.ConcurrentDictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    ''' <summary>Database name -> how many times CREATE/DROP DATABASE made it anew, so sessions re-attach the new file.</summary>
+    Public ReadOnly Generations As New Concurrent.ConcurrentDictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
     ReadOnly Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
     Public Const NowExpr As String = "strftime('%Y-%m-%d %H:%M:%f','now','localtime')"
     Public Const NewIdExpr As String = "lower(hex(randomblob(4))||'-'||hex(randomblob(2))||'-'||hex(randomblob(2))||'-'||hex(randomblob(2))||'-'||hex(randomblob(6)))"
     Dim started As Boolean
 
     Sub Init()
-        If started Then Return
-        started = True
+        SyncLock ColumnTypes
+            If Not started Then Learn()
+            started = True
+        End SyncLock
+    End Sub
+
+    Sub Learn()
         For Each t In {GetType(FnLen), GetType(FnCharIndex), GetType(FnLeft), GetType(FnRight), GetType(FnDateAdd), GetType(FnDateDiff), GetType(FnDatePart), GetType(FnFloor), GetType(FnCeiling), GetType(FnPower), GetType(FnSquare), GetType(FnYear), GetType(FnMonth), GetType(FnDay)}
             SqliteFunction.RegisterFunction(t)
         Next
@@ -60,6 +69,9 @@ Module Engine
                         While r.Read()
                             For Each m As Match In Regex.Matches(r.GetString(0), """([^""]+)"" /\*([^*]+)\*/")
                                 ColumnTypes(m.Groups(1).Value) = m.Groups(2).Value
+                            Next
+                            For Each m As Match In Regex.Matches(r.GetString(0), """([^""]+)"" /\*([^*]+)\*/ INTEGER PRIMARY KEY AUTOINCREMENT")
+                                IdentityTypes(m.Groups(1).Value) = m.Groups(2).Value
                             Next
                         End While
                     End Using

@@ -34,23 +34,25 @@ Module Program
         If Ports.Count = 0 Then Ports.Add(1433)
         Directory.CreateDirectory(DataDir)
         If schema IsNot Nothing AndAlso Not Engine.RunScripts(schema) Then Return 1
+        Dim served As New List(Of Integer)
         For Each p In Ports
             Dim l As New TcpListener(IPAddress.Loopback, p)
             Try
                 l.Start()
             Catch ex As SocketException When p <> Ports(0)
-                Console.Error.WriteLine($"port {p}: {ex.Message}")
+                Console.Error.WriteLine($"port {p} not served: {ex.Message}")
                 Continue For
             End Try
             Dim t As New Thread(Sub() AcceptLoop(l)) With {.IsBackground = True}
             t.Start()
+            served.Add(p)
         Next
         ' Several stand-ins may share UDP 1434: each one lists its instance here, and any of them answers for all.
         Directory.CreateDirectory(Registry)
         File.WriteAllText(Path.Combine(Registry, InstanceName.ToUpperInvariant()), $"{Ports(0)} {Process.GetCurrentProcess().Id}")
         Dim b As New Thread(AddressOf Browser) With {.IsBackground = True}
         b.Start()
-        Console.WriteLine($"SQL Server stand-in: instance {InstanceName} on 127.0.0.1 port(s) {String.Join(",", Ports)}, data {DataDir}")
+        Console.WriteLine($"SQL Server stand-in: instance {InstanceName} on 127.0.0.1 port(s) {String.Join(",", served)}, data {DataDir}")
         Thread.Sleep(Timeout.Infinite)
         Return 0
     End Function

@@ -18,7 +18,7 @@ Class TdsSession
     Sub Run()
         Try
             Do
-                Dim type As Byte, status As Byte
+                Dim type As Byte = 0, status As Byte = 0
                 Dim msg = ReadMessage(type, status)
                 If msg Is Nothing Then Exit Do
                 Dim w As New TdsWriter

@@ -16,16 +16,14 @@ Public Class DataPricesOrdersTests
         Return x
     End Function
 
-    Friend Shared Function NewProduit(Optional prix As Double = 7.5, Optional pct As Double = 25) As Produit
+    Friend Shared Function NewProduit() As Produit
         Dim g = Mesure.Table.FirstOrDefault(Function(m) m.Nom = "g")
         If g Is Nothing Then
             g = New Mesure With {.MesureID = Guid.NewGuid(), .Nom = "g", .Visible = True, .ValeurEnGrammes = 1, .IsPoids = True}
             g.Insert(True)
         End If
         Dim n = Guid.NewGuid().ToString("N").Substring(0, 10)
-        Return New Produit With {.ProduitID = Guid.NewGuid(), .Numero = n, .NumeroCaisse = "C" & n, .Nom = "P " & n, .Name = "", .Categorie = "", .Description = "",
-            .LocPrin = "", .MessageRuptureInv = "", .FraisSecCong = "", .Provenance = "", .Prix = prix, .PctFournisseur = pct, .QteMesure = 500, .Multiple = 1,
-            .QteParMesure = 12, .FK_MesureID = g.MesureID}
+        Return Filled(New Produit With {.ProduitID = Guid.NewGuid(), .Numero = n, .NumeroCaisse = "C" & n, .Prix = 7.5, .PctFournisseur = 25, .QteMesure = 500, .Multiple = 1, .QteParMesure = 12, .FK_MesureID = g.MesureID})
     End Function
 
     <Fact>
@@ -54,46 +52,50 @@ Public Class DataPricesOrdersTests
     End Sub
 
     <Fact>
-    Public Sub PriceChangesWithoutUserGoToTheUserWhoMadeThem()
-        Using Context.OpenBrivorioDB()
-            Dim p = NewProduit()
-            BrivorioDB.ExecuteCommand("INSERT INTO ModificationPrix (ProduitID, IsNew, Prix, PctFournisseur, PctBPT, CoutCaisse, PctFournisseurCaisse, PctBPTCaisse, BPT, QtePrixPaquet, RabaisPrixPaquet, QteParMesure, QteMesure, Multiple, MultipleAchat, DateModification) VALUES ({0}, 1, 9, 25, 0, 0, 0, 0, 0, 0, 0, 1, 1, 1, 1, {1})", p.ProduitID, Date.Now)
-            ModificationPrix.SetUtilisateur(7)
-            Assert.Equal(7, ModificationPrix.Table.Single(Function(m) m.ProduitID = p.ProduitID).FK_UtilisateurID)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub CodeReductionKeepsItsItemsInOrder()
+    Public Sub PriceChangesGoToTheirUserAndDiscountCodesKeepTheirItemsInOrder()
+        Dim p As Produit, code = Guid.NewGuid()
         Using Context.NewBrivorioDB(True)
-            Dim code As New CodeReduction With {.CodeReductionID = Guid.NewGuid(), .Numero = "R1", .Montant = 20, .MontantRestant = 12.5, .Notes = "", .NotesEn = "", .CommentaireInterne = "", .DateEmission = Date.Today}
-            code.Insert()
+            p = NewProduit()
+            BrivorioDB.ExecuteCommand("INSERT INTO ModificationPrix (ProduitID, IsNew, Prix, PctFournisseur, PctBPT, CoutCaisse, PctFournisseurCaisse, PctBPTCaisse, BPT, QtePrixPaquet, RabaisPrixPaquet, QteParMesure, QteMesure, Multiple, MultipleAchat, DateModification) VALUES ({0}, 1, 9, 25, 0, 0, 0, 0, 0, 0, 0, 1, 1, 1, 1, {1})", p.ProduitID, Date.Now) ' no key mapped
+            ModificationPrix.SetUtilisateur(7)
+            Call Filled(New CodeReduction With {.CodeReductionID = code, .Montant = 20, .MontantRestant = 12.5}).Insert()
             For i = 2 To 1 Step -1
-                Call New CodeReductionItem With {.CodeReductionItemID = Guid.NewGuid(), .FK_CodeReductionID = code.CodeReductionID, .FK_ProduitID = Guid.NewGuid(), .Ordre = i, .Numero = "N" & i, .Nom = "", .Format = ""}.Insert()
+                Call Filled(New CodeReductionItem With {.CodeReductionItemID = Guid.NewGuid(), .FK_CodeReductionID = code, .FK_ProduitID = p.ProduitID, .Ordre = i, .Numero = "N" & i}).Insert()
             Next
         End Using
         Using Context.NewBrivorioDB()
-            Dim code = CodeReduction.Table.OrderByDescending(Function(c) c.DateEmission).First(Function(c) c.Numero = "R1")
-            Assert.Equal(12.5, code.MontantRestant)
-            Assert.Equal({"N1", "N2"}, CodeReductionItem.Table.Where(Function(i) i.FK_CodeReductionID = code.CodeReductionID).OrderBy(Function(i) i.Ordre).Select(Function(i) i.Numero).ToArray())
+            Assert.Equal(7, ModificationPrix.Table.Single(Function(m) m.ProduitID = p.ProduitID).FK_UtilisateurID)
+            Assert.Equal(12.5, CodeReduction.GetByCodeReductionID(code).MontantRestant)
+            Assert.Equal({"N1", "N2"}, CodeReductionItem.Table.Where(Function(i) i.FK_CodeReductionID = code).OrderBy(Function(i) i.Ordre).Select(Function(i) i.Numero))
         End Using
     End Sub
 
     <Fact>
     Public Sub WebOrderTakesItsItemsOutOfInventoryAndPutsThemBack()
-        Using Context.OpenBrivorioDB()
-            Dim p = NewProduit()
+        Dim p As Produit
+        Using Context.NewBrivorioDB(True)
+            p = NewProduit()
             p.Insert()
             Call New Inventaire With {.ProduitID = p.ProduitID, .Quantite = 10, .TotalVendu = 1}.Insert()
-            Dim adresse As New CommandeWebAdresse With {.CommandeWebAdresseID = Guid.NewGuid(), .Adresse = "1 rue Tremblay", .Ville = "Québec", .CodePostal = "G1A 1A1"}
-            Dim cw As New CommandeWeb With {.CommandeWebID = Guid.NewGuid(), .NumeroTrans = "W-" & p.Numero, .DateCreation = Date.Now, .DateDebutExpedition = Date.Now, .DateFinExpedition = Date.Now,
-                .StatutCourriel = "", .StatutPaiement = "", .Commentaire = "", .LanguePreference = "fr", .AdresseLivraison = adresse}
-            cw.Items.Add(New CommandeWebItem With {.CommandeWebItemID = Guid.NewGuid(), .FK_CommandeWebID = cw.CommandeWebID, .FK_ProduitID = p.ProduitID, .Qte = 3, .CodeBarres = "", .Nom = "", .Format = "", .Categorie = "", .Name = "",
-                .FormatVente = "", .FormatPrix = "", .SousCategorie = "", .SubCategory = "", .FK_ProduitIDDemux = ""})
-            cw.Insert(True)
-
-            cw = CommandeWeb.GetByNumeroTrans("W-" & p.Numero)
+            Dim service = Filled(New CommandeWebServiceLivraison With {.CommandeWebServiceLivraisonID = Guid.NewGuid(), .Nom = "Vélo", .ExtensionConfigDict = New Dictionary(Of String, String) From {{"compte", "42"}}})
+            Dim cw = Filled(New CommandeWeb With {.CommandeWebID = Guid.NewGuid(), .NumeroTrans = "W-" & p.Numero, .FK_ServiceLivraisonID = service.CommandeWebServiceLivraisonID,
+                .AdresseLivraison = New CommandeWebAdresse With {.CommandeWebAdresseID = Guid.NewGuid(), .Adresse = "1 rue Tremblay", .CodePostal = "G1A 1A1"}})
+            cw.Items.Add(Filled(New CommandeWebItem With {.CommandeWebItemID = Guid.NewGuid(), .FK_CommandeWebID = cw.CommandeWebID, .FK_ProduitID = p.ProduitID, .Qte = 3}))
+            cw.Boites.Add(Filled(New CommandeWebDetailBoite With {.CommandeWebDetailBoiteID = Guid.NewGuid(), .FK_CommandeWebID = cw.CommandeWebID, .Poids = 2.5}))
+            service.Insert() : cw.Insert()
+            Call Filled(New CommandeWebCodeReduction With {.CommandeWebCodeReductionID = Guid.NewGuid(), .FK_CommandeWebID = cw.CommandeWebID, .Montant = 5}).Insert()
+            Call Filled(New CommandeWebPaiement With {.CommandeWebPaiementID = Guid.NewGuid(), .FK_CommandeWebID = cw.CommandeWebID, .ValuePayment = 25, .ResponseCode = 1}).Insert()
+            Call New LivraisonServiceCodePostal With {.FK_CommandeWebServiceLivraisonID = service.CommandeWebServiceLivraisonID, .CodePostal = "G1A 1A1"}.Insert(True)
+        End Using
+        Using Context.NewBrivorioDB()
+            Dim cw = CommandeWeb.GetByNumeroTrans("W-" & p.Numero)
             Assert.Equal("1 rue Tremblay", cw.AdresseLivraison.Adresse)
+            Assert.Equal(2.5, cw.Boites.Single().Poids)
+            Dim service = CommandeWebServiceLivraison.GetByCommandeWebServiceLivraisonID(cw.FK_ServiceLivraisonID.Value)
+            Assert.Equal("42", service.ExtensionConfigDict("compte"))
+            Assert.Null(service.ExtensionType) ' no plug-in assembly
+            Assert.NotNull(LivraisonServiceCodePostal.GetByFK_CommandeWebServiceLivraisonIDAndCodePostal(service.CommandeWebServiceLivraisonID, cw.AdresseLivraison.CodePostal))
+            Assert.Equal({25.0, 5.0}, {CommandeWebPaiement.Table.Single(Function(x) x.FK_CommandeWebID = cw.CommandeWebID).ValuePayment, CommandeWebCodeReduction.Table.Single(Function(x) x.FK_CommandeWebID = cw.CommandeWebID).Montant})
             cw.ApplyToInventory(False)
             BrivorioDB.Refresh(Data.Linq.RefreshMode.OverwriteCurrentValues, Inventaire.GetByProduitID(p.ProduitID))
             Assert.Equal(7.0, Inventaire.GetByProduitID(p.ProduitID).Quantite)
@@ -106,8 +108,7 @@ Public Class DataPricesOrdersTests
 
     <Fact>
     Public Sub CurrentDeliveryIsTheNewestNotCancelledOne()
-        Dim cw As New CommandeWeb With {.CommandeWebID = Guid.NewGuid(), .NumeroTrans = "L", .DateCreation = Date.Now, .DateDebutExpedition = Date.Now, .DateFinExpedition = Date.Now,
-            .StatutCourriel = "", .StatutPaiement = "", .Commentaire = "", .LanguePreference = "fr"}
+        Dim cw = Filled(New CommandeWeb With {.CommandeWebID = Guid.NewGuid(), .NumeroTrans = "L"})
         Using Context.NewBrivorioDB(True)
             cw.Insert()
             For Each s In {(10, -2), (40, -1), (20, 0)}
@@ -115,6 +116,8 @@ Public Class DataPricesOrdersTests
             Next
             BrivorioDB.ExecuteCommand("INSERT INTO LivraisonPlage (JourSem, HeureDebut, HeureFin, MaxParPlage) VALUES ({0}, 9, 12, 4)", "LUN") ' no key mapped
             Call New LivraisonCustomAddress With {.AddressLine = "2 rue " & cw.CommandeWebID.ToString()}.Insert()
+            Call New LivraisonBouton With {.Ordre = 1, .Nom = "Frais " & cw.CommandeWebID.ToString(), .FK_ProduitID = cw.CommandeWebID, .Mode = 1}.Insert()
+            Call New LivraisonRouteItem With {.FK_UtilisateurID = 7, .Type = 2, .String = cw.CommandeWebID.ToString()}.Insert()
         End Using
         Using Context.NewBrivorioDB()
             Dim cmd = CommandeWeb.GetByCommandeWebID(cw.CommandeWebID)
@@ -127,6 +130,8 @@ Public Class DataPricesOrdersTests
             Assert.Null(cmd.GetCurrentLivraison())
             Assert.Equal(4, LivraisonPlage.GetByJourSemAndHeureDebutAndHeureFin("LUN", 9, 12).MaxParPlage)
             Assert.NotEqual(0, LivraisonCustomAddress.GetByAddressLine("2 rue " & cw.CommandeWebID.ToString()).ID)
+            Assert.Equal(1, LivraisonBouton.Table.Single(Function(b) b.FK_ProduitID = cw.CommandeWebID).Mode)
+            Assert.Equal(2, LivraisonRouteItem.Table.Single(Function(r) r.String = cw.CommandeWebID.ToString()).Type)
         End Using
     End Sub
 End Class

@@ -41,15 +41,16 @@ Public Class DatabaseTests
     <Fact>
     Public Sub CNFDataContext_FindsFoodByID()
         Config.ServeurActivationHost.Value = "127.0.0.1"
+        Dim id = New Random().Next(1, Integer.MaxValue)
         Using Context.OpenCNFDB(True)
-            Context.CNFDB.FOOD_NAMETable.InsertOnSubmit(New FOOD_NAME With {.FoodID = 4242, .FoodCode = 1, .FoodGroupID = 9,
+            Context.CNFDB.FOOD_NAMETable.InsertOnSubmit(New FOOD_NAME With {.FoodID = id, .FoodCode = 1, .FoodGroupID = 9,
                 .FoodDescription = "Apple, raw", .FoodDescriptionF = "Pomme, crue", .FoodDateOfEntry = New Date(2020, 1, 2)})
         End Using
         Using Context.OpenCNFDB()
-            Dim food = FOOD_NAME.GetByFoodID(4242)
+            Dim food = FOOD_NAME.GetByFoodID(id)
             Assert.Equal("Pomme, crue", food.FoodDescriptionF)
             Assert.Equal(New Date(2020, 1, 2), food.FoodDateOfEntry)
-            Assert.Null(FOOD_NAME.GetByFoodID(4243))
+            Assert.Null(FOOD_NAME.GetByFoodID(-id))
         End Using
     End Sub
 End Class

@@ -8,12 +8,13 @@ Imports Devices = Brivorio.Hardware.Hardware
 
 ''' <summary> B10 and B11: the stand-in plug-in assembly (stubs/DevicePlugins) stored in ExtensionAssembly and loaded from there. </summary>
 Public Class PluginTests
+    Public Sub New()
+        Config.ConnectionString.Value = Environment.GetEnvironmentVariable("SQL_CONNECTION_STRING")
+    End Sub
 
     Private Shared Function Plugin(typeName As String) As Tuple(Of Integer, String)
-        Using Context.OpenBrivorioDB()
-            If ExtensionAssembly.GetByName("DevicePlugins") Is Nothing Then SaveExtensionAssembly(Nothing, New FileInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plugins", "DevicePlugins.dll")))
-            Return Tuple.Create(ExtensionAssembly.GetByName("DevicePlugins").ID, "DevicePlugins." & typeName)
-        End Using
+        If Context.OpenBrivorioDB(Function() ExtensionAssembly.GetByName("DevicePlugins")) Is Nothing Then SaveExtensionAssembly(Nothing, New FileInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "plugins", "DevicePlugins.dll")))
+        Return Tuple.Create(Context.OpenBrivorioDB(Function() ExtensionAssembly.GetByName("DevicePlugins").ID), "DevicePlugins." & typeName)
     End Function
 
     <Fact>

@@ -30,6 +30,7 @@ Public Class CachedKey
         Get
             If Not _HasValue Then
                 _Value = Me.Key.Value
+                _HasValue = True
             End If
             Return _Value
         End Get

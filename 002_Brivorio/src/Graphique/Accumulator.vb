@@ -11,14 +11,14 @@ Public Class Accumulator
 
     ''' <summary>
     ''' Each selector maps a date to the first day of its bucket. Week: 10 days past the anchor
-    ''' gives 10 \ 7 * 7 = 7, the preceding Sunday. Quarter: month 5 gives (5 - 1) \ 3 * 3 + 1 = 4,
+    ''' gives (10 \ 7) * 7 = 7, the preceding Sunday. Quarter: month 5 gives ((5 - 1) \ 3) * 3 + 1 = 4,
     ''' April 1.
     ''' </summary>
     Public Shared DateSelectors As New Dictionary(Of DataSpread, Expression(Of Func(Of Date, Date)))() From {
         {DataSpread.Jour, Function(d As Date) d.Date},
-        {DataSpread.Semaine, Function(d As Date) Sunday.AddDays((d.Date - Sunday).Days \ 7 * 7)},
+        {DataSpread.Semaine, Function(d As Date) Sunday.AddDays(((d.Date - Sunday).Days \ 7) * 7)},
         {DataSpread.Mois, Function(d As Date) New Date(d.Year, d.Month, 1)},
-        {DataSpread.Trimestre, Function(d As Date) New Date(d.Year, (d.Month - 1) \ 3 * 3 + 1, 1)},
+        {DataSpread.Trimestre, Function(d As Date) New Date(d.Year, ((d.Month - 1) \ 3) * 3 + 1, 1)},
         {DataSpread.Année, Function(d As Date) New Date(d.Year, 1, 1)}
     }
 

@@ -22,7 +22,7 @@ Namespace Logging
                     .Message = entry.Message
                 }
                 If (Not String.IsNullOrEmpty(entry.AppID)) Then logEntity.FK_ApplicationID = entry.AppID
-                If (Config.PosteID IsNot Nothing) Then logEntity.FK_PosteID = Config.PosteID.Value
+                If Config.PosteID.HasSetValue Then logEntity.FK_PosteID = Config.PosteID.Value
                 ' Inserted before Clean so the new entry counts toward MaxCount.
                 logEntity.Insert(True)
                 Clean()

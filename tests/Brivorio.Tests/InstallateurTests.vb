@@ -1,0 +1,127 @@
+Imports System.Windows.Forms
+Imports Brivorio.Configuration
+Imports Brivorio.Util
+Imports Brivorio.Util.GUI
+Imports Installateur
+
+''' <summary> I1-I7: the installer's wizard and its install steps. </summary>
+Public Class InstallateurTests
+
+    Private Class Wizard
+        Inherits Assistant
+        Public First As AssistantPanel
+        Protected Overrides Function GetFirstPanel() As AssistantPanel
+            Return First
+        End Function
+    End Class
+
+    Private Shared Sub SetState(doServer As Boolean, doLauncher As Boolean, hasServer As Boolean, hasLauncher As Boolean)
+        InstallationConfig.DoInstallationAutomatique = False
+        InstallationConfig.DoInstallationSQLServer = False
+        InstallationConfig.DoInstallationServeur = doServer
+        InstallationConfig.DoInstallationLanceur = doLauncher
+        InstallationConfig.HasInstallationServeur = hasServer
+        InstallationConfig.HasInstallationLanceur = hasLauncher
+        InstallationConfig.HasInstallation = hasServer Or hasLauncher
+        InstallationConfig.InstallationServeurVersion = If(hasServer, New Brivorio.Version("1.0.624"), Nothing)
+        InstallationConfig.InstallationLanceurVersion = If(hasLauncher, New Brivorio.Version("1.0.624"), Nothing)
+    End Sub
+
+    <Theory>
+    <InlineData(True, True, False, "TypeInstallation DossierInstallation SqlServer SelectSqlServer CompteBrivorio Utilisateur InfoCommerce ServeurToken Raccourcis Installation Installation BrivorioAJour")>
+    <InlineData(True, True, True, "TypeInstallation Installation Installation BrivorioAJour")>
+    <InlineData(False, True, False, "TypeInstallation DossierInstallation ServeurCentral Raccourcis Installation BrivorioAJour")>
+    Public Sub WizardShowsThePanelsOfEachInstall(doServer As Boolean, doLauncher As Boolean, installed As Boolean, expected As String)
+        SetState(doServer, doLauncher, installed, installed)
+        Dim shown As New List(Of String)
+        Dim panel As AssistantPanel = New TypeInstallation()
+        While panel IsNot Nothing
+            If Not panel.SkipPanel Then shown.Add(panel.GetType().Name)
+            panel = panel.GetNextPanel()
+        End While
+        Assert.Equal(expected, String.Join(" ", shown))
+    End Sub
+
+    <Fact>
+    Public Sub LauncherInstallsAndUninstalls()
+        SetState(False, True, False, False)
+        Config.ServerInstallation.Value = False
+        Dim dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "Brivorio")
+        Config.InstallDirectory.Value = dir
+        InstallUtil.InstallLauncher(New ProgressReporter())
+        Assert.True(File.Exists(Path.Combine(dir, "BrivorioUtilGUI.dll")))
+        Assert.True(Config.LauncherInstallation.Value)
+        Assert.Equal(InstallUtil.InstallData.LauncherVersion, Config.LauncherLocalVersion.Value)
+
+        UninstallUtil.UninstallLauncher(New ProgressReporter())
+        Assert.False(Directory.Exists(dir))
+        Assert.False(Config.LauncherInstallation.Value)
+    End Sub
+
+    <Fact>
+    Public Sub ServerStepsBehindTheLicenceCheckInstallOnAFreshSqlInstance()
+        SetState(True, False, False, False)
+        Brivorio.Logging.LogUtil.BrivorioLogger.LogToCentralServer = False ' as InstallationConfig.Init sets it with nothing installed
+        Dim port = New Random().Next(20000, 30000), dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Dim stub = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SqlServerStub.exe")
+        Using sql = Process.Start(New ProcessStartInfo("mono", $"""{stub}"" --data ""{dir}/data"" --port {port} --sysadmin sa:pw") With {.UseShellExecute = False})
+            Dim saved = Config.ConnectionString.TryGetValueOrDefault(CStr(Nothing))
+            Try
+                Config.ConnectionString.Value = $"Data Source=127.0.0.1,{port};User ID=sa;Password=pw"
+                Config.InstallDirectory.Value = Path.Combine(dir, "Brivorio")
+                InstallationConfig.UtilisateurNom = "Gérante"
+                InstallationConfig.UtilisateurNumero = "42"
+                InstallationConfig.UtilisateurPassword = "secret"
+                InstallationConfig.NomCommerce = "Épicerie du coin"
+                For attempt = 1 To 100 ' until the stand-in listens
+                    Try
+                        Call New Net.Sockets.TcpClient("127.0.0.1", port).Close()
+                        Exit For
+                    Catch ex As Net.Sockets.SocketException
+                        Threading.Thread.Sleep(100)
+                    End Try
+                Next
+
+                InstallUtil.CopyFiles(InstallUtil.InstallData.ServerFiles, New ProgressReporter())
+                InstallUtil.RunSqlScripts(New ProgressReporter())
+                InstallUtil.CreateServerData()
+                InstallUtil.FinishServer()
+
+                Assert.True(File.Exists(Path.Combine(dir, "Brivorio", "Brivorio.dll")))
+                Using Brivorio.Database.Context.OpenBrivorioDB()
+                    Assert.True(ChecksumUtil.CheckPasswordHash("secret", Brivorio.Database.Utilisateur.GetByNumero("42").MotDePasse.ToArray()))
+                End Using
+                Assert.Equal("Épicerie du coin", Config.NomCommerce.Value)
+                Assert.Equal(InstallUtil.InstallData.Version, Config.Version.Value)
+                Assert.True(Config.ServerInstallation.Value)
+            Finally
+                sql.Kill()
+                Config.ServerInstallation.Value = False
+                If saved IsNot Nothing Then Config.ConnectionString.Value = saved
+                Brivorio.Logging.LogUtil.BrivorioLogger.LogToCentralServer = True
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutomaticUpdateWithNothingInstalledExits1()
+        Using installer = Process.Start(New ProcessStartInfo("mono", $"""{GetType(InstallUtil).Assembly.Location}"" auto") With {.UseShellExecute = False})
+            Assert.True(installer.WaitForExit(60000))
+            Assert.Equal(1, installer.ExitCode)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FailingStepLeadsToInstallError()
+        SetState(False, True, False, False)
+        Config.InstallDirectory.Value = Path.GetTempFileName() ' a file where the folder should be
+        Using wizard As New Wizard With {.First = New Installation(Installation.Type.InstallLanceur)}
+            wizard.Show()
+            Dim timeout = Date.Now.AddSeconds(30)
+            While Not TypeOf wizard.CurrentPanel Is InstallError AndAlso Date.Now < timeout
+                Application.DoEvents()
+            End While
+            Assert.IsType(Of InstallError)(wizard.CurrentPanel)
+        End Using
+    End Sub
+End Class
