@@ -39,6 +39,7 @@ Public Class DataPeopleStockTests
 
     <Fact>
     Public Sub ProductsGetTheirDefaultSupplierAndPurchasingRows()
+        Dim numero As String
         Using Context.NewBrivorioDB(True)
             Dim terme = T.Filled(New FournisseurTermePaiement With {.Actif = True, .NetJour = 15})
             Dim compte = T.Filled(New FournisseurCompteAchat With {.Numero = "5010"})
@@ -49,6 +50,7 @@ Public Class DataPeopleStockTests
             Dim p = T.NewProduit()
             p.FK_FournisseurID = f.FournisseurID
             p.Insert()
+            numero = p.Numero
             For Each parDefaut In {False, True}
                 Call New ProduitFournisseur With {.ProduitFournisseurID = Guid.NewGuid(), .FK_ProduitID = p.ProduitID, .FK_FournisseurID = f.FournisseurID, .ParDefaut = parDefaut, .CoutCaisse = If(parDefaut, 42, 40)}.Insert()
             Next
@@ -56,7 +58,8 @@ Public Class DataPeopleStockTests
             Call New MatriceCommande With {.MatriceID = Guid.NewGuid(), .FK_ProduitID = p.ProduitID, .lun = 2}.Insert()
         End Using
         Using Context.NewBrivorioDB()
-            Dim p = Produit.Table.OrderByDescending(Function(x) x.Numero).First(Function(x) ProduitACommander.Table.Any(Function(c) c.FK_ProduitID = x.ProduitID And c.QteC = 6))
+            Dim p = Produit.GetByNumero(numero)
+            Assert.Equal(6D, ProduitACommander.Table.Single(Function(c) c.FK_ProduitID = p.ProduitID).QteC)
             Assert.Equal(42.0, p.GetDefaultProduitFournisseur().CoutCaisse)
             Dim f = Fournisseur.GetByFournisseurID(p.FK_FournisseurID)
             Assert.Equal(15, FournisseurTermePaiement.GetByID(f.TermePaiementID).NetJour)
