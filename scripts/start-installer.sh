@@ -1,13 +1,40 @@
 #!/usr/bin/env bash
-# Starts the installer's wizard under Mono (under Xvfb when there is no display). Arguments are passed on:
-# `auto` for the automatic update, `uninstall` to start on the uninstall panel.
+# Starts the installer's wizard under Mono (under Xvfb when there is no display) with the stand-ins it talks to, in a
+# network namespace that has only loopback (nothing leaves the machine; the machine's name resolves to 127.0.0.1 there)
+# and a mount namespace where the installer's data folder (/usr/share/Brivorio under Mono) is .run/installer/data.
+# Everything is kept in .run/installer: delete it to start from a machine with nothing installed.
+# - SQL Server stand-in: instance BRIVORIO (<machine>\BRIVORIO or 127.0.0.1\BRIVORIO), data in .run/installer/sql;
+#   logins sa / Brivorio-Sa1 (a sysadmin) and caissier / Caissier1 (not a sysadmin). SERVEUR_ACTIVATION_HOST=127.0.0.1
+#   is set in its ConfigurationEntry table.
+# - Central server stand-in on 127.0.0.1:1204 (HTTP) and 1205 (HTTPS), token "brivorio"; on the same ports the
+#   activation (licence) server, which refuses every request.
+# - The installer, started in .run/installer (Mono has no Program Files folder: the default install folder is
+#   .run/installer/Brivorio). Arguments are passed on: `auto` for the automatic update, `uninstall` to uninstall.
+# The stand-ins are stopped when the installer exits.
 set -euo pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
-EXE=001_Installateur/src/bin/Debug/net48/Installateur.exe
-[ -f "$EXE" ] || dotnet build 001_Installateur/src/Installateur.vbproj -nologo -v q
+RUN=$PWD/.run/installer
+if [ -z "${BRIVORIO_NETNS:-}" ]; then
+  for p in 001_Installateur/src/Installateur stubs/SqlServerStub/SqlServerStub stubs/CentralServerStub/CentralServerStub; do
+    [ -f "$(dirname $p)/bin/Debug/net48/$(basename $p).exe" ] || dotnet build "$p.vbproj" -nologo -v q
+  done
+  mkdir -p "$RUN/data" /usr/share/Brivorio
+  exec env BRIVORIO_NETNS=1 unshare --net --mount bash -c 'ip link set lo up && mount --bind "$1" /usr/share/Brivorio && exec bash "$0" "${@:2}"' "$0" "$RUN/data" "$@"
+fi
+PIDS=()
+trap 'kill "${PIDS[@]}" 2>/dev/null; wait' EXIT
+SQL=(--data "$RUN/sql" --instance BRIVORIO --port 1433 --port 1202 --sysadmin sa:Brivorio-Sa1 --login caissier:Caissier1 --login guest:)
+[ -f "$RUN/sql/dramefen.db" ] || SQL+=(--schema 001_Installateur/src/sql)
+mono stubs/SqlServerStub/bin/Debug/net48/SqlServerStub.exe "${SQL[@]}" >"$RUN/sql.log" 2>&1 & PIDS+=($!)
+mono stubs/CentralServerStub/bin/Debug/net48/CentralServerStub.exe --token brivorio --data "$RUN/central" --files "$RUN/central/files" >"$RUN/central.log" 2>&1 & PIDS+=($!)
+for _ in $(seq 300); do (exec 3<>/dev/tcp/127.0.0.1/1433 && exec 4<>/dev/tcp/127.0.0.1/1204) 2>/dev/null && break; sleep 0.1; done
+csharp -r:System.Data -e 'var c = new System.Data.SqlClient.SqlConnection(@"Data Source=127.0.0.1\BRIVORIO;Initial Catalog=dramefen;User ID=sa;Password=Brivorio-Sa1"); c.Open();
+  var q = new System.Data.SqlClient.SqlCommand("DELETE FROM ConfigurationEntry WHERE [Key] = @k AND Application = @a; INSERT INTO ConfigurationEntry ([Key], Application, Value) VALUES (@k, @a, @v)", c);
+  q.Parameters.AddWithValue("@k", "SERVEUR_ACTIVATION_HOST"); q.Parameters.AddWithValue("@a", ""); q.Parameters.AddWithValue("@v", "127.0.0.1"); q.ExecuteNonQuery();'
+cd "$RUN"
 if [ -n "${DISPLAY:-}" ]; then
-  exec mono "$EXE" "$@"
+  mono "$OLDPWD/001_Installateur/src/bin/Debug/net48/Installateur.exe" "$@"
 else
-  exec xvfb-run -a mono "$EXE" "$@"
+  xvfb-run -a mono "$OLDPWD/001_Installateur/src/bin/Debug/net48/Installateur.exe" "$@"
 fi

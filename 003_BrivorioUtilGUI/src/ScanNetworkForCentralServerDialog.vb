@@ -1,6 +1,7 @@
 Imports System.Net
 Imports System.Net.NetworkInformation
 Imports System.Net.Sockets
+Imports System.Runtime.InteropServices
 Imports System.Threading
 Imports Brivorio.Extensions
 Imports Brivorio.REST.ServeurCentral
@@ -28,7 +29,42 @@ Public Class ScanNetworkForCentralServerDialog : Inherits CancellableTaskProgres
 
     Private Function CountPossibleAddresses(ip As UnicastIPAddressInformation) As Integer
         ' Number of addresses in the subnet, 2 to the power of the host bits, so a /24 gives 256.
-        Return 1 << (ip.Address.GetAddressBytes.Length * 8 - ip.PrefixLength)
+        Return 1 << (ip.Address.GetAddressBytes.Length * 8 - GetIPv4Mask(ip).GetAddressBytes.Sum(Function(b) Convert.ToString(b, 2).Count(Function(c) c = "1"c)))
+    End Function
+
+    <DllImport("libc")> Private Shared Function getifaddrs(ByRef ifap As IntPtr) As Integer
+    End Function
+    <DllImport("libc")> Private Shared Sub freeifaddrs(ifap As IntPtr)
+    End Sub
+
+    ''' <summary>
+    ''' Mono has no IPv4Mask (nor PrefixLength) on Linux: there the mask is read from the system's own
+    ''' list of addresses (getifaddrs: next, name, flags, addr, netmask; sockaddr_in holds the address at 4).
+    ''' </summary>
+    Private Shared Function GetIPv4Mask(ip As UnicastIPAddressInformation) As IPAddress
+        Try
+            Return ip.IPv4Mask
+        Catch ex As NotImplementedException
+        End Try
+        Dim list As IntPtr
+        If getifaddrs(list) <> 0 Then Return Nothing
+        Try
+            Dim bytes = Function(sockaddr As IntPtr)
+                            Dim b(3) As Byte
+                            Marshal.Copy(sockaddr + 4, b, 0, 4)
+                            Return b
+                        End Function
+            Dim entry = list
+            While entry <> IntPtr.Zero
+                Dim addr = Marshal.ReadIntPtr(entry, 3 * IntPtr.Size), mask = Marshal.ReadIntPtr(entry, 4 * IntPtr.Size)
+                If addr <> IntPtr.Zero AndAlso mask <> IntPtr.Zero AndAlso Marshal.ReadInt16(addr) = AddressFamily.InterNetwork AndAlso
+                        bytes(addr).SequenceEqual(ip.Address.GetAddressBytes) Then Return New IPAddress(bytes(mask))
+                entry = Marshal.ReadIntPtr(entry)
+            End While
+        Finally
+            freeifaddrs(list)
+        End Try
+        Return Nothing
     End Function
 
     ''' <summary>
@@ -119,7 +155,7 @@ Public Class ScanNetworkForCentralServerDialog : Inherits CancellableTaskProgres
                        Next
                    End Sub
         Dim ipBits = br(ip.Address.GetAddressBytes)
-        Dim netBits = br(ip.IPv4Mask.GetAddressBytes)
+        Dim netBits = br(GetIPv4Mask(ip).GetAddressBytes)
         ' Clearing the host bits gives the network address.
         bAnd(ipBits, netBits, Function(x, y) x And y)
         ' The network and broadcast addresses are skipped, so a /24 yields .1 through .254, 254

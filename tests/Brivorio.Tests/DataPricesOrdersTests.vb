@@ -107,6 +107,22 @@ Public Class DataPricesOrdersTests
     End Sub
 
     <Fact>
+    Public Sub DeliveryButtonLineTakesTheProductsPriceFormatAndFrenchCategory()
+        Using Context.NewBrivorioDB(True)
+            Dim cat = Filled(New Categorie With {.Description = "Épicerie", .DescriptionEn = "Grocery"})
+            cat.Insert(True)
+            Dim sc = Filled(New SousCategorie With {.Description = "Pâtes", .DescriptionEn = "Pasta", .Categorie = cat.ID})
+            sc.Insert(True)
+            Dim p = NewProduit()
+            p.SousCategorie = CShort(sc.ID)
+            p.Insert()
+            Call Filled(New ProduitFournisseur With {.ProduitFournisseurID = Guid.NewGuid(), .FK_ProduitID = p.ProduitID, .FK_FournisseurID = Guid.NewGuid(), .ParDefaut = True}).Insert(True)
+            Dim item As New CommandeWebItem(Guid.NewGuid(), p.ProduitID, LivraisonBoutonMode.Vente)
+            Assert.Equal({"1", "10", "500 g", "Pâtes", "Pasta", "Épicerie"}, {CStr(item.Qte), CStr(item.Prix), item.FormatVente, item.SousCategorie, item.SubCategory, item.Categorie})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CurrentDeliveryIsTheNewestNotCancelledOne()
         Dim cw = Filled(New CommandeWeb With {.CommandeWebID = Guid.NewGuid(), .NumeroTrans = "L"})
         Using Context.NewBrivorioDB(True)

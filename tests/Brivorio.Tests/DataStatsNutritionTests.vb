@@ -40,6 +40,8 @@ Public Class DataStatsNutritionTests
             Assert.Equal(#1/4/2026#, New Accumulator(DataSpread.Semaine).GetDate(#1/7/2026#)) ' weeks start on Sunday
             Assert.Equal(#4/1/2026#, New Accumulator(DataSpread.Trimestre).GetDate(#5/20/2026#))
             Assert.ThrowsAny(Of Exception)(Sub() Call New El(ElType.Nom, "Penne", GetType(Stats_InvTransaction)).Expand().ToList())
+            ' A cause, like a product name, is a leaf.
+            Assert.False(New El(GetType(Stats_InvTransaction), El.Causes).Expand().First(Function(e) e.Name = "Perte").Expandable)
         End Using
     End Sub
 

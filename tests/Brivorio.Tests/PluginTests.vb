@@ -96,6 +96,12 @@ Public Class PluginTests
         Config.Hardware.TPVExtensionType.Value = Plugin("StandInTPV")
         Devices.InitHardware(HW.TPV)
         Dim transaction = Devices.TPV.Transaction(TransactionType.Sale, 12.5D, 20D)
+        ' The installer stores les3piliers as the catalog. SQL Server looks a table up in the connection's
+        ' database only, so a table of that name there catches a row sent to the wrong database.
+        Config.ConnectionString.InitialCatalog = "les3piliers"
+        Using Context.OpenBrivorioDB()
+            BrivorioDB.ExecuteCommand("CREATE TABLE les3piliers.dbo.TPVTransaction (" & String.Join(", ", BrivorioDB.Mapping.GetMetaType(GetType(TPVTransaction)).PersistentDataMembers.Select(Function(m) m.MappedName & " nvarchar(max)")) & ")")
+        End Using
         Dim certificatID = TPVSQL.TransactionSQL(transaction).Result
         Dim lotID = Guid.NewGuid()
         TPVSQL.LotSQL(lotID, Devices.TPV.CloseBatch())
@@ -105,6 +111,7 @@ Public Class PluginTests
             Assert.Equal({"1250", "2000", transaction.AuthorizationNumber}, {row.SPSI_AMOUNT1_01, row.SPSI_AMOUNT2_02, row.SPSI_AUTHOR_NUM_03})
             Dim lot = TPVInfoLot.Table.Single(Function(l) l.TPVLotID = lotID)
             Assert.Equal({"Lot en balance.", transaction.BatchNumber}, {lot.SPSI_BATCH_STATUS_04, lot.SPSI_BATCH_NUM_43})
+            BrivorioDB.ExecuteCommand("DROP TABLE les3piliers.dbo.TPVTransaction")
         End Using
     End Sub
 

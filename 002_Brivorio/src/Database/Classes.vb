@@ -202,9 +202,9 @@ Namespace Database
                 With Brivorio.Database.SousCategorie.GetByID(p.SousCategorie)
                     SousCategorie = .Description
                     SubCategory = .DescriptionEn
-                    ' The category keeps only its English description, while the sub-category is
+                    ' The category keeps only its French description, while the sub-category is
                     ' stored in both languages.
-                    Categorie = Brivorio.Database.Categorie.GetByID(.Categorie).DescriptionEn
+                    Categorie = Brivorio.Database.Categorie.GetByID(.Categorie).Description
                 End With
                 ' Only products sold by weight get a multiple other than 1. They fall back to
                 ' QteParMesure when Multiple is 1 and CsCoutPoidsTot is off.

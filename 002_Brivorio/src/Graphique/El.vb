@@ -135,7 +135,7 @@ Public Class El
     End Function
 
     ''' <summary>
-    ''' Nom is the leaf level. A root element is expandable only when its Name is one of the four
+    ''' Nom and Cause are leaf levels. A root element is expandable only when its Name is one of the four
     ''' group constants, so Total is not.
     ''' </summary>
     Public ReadOnly Property Expandable As Boolean
@@ -152,7 +152,7 @@ Public Class El
                 Case ElType.Nom
                     Return False
                 Case ElType.Cause
-                    Return True
+                    Return False
                 Case Else
                     Select Case Name
                         Case Catégories

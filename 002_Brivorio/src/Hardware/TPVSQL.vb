@@ -18,8 +18,6 @@ Public Class TPVSQL
             End If
 
             Dim sqlcon As New SqlConnection
-            ' Batch tables use the "dramefen" connection string, while TransactionSQL uses the
-            ' default one.
             sqlcon.ConnectionString = Config.ConnectionString.With("dramefen")
             sqlcon.Open()
 
@@ -120,7 +118,7 @@ Public Class TPVSQL
             Dim CertificatID = Guid.NewGuid
 
             Dim sqlcon As New SqlConnection
-            sqlcon.ConnectionString = Config.ConnectionString.Value
+            sqlcon.ConnectionString = Config.ConnectionString.With("dramefen")
             sqlcon.Open()
 
             Dim Txt = "INSERT INTO TPVTransaction(CertificatID, SPSI_SERVICE_ID_13, SPSI_POS_NUM_37, SPSI_AMOUNT1_01, SPSI_AMOUNT2_02, SPSI_CARD_TYPE_07, SPSI_CARD_NUM_06, SPSI_SEQ_NUM_12, SPSI_TRX_REF_NUM_75, SPSI_AUTHOR_NUM_03, SPSI_CUSTOMER_RECEIPT_39, SPSI_MERCHANT_RECEIPT_64, SPSI_BATCH_NUMB_43, SPSI_TRX_SIGNATURE_INFO_46, DateCreation) values (@CertificatID, @SPSI_SERVICE_ID_13, @SPSI_POS_NUM_37, @SPSI_AMOUNT1_01, @SPSI_AMOUNT2_02, @SPSI_CARD_TYPE_07, @SPSI_CARD_NUM_06, @SPSI_SEQ_NUM_12, @SPSI_TRX_REF_NUM_75, @SPSI_AUTHOR_NUM_03, @SPSI_CUSTOMER_RECEIPT_39, @SPSI_MERCHANT_RECEIPT_64, @SPSI_BATCH_NUMB_43, @SPSI_TRX_SIGNATURE_INFO_46, @DateCreation)"
