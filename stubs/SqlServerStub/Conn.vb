@@ -23,8 +23,7 @@ Class Conn
         Dim found = Databases().FirstOrDefault(Function(d) d.Equals(name, StringComparison.OrdinalIgnoreCase))
         If found Is Nothing Then Return $"Database '{name}' does not exist. Make sure that the name is entered correctly."
         Close()
-        sq = New SqliteConnection("Data Source=" & FileOf(found))
-        sq.Open()
+        sq = OpenFile(FileOf(found))
         Database = found : attached.Clear() : inTx = False : mainGen = Gen(found)
         NonQuery("PRAGMA busy_timeout=30000")
         Sync()
@@ -32,13 +31,7 @@ Class Conn
     End Function
 
     Shared Sub CreateFile(name As String)
-        If File.Exists(FileOf(name)) Then Return
-        Using c As New SqliteConnection("Data Source=" & FileOf(name))
-            c.Open()
-            Using cmd = c.CreateCommand()
-                cmd.CommandText = "PRAGMA journal_mode=WAL" : cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        If Not File.Exists(FileOf(name)) Then OpenFile(FileOf(name)).Dispose()
     End Sub
 
     Sub Close()
@@ -149,6 +142,14 @@ Class Conn
                 Dim target = CStr(Scalar(t.GetRange(toIdx, If(withIdx < 0, t.Count, withIdx) - toIdx), vars))
                 If File.Exists(target) Then File.Delete(target)
                 NonQuery($"VACUUM {DbRef(name)} INTO '{target.Replace("'", "''")}'")
+            Case "RESTORE"
+                NeedAdmin("RESTORE DATABASE")
+                Dim name = t(2).T, fromIdx = t.FindIndex(Function(x) x.U = "DISK") + 2, withIdx = t.FindIndex(Function(x) x.U = "WITH")
+                Dim source = CStr(Scalar(t.GetRange(fromIdx, If(withIdx < 0, t.Count, withIdx) - fromIdx), vars))
+                If Not File.Exists(source) Then Throw New SqlErr(3201, $"Cannot open backup device '{source}'. Operating system error 2(The system cannot find the file specified.).")
+                If inTx Then Throw New SqlErr(3021, "Cannot perform a backup or restore operation within a transaction.")
+                If Not Databases().Contains(name, CI) Then CreateFile(name) : Generations.AddOrUpdate(name, 1, Function(k, g) g + 1) : Sync()
+                Restore(DbRef(name), source)
             Case "TRUNCATE" : Run(t.Skip(2).ToList(), vars, res, "DELETE FROM ")
             Case "CREATE", "ALTER", "DROP"
                 Dim kind = t.Skip(1).FirstOrDefault(Function(x) Not {"UNIQUE", "CLUSTERED", "NONCLUSTERED", "OR"}.Contains(x.U))?.U
@@ -217,6 +218,44 @@ Class Conn
                 End If
         End Select
         Return True
+    End Function
+
+    ''' <summary>Replaces every table, view and index of a database (SQLite schema db) by those of a backup file, rows
+    ''' and identity counters included, in one transaction: the sessions that have the database open see the backup.</summary>
+    Sub Restore(db As String, source As String)
+        NonQuery($"ATTACH '{source.Replace("'", "''")}' AS ""__restore""")
+        Try
+            Begin()
+            For Each o In Rows($"SELECT type, name FROM {db}.sqlite_master WHERE type IN ('table', 'view') AND name NOT LIKE 'sqlite%' ORDER BY type = 'table'")
+                NonQuery($"DROP {o(0)} {db}.""{o(1)}""")
+            Next
+            For Each o In Rows("SELECT type, name, sql FROM ""__restore"".sqlite_master WHERE sql IS NOT NULL AND name NOT LIKE 'sqlite%' ORDER BY type = 'view', type = 'index'")
+                NonQuery(Regex.Replace(CStr(o(2)), "^CREATE (UNIQUE )?(\w+) ", "CREATE $1$2 " & db & "."))
+                If CStr(o(0)) = "table" Then NonQuery($"INSERT INTO {db}.""{o(1)}"" SELECT * FROM ""__restore"".""{o(1)}""") : LearnTypes(CStr(o(2)), False)
+            Next
+            If Rows("SELECT 1 FROM ""__restore"".sqlite_master WHERE name = 'sqlite_sequence'").Count > 0 Then
+                NonQuery($"DELETE FROM {db}.sqlite_sequence; INSERT INTO {db}.sqlite_sequence SELECT * FROM ""__restore"".sqlite_sequence")
+            End If
+            Commit()
+        Catch
+            Rollback() : Throw
+        Finally
+            NonQuery("DETACH ""__restore""")
+        End Try
+    End Sub
+
+    Function Rows(sql As String) As List(Of Object())
+        Dim l As New List(Of Object())
+        Using cmd = sq.CreateCommand()
+            cmd.CommandText = sql
+            Using r = cmd.ExecuteReader()
+                While r.Read()
+                    Dim row = New Object(r.FieldCount - 1) {}
+                    r.GetValues(row) : l.Add(row)
+                End While
+            End Using
+        End Using
+        Return l
     End Function
 
     ''' <summary>A dotted name starting at index i: its parts and the index after it.</summary>

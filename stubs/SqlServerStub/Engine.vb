@@ -61,24 +61,34 @@ Module Engine
         Next
         ' Learn the declared column types of the databases already in the data folder.
         For Each f In Directory.GetFiles(Program.DataDir, "*.db")
-            Using c As New SqliteConnection("Data Source=" & f)
-                c.Open()
+            Using c = OpenFile(f)
                 Using cmd = c.CreateCommand()
                     cmd.CommandText = "SELECT sql FROM sqlite_master WHERE type='table' AND sql IS NOT NULL"
                     Using r = cmd.ExecuteReader()
-                        While r.Read()
-                            For Each m As Match In Regex.Matches(r.GetString(0), """([^""]+)"" /\*([^*]+)\*/")
-                                ColumnTypes(m.Groups(1).Value) = m.Groups(2).Value
-                            Next
-                            For Each m As Match In Regex.Matches(r.GetString(0), """([^""]+)"" /\*([^*]+)\*/ INTEGER PRIMARY KEY AUTOINCREMENT")
-                                IdentityTypes(m.Groups(1).Value) = m.Groups(2).Value
-                            Next
-                        End While
+                        While r.Read() : LearnTypes(r.GetString(0)) : End While
                     End Using
                 End Using
             End Using
         Next
     End Sub
+
+    ''' <summary>Learns the declared column types that a table's SQLite definition keeps in comments (the known ones kept unless overwrite).</summary>
+    Sub LearnTypes(tableSql As String, Optional overwrite As Boolean = True)
+        For Each m As Match In Regex.Matches(tableSql, """([^""]+)"" /\*([^*]+)\*/")
+            If overwrite OrElse Not ColumnTypes.ContainsKey(m.Groups(1).Value) Then ColumnTypes(m.Groups(1).Value) = m.Groups(2).Value
+        Next
+        For Each m As Match In Regex.Matches(tableSql, """([^""]+)"" /\*([^*]+)\*/ INTEGER PRIMARY KEY AUTOINCREMENT")
+            If overwrite OrElse Not IdentityTypes.ContainsKey(m.Groups(1).Value) Then IdentityTypes(m.Groups(1).Value) = m.Groups(2).Value
+        Next
+    End Sub
+
+    ''' <summary>Opens a database file in WAL mode, so that one session writes while others read or have it attached
+    ''' (SqliteConnection.Open would otherwise switch it to a rollback journal, which waits for every other session).</summary>
+    Function OpenFile(f As String) As SqliteConnection
+        Dim c As New SqliteConnection("Data Source=" & f & ";Journal Mode=WAL")
+        c.Open()
+        Return c
+    End Function
 
     Function FileOf(db As String) As String
         Return Path.Combine(Program.DataDir, db & ".db")
@@ -164,7 +174,7 @@ Module Engine
         Return l
     End Function
 
-    Public ReadOnly Starters As New HashSet(Of String)({"SELECT", "INSERT", "UPDATE", "DELETE", "CREATE", "DROP", "ALTER", "DECLARE", "SET", "USE", "BACKUP", "EXEC", "EXECUTE", "BEGIN", "COMMIT", "ROLLBACK", "PRINT", "RETURN", "TRUNCATE", "END", "IF", "WHILE"})
+    Public ReadOnly Starters As New HashSet(Of String)({"SELECT", "INSERT", "UPDATE", "DELETE", "CREATE", "DROP", "ALTER", "DECLARE", "SET", "USE", "BACKUP", "RESTORE", "EXEC", "EXECUTE", "BEGIN", "COMMIT", "ROLLBACK", "PRINT", "RETURN", "TRUNCATE", "END", "IF", "WHILE"})
 
     ''' <summary>Splits a batch into statements: at ';' and at the keywords that start a statement at depth 0.</summary>
     Function SplitStatements(toks As List(Of Tok)) As List(Of List(Of Tok))

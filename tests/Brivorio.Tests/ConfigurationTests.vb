@@ -44,4 +44,14 @@ Public Class ConfigurationTests
             Config.CurrentApplicationID = Nothing
         End Try
     End Sub
+
+    <Fact>
+    Public Sub CachedKeyKnowsAWrittenValueIsStored()
+        Dim cached = IKeyOfTMethods.Cached(New LocalKey(Of Integer)("TEST_CACHED_LOCAL"))
+        cached.Delete()
+        Assert.False(cached.HasSetValue)
+        cached.Value = 7
+        Assert.True(cached.HasSetValue)
+        Assert.Equal(7, cached.Value)
+    End Sub
 End Class

@@ -58,9 +58,8 @@ Public Class InstallateurTests
         Assert.False(Config.LauncherInstallation.Value)
     End Sub
 
-    <Fact>
-    Public Sub ServerStepsBehindTheLicenceCheckInstallOnAFreshSqlInstance()
-        SetState(True, False, False, False)
+    ''' <summary> Runs a server job against a SQL stand-in of its own (a fresh instance) and a fresh install folder. </summary>
+    Private Shared Sub OnAFreshSqlInstance(job As Action(Of String))
         Brivorio.Logging.LogUtil.BrivorioLogger.LogToCentralServer = False ' as InstallationConfig.Init sets it with nothing installed
         Dim port = New Random().Next(20000, 30000), dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Dim stub = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SqlServerStub.exe")
@@ -69,10 +68,6 @@ Public Class InstallateurTests
             Try
                 Config.ConnectionString.Value = $"Data Source=127.0.0.1,{port};User ID=sa;Password=pw"
                 Config.InstallDirectory.Value = Path.Combine(dir, "Brivorio")
-                InstallationConfig.UtilisateurNom = "Gérante"
-                InstallationConfig.UtilisateurNumero = "42"
-                InstallationConfig.UtilisateurPassword = "secret"
-                InstallationConfig.NomCommerce = "Épicerie du coin"
                 For attempt = 1 To 100 ' until the stand-in listens
                     Try
                         Call New Net.Sockets.TcpClient("127.0.0.1", port).Close()
@@ -81,6 +76,25 @@ Public Class InstallateurTests
                         Threading.Thread.Sleep(100)
                     End Try
                 Next
+                job(dir)
+            Finally
+                sql.Kill()
+                Config.ServerInstallation.Value = False
+                If saved IsNot Nothing Then Config.ConnectionString.Value = saved
+                Brivorio.Logging.LogUtil.BrivorioLogger.LogToCentralServer = True
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ServerStepsBehindTheLicenceCheckInstallOnAFreshSqlInstance()
+        SetState(True, False, False, False)
+        OnAFreshSqlInstance(
+            Sub(dir)
+                InstallationConfig.UtilisateurNom = "Gérante"
+                InstallationConfig.UtilisateurNumero = "42"
+                InstallationConfig.UtilisateurPassword = "secret"
+                InstallationConfig.NomCommerce = "Épicerie du coin"
 
                 InstallUtil.CopyFiles(InstallUtil.InstallData.ServerFiles, New ProgressReporter())
                 InstallUtil.RunSqlScripts(New ProgressReporter())
@@ -94,13 +108,52 @@ Public Class InstallateurTests
                 Assert.Equal("Épicerie du coin", Config.NomCommerce.Value)
                 Assert.Equal(InstallUtil.InstallData.Version, Config.Version.Value)
                 Assert.True(Config.ServerInstallation.Value)
-            Finally
-                sql.Kill()
-                Config.ServerInstallation.Value = False
-                If saved IsNot Nothing Then Config.ConnectionString.Value = saved
-                Brivorio.Logging.LogUtil.BrivorioLogger.LogToCentralServer = True
-            End Try
-        End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub UpdateReplacesTheFilesAndAppliesThePatchesFromTheInstalledVersion()
+        SetState(True, False, False, False)
+        OnAFreshSqlInstance(
+            Sub(dir)
+                InstallUtil.RunSqlScripts(New ProgressReporter()) ' the databases of the installed server, version 1.0.0
+                Config.Version.Value = New Brivorio.Version("1.0.0")
+                Config.BackupDirectory.Value = Path.Combine(dir, "Backups")
+                Directory.CreateDirectory(Config.BackupDirectory.Value)
+                StringUtil.SerializeXmlToFile(New List(Of Backup) From {New Backup With {.Name = "b1"}}, New FileInfo(Path.Combine(dir, "Backups", "backups.xml")))
+                Dim dll = Path.Combine(dir, "Brivorio", "Brivorio.dll")
+                Directory.CreateDirectory(Path.GetDirectoryName(dll))
+                File.WriteAllText(dll, "1.0.0")
+                SetState(True, False, True, False)
+
+                InstallUtil.InstallServer(New ProgressReporter())
+
+                Assert.Equal(InstallUtil.InstallData.ServerFiles.First().Checksum, ChecksumUtil.GetChecksum(New FileInfo(dll)))
+                Assert.True(File.Exists(Path.Combine(dir, "Backups", "b1.xml")))
+                Assert.False(File.Exists(Path.Combine(dir, "Backups", "backups.xml")))
+                Assert.Equal(InstallUtil.InstallData.Version, Config.Version.Value)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ServerUninstallDropsTheData()
+        SetState(True, False, False, False)
+        OnAFreshSqlInstance(
+            Sub(dir)
+                InstallUtil.CopyFiles(InstallUtil.InstallData.ServerFiles, New ProgressReporter())
+                InstallUtil.RunSqlScripts(New ProgressReporter())
+                Config.ServerInstallation.Value = True
+                Config.LauncherInstallation.Value = False
+                InstallationConfig.DoDesinstallationServeurData = True
+
+                UninstallUtil.UninstallServer(New ProgressReporter())
+
+                Assert.False(Directory.Exists(Path.Combine(dir, "Brivorio")))
+                Assert.False(Config.ServerInstallation.Value)
+                Using connection As New SqlClient.SqlConnection(Config.ConnectionString.With("dramefen"))
+                    Assert.Throws(Of SqlClient.SqlException)(AddressOf connection.Open)
+                End Using
+            End Sub)
     End Sub
 
     <Fact>

@@ -34,11 +34,12 @@ Public Class ServeurCentralTests
     End Sub
 
     <Fact>
-    Public Async Function BackupCreatedByServerTaskAndListed() As Task
+    Public Async Function BackupCreatedByServerTaskListedAndRestored() As Task
         Dim name = "test" & Guid.NewGuid().ToString("N")
         Using client = NewClient()
             Await client.AwaitServerTask(Await client.CreateBackup(name), 100)
             Assert.Contains((Await client.GetBackupList()), Function(b) b.Name = name)
+            Await client.AwaitServerTask(Await client.RestoreBackup(name), 100)
             Await client.DeleteBackup(name)
         End Using
     End Function

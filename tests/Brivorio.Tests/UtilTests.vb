@@ -40,4 +40,55 @@ Public Class UtilTests
         Assert.NotSame(original, document)
         Assert.Equal(New Version("1.0.10"), work.Version)
     End Sub
+
+    <Fact>
+    Public Sub SmartSearchMatchesLettersPastThePivotAndRanksBestCategoryFirst()
+        Dim search As New SmartSearch(Of String) With {.CategoryMember = Function(s) If(s.StartsWith("c"), "L", "F")}
+        search.Import({"pomme", "poire", "carotte", "abcd"})
+        search.Search("ad")
+        Assert.Equal({"abcd"}, search.GetRelevant(0.5).ToArray())
+        search.Search("carotte")
+        Assert.Equal({"L", "F"}, search.GetCategoriesByAverageScore().ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ObservableListReportsSwapsAndSetsAfterTheChange()
+        Dim list As New ObservableList(Of String) From {"a", "b"}
+        Dim seen As New List(Of String)
+        AddHandler list.ListChanged, Sub(s, e) seen.Add($"{e.Action} {e.Index} {e.OldItem} {e.NewItem} {String.Join("", list)}")
+        list.Swap(0, 1)
+        list.RaiseItemSet = False
+        list(0) = "c"
+        Assert.Equal({"ItemSwapped 0 a b ba", "ItemRemoved 0 b  a", "ItemAdded 0  c ca"}, seen.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub RetryRunsUntilSuccessAndRethrowsAfterTheLastTry()
+        Dim calls = 0
+        Dim flaky As Func(Of Integer) = Function()
+                                            calls += 1
+                                            If calls < 3 Then Throw New IOException("busy")
+                                            Return calls
+                                        End Function
+        Assert.Equal(3, AsyncUtil.TryWithDelay(3, 0, flaky))
+        calls = 0
+        Assert.Throws(Of IOException)(Sub() AsyncUtil.TryWithDelay(2, 0, Sub()
+                                                                              calls += 1
+                                                                              Throw New IOException("busy")
+                                                                          End Sub))
+        Assert.Equal(2, calls)
+    End Sub
+
+    <Fact>
+    Public Async Function LocalResourceOfAnEndedProcessIsTakenAtOnce() As Task
+        Dim stored As New Configuration.LocalKey(Of Tuple(Of Long, Boolean))("TEST_RESOURCE", Tuple.Create(0L, False))
+        stored.Value = Tuple.Create(12345L, True)
+        Using manager As New LocalResourceManager("TEST_RESOURCE")
+            Assert.True(Await manager.Claim(0))
+            Assert.False(stored.Value.Item2)
+            manager.Release()
+            Assert.Equal(0L, stored.Value.Item1)
+            Assert.Throws(Of Exception)(Sub() manager.Release())
+        End Using
+    End Function
 End Class

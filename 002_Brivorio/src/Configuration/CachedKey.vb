@@ -2,7 +2,7 @@ Imports System.ComponentModel
 
 Namespace Configuration
 ''' <summary>
-''' Wraps another Key and keeps HasSetValue until Reset or a delete.
+''' Wraps another Key and keeps HasSetValue until Reset, a write or a delete.
 ''' </summary>
 Public Class CachedKey
     Inherits Key
@@ -39,6 +39,7 @@ Public Class CachedKey
             ' succeeds.
             Me.Key.Value = value
             _Value = value
+            _HasSetValue = True
             If Me.ResetOnWrite Then Me.Reset()
         End Set
     End Property

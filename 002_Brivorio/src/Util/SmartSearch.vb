@@ -177,9 +177,9 @@ Namespace Util
                 categoriesByCount(it.Category) += 1
             Next
             Dim catList = categoriesByScore.ToList()
-            ' Categories are sorted by ascending average score, so the lowest category comes
+            ' Categories are sorted by descending average score, so the best category comes
             ' first.
-            catList.Sort(Function(o1, o2) (o1.Value / categoriesByCount(o1.Key)).CompareTo(o2.Value / categoriesByCount(o2.Key)))
+            catList.Sort(Function(o1, o2) -(o1.Value / categoriesByCount(o1.Key)).CompareTo(o2.Value / categoriesByCount(o2.Key)))
             catList.ForEach(Sub(kv)
                                 result.Add(kv.Key)
                             End Sub)
@@ -350,7 +350,7 @@ Namespace Util
             Next
             If k <> size Then
                 Dim outsideDirection = If(i < 0, 1, -1)
-                i = If(k > 0, i + outsideDirection, 0)
+                i = If(k > 0, pivot + outsideDirection * (k + 2 >> 1), 0)
                 For j = k To size - 1
                     Yield i
                     i += outsideDirection
