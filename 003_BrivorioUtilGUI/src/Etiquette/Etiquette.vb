@@ -13,6 +13,13 @@ Imports Brivorio.Extensions
 
 Namespace Etiquette
 
+    Public Enum GridOrder
+        LeftToRight = 0
+        TopToBottom = 1
+        RightToLeft = 2
+        BottomToTop = 3
+    End Enum
+
     Public Class Etiquette
 
         ''' <summary>

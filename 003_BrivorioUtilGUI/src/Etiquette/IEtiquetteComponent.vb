@@ -29,11 +29,4 @@ Public Enum PastillesDisplayMode
     Hide
 End Enum
 
-''' <summary>
-''' Values start at 1, so an unset GridOrder (zero) matches neither member.
-''' </summary>
-Public Enum GridOrder
-    LeftToRight = 1
-    TopToBottom = 2
-End Enum
 End Namespace
