@@ -168,6 +168,8 @@ Public Class InstallateurTests
     Public Sub FailingStepLeadsToInstallError()
         SetState(False, True, False, False)
         Config.InstallDirectory.Value = Path.GetTempFileName() ' a file where the folder should be
+        ' The worker reports its end to the thread that started it, as in the program's own message loop.
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         Using wizard As New Wizard With {.First = New Installation(Installation.Type.InstallLanceur)}
             wizard.Show()
             Dim timeout = Date.Now.AddSeconds(30)
