@@ -37,7 +37,11 @@ PIDS+=($!)
 for _ in $(seq 100); do (exec 3<>/dev/tcp/127.0.0.1/1204) 2>/dev/null && break; sleep 0.1; done
 # --- end of stand-ins ---
 XUNIT=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
-timeout 1800 xvfb-run -a mono "$XUNIT" tests/Brivorio.Tests/bin/Debug/net48/Brivorio.Tests.dll -noshadow -xml "$RUN/results.xml" "$@"
+# A display of the run's own (no access control: it is reached only from this namespace's processes).
+export DISPLAY=:$((100 + $$ % 800))
+Xvfb "$DISPLAY" -ac -nolisten tcp -screen 0 1280x1024x24 >"$RUN/xvfb.log" 2>&1 & PIDS+=($!)
+for _ in $(seq 100); do [ -S "/tmp/.X11-unix/X${DISPLAY#:}" ] && break; sleep 0.1; done
+timeout 1800 mono "$XUNIT" tests/Brivorio.Tests/bin/Debug/net48/Brivorio.Tests.dll -noshadow -xml "$RUN/results.xml" "$@"
 RC=$?
 if [ -f "$RUN/results.xml" ]; then
   python3 - "$RUN/results.xml" <<'PY'

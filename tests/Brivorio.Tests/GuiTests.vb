@@ -125,6 +125,7 @@ Public Class GuiTests
     <Fact>
     Public Sub PermissionsAreCheckedAgainstTheDatabase()
         Dim held = Permission.BalanceEtiqueteuse.VoirArchives, missing = Permission.BalanceEtiqueteuse.SupprimerArchives
+        Config.ConnectionString.Value = Environment.GetEnvironmentVariable("SQL_CONNECTION_STRING")
         Dim user As New Utilisateur With {.Numero = "G3" & Guid.NewGuid().ToString("N").Substring(0, 8), .Nom = "Caissière", .FK_MembreID = Guid.Empty}
         Using Context.OpenBrivorioDB(True)
             user.Insert(True)
