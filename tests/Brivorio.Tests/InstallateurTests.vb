@@ -168,15 +168,25 @@ Public Class InstallateurTests
     Public Sub FailingStepLeadsToInstallError()
         SetState(False, True, False, False)
         Config.InstallDirectory.Value = Path.GetTempFileName() ' a file where the folder should be
-        ' The worker reports its end to the thread that started it, as in the program's own message loop.
-        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        ' The worker reports its end to the thread that started it, as the program's own message loop does.
+        Dim loopContext As New QueueContext()
+        Threading.SynchronizationContext.SetSynchronizationContext(loopContext)
         Using wizard As New Wizard With {.First = New Installation(Installation.Type.InstallLanceur)}
             wizard.Show()
             Dim timeout = Date.Now.AddSeconds(30)
             While Not TypeOf wizard.CurrentPanel Is InstallError AndAlso Date.Now < timeout
                 Application.DoEvents()
+                Dim posted As Action = Nothing
+                If loopContext.Posted.TryDequeue(posted) Then posted()
             End While
             Assert.IsType(Of InstallError)(wizard.CurrentPanel)
         End Using
     End Sub
+
+    Private Class QueueContext : Inherits Threading.SynchronizationContext
+        Public ReadOnly Posted As New Concurrent.ConcurrentQueue(Of Action)
+        Public Overrides Sub Post(d As Threading.SendOrPostCallback, state As Object)
+            Posted.Enqueue(Sub() d(state))
+        End Sub
+    End Class
 End Class
