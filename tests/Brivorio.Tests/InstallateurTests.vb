@@ -170,6 +170,7 @@ Public Class InstallateurTests
         Config.InstallDirectory.Value = Path.GetTempFileName() ' a file where the folder should be
         ' The worker reports its end to the thread that started it, as the program's own message loop does.
         Dim loopContext As New QueueContext()
+        WindowsFormsSynchronizationContext.AutoInstall = False ' Mono's is bound to the first thread that used WinForms
         Threading.SynchronizationContext.SetSynchronizationContext(loopContext)
         Using wizard As New Wizard With {.First = New Installation(Installation.Type.InstallLanceur)}
             wizard.Show()
@@ -181,6 +182,7 @@ Public Class InstallateurTests
             End While
             Assert.IsType(Of InstallError)(wizard.CurrentPanel)
         End Using
+        WindowsFormsSynchronizationContext.AutoInstall = True
     End Sub
 
     Private Class QueueContext : Inherits Threading.SynchronizationContext
