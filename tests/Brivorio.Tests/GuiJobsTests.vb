@@ -30,6 +30,8 @@ Public Class GuiJobsTests
         Dim until = Date.Now.AddSeconds(10)
         While Not condition() AndAlso Date.Now < until
             WinForms.DoEvents()
+            Dim posted As Action = Nothing
+            If TypeOf Threading.SynchronizationContext.Current Is QueueContext AndAlso DirectCast(Threading.SynchronizationContext.Current, QueueContext).Posted.TryDequeue(posted) Then posted()
             Threading.Thread.Sleep(20)
         End While
         Assert.True(condition())
@@ -103,7 +105,8 @@ Public Class GuiJobsTests
 
     <Fact>
     Public Sub SearchDropDownsFindRowsInTheDatabase()
-        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext()) ' as in the program's message loop
+        WindowsFormsSynchronizationContext.AutoInstall = False
+        Threading.SynchronizationContext.SetSynchronizationContext(New QueueContext()) ' the search's await comes back here
         Dim p As Produit, m As Membre, fo As Fournisseur
         Using Context.OpenBrivorioDB()
             p = T.NewProduit()
@@ -135,6 +138,7 @@ Public Class GuiJobsTests
             Assert.Equal(fo.FournisseurID, editor.GetEditingControlFormattedValue(DataGridViewDataErrorContexts.Commit))
             Assert.True(editor.EditingControlValueChanged)
         End Using
+        WindowsFormsSynchronizationContext.AutoInstall = True
     End Sub
 
     <Fact>

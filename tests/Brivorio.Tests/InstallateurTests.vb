@@ -185,10 +185,12 @@ Public Class InstallateurTests
         WindowsFormsSynchronizationContext.AutoInstall = True
     End Sub
 
-    Private Class QueueContext : Inherits Threading.SynchronizationContext
-        Public ReadOnly Posted As New Concurrent.ConcurrentQueue(Of Action)
-        Public Overrides Sub Post(d As Threading.SendOrPostCallback, state As Object)
-            Posted.Enqueue(Sub() d(state))
-        End Sub
-    End Class
+End Class
+
+''' <summary> The test thread's message loop for what is posted back to it (Mono's WinForms context is bound to the first thread that used WinForms). </summary>
+Friend Class QueueContext : Inherits Threading.SynchronizationContext
+    Public ReadOnly Posted As New Concurrent.ConcurrentQueue(Of Action)
+    Public Overrides Sub Post(d As Threading.SendOrPostCallback, state As Object)
+        Posted.Enqueue(Sub() d(state))
+    End Sub
 End Class
