@@ -37,10 +37,11 @@ PIDS+=($!)
 for _ in $(seq 100); do (exec 3<>/dev/tcp/127.0.0.1/1204) 2>/dev/null && break; sleep 0.1; done
 # --- end of stand-ins ---
 XUNIT=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
-# A display of the run's own (no access control: it is reached only from this namespace's processes).
-export DISPLAY=:$((100 + $$ % 800))
-Xvfb "$DISPLAY" -ac -nolisten tcp -screen 0 1280x1024x24 >"$RUN/xvfb.log" 2>&1 & PIDS+=($!)
-for _ in $(seq 100); do [ -S "/tmp/.X11-unix/X${DISPLAY#:}" ] && break; sleep 0.1; done
+# A display of the run's own on a free number, which Xvfb writes once it is ready (no access control: it is reached
+# only from this namespace's processes).
+Xvfb -displayfd 3 -ac -nolisten tcp -screen 0 1280x1024x24 3>"$RUN/display" >"$RUN/xvfb.log" 2>&1 & PIDS+=($!)
+for _ in $(seq 300); do [ -s "$RUN/display" ] && break; sleep 0.1; done
+export DISPLAY=:$(head -1 "$RUN/display")
 timeout 1800 mono "$XUNIT" tests/Brivorio.Tests/bin/Debug/net48/Brivorio.Tests.dll -noshadow -xml "$RUN/results.xml" "$@"
 RC=$?
 if [ -f "$RUN/results.xml" ]; then

@@ -66,6 +66,21 @@ Public Class GuiJobsTests
         c.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' scripts/test.sh gives the namespace a network of its own, 127.0.0.0/30 on an interface that is not
+    ''' loopback, so the scan tries 127.0.0.1 and 127.0.0.2 only.
+    ''' </summary>
+    <Fact>
+    Public Sub NetworkScanFindsTheCentralServer()
+        Using warm As New Brivorio.REST.ServeurCentral.ServeurCentralClient("127.0.0.1")
+            Assert.True(warm.Ping().Result) ' the scan gives the first answer 20 ms
+        End Using
+        Using scan As New ScanNetworkForCentralServerDialog, closer = BoxCloser(New List(Of String))
+            Assert.Equal(DialogResult.OK, scan.ShowDialog()) ' "Aucun résultat" would block: the closer shuts it
+            Assert.Equal("localhost", scan.GetResult(Of String)()) ' the stand-in's host name, which answers too
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ApplicationSelectorListsLaunchableApplicationsAndFollowsTicks()
         Using selector As New ApplicationSelector With {.Checkboxes = True}, f = Host(selector)
