@@ -30,8 +30,6 @@ Public Class GuiJobsTests
         Dim until = Date.Now.AddSeconds(10)
         While Not condition() AndAlso Date.Now < until
             WinForms.DoEvents()
-            Dim posted As Action = Nothing
-            If TypeOf Threading.SynchronizationContext.Current Is QueueContext AndAlso DirectCast(Threading.SynchronizationContext.Current, QueueContext).Posted.TryDequeue(posted) Then posted()
             Threading.Thread.Sleep(20)
         End While
         Assert.True(condition())
@@ -51,17 +49,19 @@ Public Class GuiJobsTests
 
     <Fact>
     Public Sub ProgressDialogsWaitForTheirTaskAndCancelThroughTheToken()
-        Using d As New TaskProgressDialog(Function() Task.Run(Async Function()
-                                                                  Await Task.Delay(300)
-                                                                  Return 7
-                                                              End Function))
+        Using ui As New LoopContext(), d As New TaskProgressDialog(Function() Task.Run(Async Function()
+                                                                                        Await Task.Delay(300)
+                                                                                        Return 7
+                                                                                    End Function))
             Assert.Equal(DialogResult.OK, d.ShowDialogIfHasWork())
             Assert.Equal(7, d.GetResult(Of Integer)())
         End Using
         Dim c As CancellableTaskProgressDialog = Nothing
-        c = New CancellableTaskProgressDialog(Function() Task.Delay(-1, c.Token))
-        AddHandler c.Shown, Sub() c.BeginInvoke(Sub() c.CancelButton.PerformClick())
-        Assert.Equal(DialogResult.Cancel, c.ShowDialogIfHasWork())
+        Using New LoopContext()
+            c = New CancellableTaskProgressDialog(Function() Task.Delay(-1, c.Token))
+            AddHandler c.Shown, Sub() c.BeginInvoke(Sub() c.CancelButton.PerformClick())
+            Assert.Equal(DialogResult.Cancel, c.ShowDialogIfHasWork())
+        End Using
         Assert.IsAssignableFrom(Of OperationCanceledException)(c.Error)
         c.Dispose()
     End Sub
@@ -75,7 +75,7 @@ Public Class GuiJobsTests
         Using warm As New Brivorio.REST.ServeurCentral.ServeurCentralClient("127.0.0.1")
             Assert.True(warm.Ping().Result) ' the scan gives the first answer 20 ms
         End Using
-        Using scan As New ScanNetworkForCentralServerDialog, closer = BoxCloser(New List(Of String))
+        Using ui As New LoopContext(), scan As New ScanNetworkForCentralServerDialog, closer = BoxCloser(New List(Of String))
             Assert.Equal(DialogResult.OK, scan.ShowDialog()) ' "Aucun résultat" would block: the closer shuts it
             Assert.Equal("localhost", scan.GetResult(Of String)()) ' the stand-in's host name, which answers too
         End Using
@@ -120,8 +120,6 @@ Public Class GuiJobsTests
 
     <Fact>
     Public Sub SearchDropDownsFindRowsInTheDatabase()
-        WindowsFormsSynchronizationContext.AutoInstall = False
-        Threading.SynchronizationContext.SetSynchronizationContext(New QueueContext()) ' the search's await comes back here
         Dim p As Produit, m As Membre, fo As Fournisseur
         Using Context.OpenBrivorioDB()
             p = T.NewProduit()
@@ -132,28 +130,29 @@ Public Class GuiJobsTests
             fo = T.Filled(New Fournisseur With {.FournisseurID = Guid.NewGuid(), .Numero = "F" & p.Numero.ToUpper(), .Nom = "Verger G8"})
             fo.Insert(True)
         End Using
-        Using produits As New RechercheProduit, f = Host(produits)
-            produits.SearchTextBox.Text = "pomme g8 " & p.Numero
-            WaitFor(Function() produits.ListView.Items.Count = 1)
-            produits.ListView.Items(0).Selected = True
-            Assert.Equal(p.ProduitID, DirectCast(produits.SelectedItem, ListItem(Of Guid)).Value)
+        Using New LoopContext() ' the search's await comes back here
+            Using produits As New RechercheProduit, f = Host(produits)
+                produits.SearchTextBox.Text = "pomme g8 " & p.Numero
+                WaitFor(Function() produits.ListView.Items.Count = 1)
+                produits.ListView.Items(0).Selected = True
+                Assert.Equal(p.ProduitID, DirectCast(produits.SelectedItem, ListItem(Of Guid)).Value)
+            End Using
+            Using membres As New RechercheMembre, f = Host(membres)
+                membres.SelectedItem = New ListItem(Of Guid)("", m.MembreID)
+                Assert.Equal(m.MembreID, DirectCast(membres.SelectedItem, ListItem(Of Guid)).Value)
+            End Using
+            Using fournisseurs As New RechercheFournisseur, f = Host(fournisseurs)
+                fournisseurs.SearchTextBox.Text = fo.Numero
+                Assert.Equal("Verger G8", fournisseurs.ListView.Items.Cast(Of ListViewItem).Single().SubItems(1).Text)
+            End Using
+            ' The column's editor as the grid drives it (under Mono the grid puts its own text box in its place).
+            Using grid As New DataGridView, editor As New SearchableComboBoxEditingControl With {.EditingControlDataGridView = grid}
+                editor.Items.AddRange({New ListItem(Of Guid)(p.Nom, p.ProduitID), New ListItem(Of Guid)(fo.Nom, fo.FournisseurID)})
+                editor.EditingControlFormattedValue = fo.FournisseurID
+                Assert.Equal(fo.FournisseurID, editor.GetEditingControlFormattedValue(DataGridViewDataErrorContexts.Commit))
+                Assert.True(editor.EditingControlValueChanged)
+            End Using
         End Using
-        Using membres As New RechercheMembre, f = Host(membres)
-            membres.SelectedItem = New ListItem(Of Guid)("", m.MembreID)
-            Assert.Equal(m.MembreID, DirectCast(membres.SelectedItem, ListItem(Of Guid)).Value)
-        End Using
-        Using fournisseurs As New RechercheFournisseur, f = Host(fournisseurs)
-            fournisseurs.SearchTextBox.Text = fo.Numero
-            Assert.Equal("Verger G8", fournisseurs.ListView.Items.Cast(Of ListViewItem).Single().SubItems(1).Text)
-        End Using
-        ' The column's editor as the grid drives it (under Mono the grid puts its own text box in its place).
-        Using grid As New DataGridView, editor As New SearchableComboBoxEditingControl With {.EditingControlDataGridView = grid}
-            editor.Items.AddRange({New ListItem(Of Guid)(p.Nom, p.ProduitID), New ListItem(Of Guid)(fo.Nom, fo.FournisseurID)})
-            editor.EditingControlFormattedValue = fo.FournisseurID
-            Assert.Equal(fo.FournisseurID, editor.GetEditingControlFormattedValue(DataGridViewDataErrorContexts.Commit))
-            Assert.True(editor.EditingControlValueChanged)
-        End Using
-        WindowsFormsSynchronizationContext.AutoInstall = True
     End Sub
 
     <Fact>

@@ -80,7 +80,7 @@ Public Class InstallateurTests
             Finally
                 sql.Kill()
                 Config.ServerInstallation.Value = False
-                If saved IsNot Nothing Then Config.ConnectionString.Value = saved
+                If saved IsNot Nothing Then Config.ConnectionString.Value = saved Else Config.ConnectionString.Delete()
                 Brivorio.Logging.LogUtil.BrivorioLogger.LogToCentralServer = True
             End Try
         End Using
@@ -168,29 +168,36 @@ Public Class InstallateurTests
     Public Sub FailingStepLeadsToInstallError()
         SetState(False, True, False, False)
         Config.InstallDirectory.Value = Path.GetTempFileName() ' a file where the folder should be
-        ' The worker reports its end to the thread that started it, as the program's own message loop does.
-        Dim loopContext As New QueueContext()
-        WindowsFormsSynchronizationContext.AutoInstall = False ' Mono's is bound to the first thread that used WinForms
-        Threading.SynchronizationContext.SetSynchronizationContext(loopContext)
-        Using wizard As New Wizard With {.First = New Installation(Installation.Type.InstallLanceur)}
+        ' The worker reports its end to the thread that started it, through that thread's message loop.
+        Using ui As New LoopContext(), wizard As New Wizard With {.First = New Installation(Installation.Type.InstallLanceur)}
             wizard.Show()
             Dim timeout = Date.Now.AddSeconds(30)
             While Not TypeOf wizard.CurrentPanel Is InstallError AndAlso Date.Now < timeout
                 Application.DoEvents()
-                Dim posted As Action = Nothing
-                If loopContext.Posted.TryDequeue(posted) Then posted()
             End While
             Assert.IsType(Of InstallError)(wizard.CurrentPanel)
         End Using
-        WindowsFormsSynchronizationContext.AutoInstall = True
     End Sub
 
 End Class
 
-''' <summary> The test thread's message loop for what is posted back to it (Mono's WinForms context is bound to the first thread that used WinForms). </summary>
-Friend Class QueueContext : Inherits Threading.SynchronizationContext
-    Public ReadOnly Posted As New Concurrent.ConcurrentQueue(Of Action)
+''' <summary>
+''' The program's WinForms context on the test's own thread: what is posted to it runs in that thread's message loop.
+''' Mono's context posts to the first thread that used WinForms, and xunit may run a test on another thread.
+''' </summary>
+Friend Class LoopContext : Inherits Threading.SynchronizationContext : Implements IDisposable
+    Private ReadOnly Previous As Threading.SynchronizationContext = Current, Target As New Control
+    Public Sub New()
+        WindowsFormsSynchronizationContext.AutoInstall = False
+        Target.CreateControl()
+        SetSynchronizationContext(Me)
+    End Sub
     Public Overrides Sub Post(d As Threading.SendOrPostCallback, state As Object)
-        Posted.Enqueue(Sub() d(state))
+        Target.BeginInvoke(d, New Object() {state})
+    End Sub
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SetSynchronizationContext(Previous)
+        WindowsFormsSynchronizationContext.AutoInstall = True
+        Target.Dispose()
     End Sub
 End Class

@@ -4,13 +4,13 @@ Imports Xunit.Abstractions
 Imports Xunit.Sdk
 
 <Assembly: TestFramework("Brivorio.Tests.TestSetup", "Brivorio.Tests")>
-<Assembly: CollectionBehavior(DisableTestParallelization:=True, MaxParallelThreads:=1)>
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' Runs once before any test. Config keeps config.xml, logs and caches under the machine's shared
 ''' application data (/usr/share/Brivorio under Mono) and offers no setting for it, so its path
 ''' fields are pointed at a fresh temporary folder. Tests run one at a time because they share
-''' that config.xml, all on one thread: Mono's WinForms context posts to the first thread that used WinForms.
+''' that config.xml.
 ''' </summary>
 Public Class TestSetup
     Inherits XunitTestFramework
