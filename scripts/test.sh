@@ -42,7 +42,8 @@ XUNIT=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.conso
 Xvfb -displayfd 3 -ac -nolisten tcp -screen 0 1280x1024x24 3>"$RUN/display" >"$RUN/xvfb.log" 2>&1 & PIDS+=($!)
 for _ in $(seq 300); do [ -s "$RUN/display" ] && break; sleep 0.1; done
 export DISPLAY=:$(head -1 "$RUN/display")
-timeout 1800 mono "$XUNIT" tests/Brivorio.Tests/bin/Debug/net48/Brivorio.Tests.dll -noshadow -xml "$RUN/results.xml" "$@"
+# A run that hangs prints every thread's stack (SIGQUIT) after 15 minutes, then stops.
+timeout -s QUIT -k 20 900 mono "$XUNIT" tests/Brivorio.Tests/bin/Debug/net48/Brivorio.Tests.dll -noshadow -xml "$RUN/results.xml" "$@"
 RC=$?
 if [ -f "$RUN/results.xml" ]; then
   python3 - "$RUN/results.xml" <<'PY'
