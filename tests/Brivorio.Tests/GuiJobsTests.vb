@@ -49,21 +49,21 @@ Public Class GuiJobsTests
 
     <Fact>
     Public Sub ProgressDialogsWaitForTheirTaskAndCancelThroughTheToken()
-        Using ui As New LoopContext(), d As New TaskProgressDialog(Function() Task.Run(Async Function()
-                                                                                        Await Task.Delay(300)
-                                                                                        Return 7
-                                                                                    End Function))
-            Assert.Equal(DialogResult.OK, d.ShowDialogIfHasWork())
-            Assert.Equal(7, d.GetResult(Of Integer)())
-        End Using
-        Dim c As CancellableTaskProgressDialog = Nothing
-        Using New LoopContext()
+        Using New LoopContext() ' the dialogs' awaits come back here
+            Using d As New TaskProgressDialog(Function() Task.Run(Async Function()
+                                                                      Await Task.Delay(300)
+                                                                      Return 7
+                                                                  End Function))
+                Assert.Equal(DialogResult.OK, d.ShowDialogIfHasWork())
+                Assert.Equal(7, d.GetResult(Of Integer)())
+            End Using
+            Dim c As CancellableTaskProgressDialog = Nothing
             c = New CancellableTaskProgressDialog(Function() Task.Delay(-1, c.Token))
             AddHandler c.Shown, Sub() c.BeginInvoke(Sub() c.CancelButton.PerformClick())
             Assert.Equal(DialogResult.Cancel, c.ShowDialogIfHasWork())
+            Assert.IsAssignableFrom(Of OperationCanceledException)(c.Error)
+            c.Dispose()
         End Using
-        Assert.IsAssignableFrom(Of OperationCanceledException)(c.Error)
-        c.Dispose()
     End Sub
 
     ''' <summary>
