@@ -27,7 +27,7 @@ Public Class ValeurNutritiveDialogSelectConversionFactor
         ajouterUnites(Unit.UnitType.Volume)
         ajouterUnites(Unit.UnitType.Unit)
         ajouterUnites(Unit.UnitType.Length)
-        ajouterUnites(Unit.UnitType.Energy)
+        ajouterUnites(Unit.UnitType.Time)
 
         ' Throws if no unit type was added, since the list is then empty.
         ValueFromUnit.SelectedIndex = 0

@@ -11,7 +11,7 @@ Imports T = Brivorio.Tests.DataPricesOrdersTests
 Imports App = Brivorio.Database.Application
 Imports WinForms = System.Windows.Forms.Application
 
-''' <summary> G2, G6, G8 and G9 of 003_BrivorioUtilGUI under Mono and Xvfb, the database ones on the SQL stand-in. </summary>
+''' <summary> G2, G6, G7, G8 and G9 of 003_BrivorioUtilGUI under Mono and Xvfb, the database ones on the SQL stand-in. </summary>
 Public Class GuiJobsTests
     Public Sub New()
         Config.ConnectionString.Value = Environment.GetEnvironmentVariable("SQL_CONNECTION_STRING")
@@ -115,6 +115,20 @@ Public Class GuiJobsTests
             Assert.Equal(App.ImpressionEtiquettes.Nom, row.Cells(viewer.ApplicationColumn.Index).Value)
             viewer.ApplicationFilter.SelectedIndex = viewer.ApplicationFilter.Items.Count - 1 ' RecetteCuisine
             Assert.Equal(0, viewer.DataGridView.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConversionFactorDialogListsThePortionsUnitsAndGivesTheFactorTyped()
+        Using d As New ValeurNutritiveDialogSelectConversionFactor(New Util.ValeurNutritiveMeasure With {.DescriptionFR = "250 ml"}, Unit.Grams, "Lait")
+            Assert.Equal(Unit.GetUnits(Unit.UnitType.Volume), d.ValueFromUnit.Items.Cast(Of Unit)) ' not a count nor a weight
+            Assert.Equal(250D, d.ValueFrom.Value)
+            AddHandler d.Shown, Sub() d.BeginInvoke(Sub()
+                                                        d.ValueTo.Value = 258
+                                                        d.Selectionner.PerformClick()
+                                                    End Sub)
+            Assert.Equal(DialogResult.OK, d.ShowDialog())
+            Assert.Equal((1.032, Unit.Milliliters, Unit.Grams), (Math.Round(d.ConversionFactor, 6), d.UnitFrom, d.UnitTo))
         End Using
     End Sub
 

@@ -110,7 +110,6 @@ Public Class Unit
         Length
         Time
         Unit
-        Energy
     End Enum
 End Class
 
