@@ -98,8 +98,7 @@ Public Class GuiJobsTests
             p = T.NewProduit()
             p.Nom = "Pain G6 " & p.Numero
             p.Insert(True)
-            Dim printing = App.ImpressionEtiquettes ' a store's Application table lists it; the installer's schema leaves the table empty
-            If App.GetByID(printing.ID) Is Nothing Then Call New App With {.ID = printing.ID, .Nom = printing.Nom, .Launchable = True}.Insert(True)
+            Assert.All(App.Values, Sub(a) Assert.Equal((a.Nom, a.Launchable), (App.GetByID(a.ID).Nom, App.GetByID(a.ID).Launchable))) ' the schema's rows
             Dim etq = T.Filled(New Global.Brivorio.Database.Etiquette With {.Nom = "G6 " & p.Numero})
             etq.Insert(True)
             Call T.Filled(New EtiquetteImpression With {.FK_EtiquetteID = etq.ID, .ProduitID = p.ProduitID, .Count = 4,

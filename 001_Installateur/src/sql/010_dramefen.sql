@@ -20,6 +20,31 @@ CREATE TABLE [dbo].[Application] (
     PRIMARY KEY ([ID])
 )
 GO
+-- One row for each application that Database.Application.Values names.
+INSERT INTO [dbo].[Application] ([ID], [Nom], [Description], [Launchable], [FK_MainExecutableFileID]) VALUES
+    (N'BALETQ', N'Balance Étiqueteuse', NULL, 1, 0),
+    (N'BONDECOM', N'Bon de Commande', NULL, 1, 0),
+    (N'CAISSE', N'Caisse', NULL, 1, 0),
+    (N'CATALOG', N'Catalogue', NULL, 1, 0),
+    (N'COMSPEC', N'Commande Spéciale', NULL, 1, 0),
+    (N'DEPOTVENT', N'Dépôts et Ventes', NULL, 1, 0),
+    (N'ETQEDIT', N'Éditeur d''Étiquettes', NULL, 1, 0),
+    (N'GESTINV', N'Gestion d''Inventaire', NULL, 1, 0),
+    (N'GESTSERV', N'Gestion du Serveur Central', NULL, 1, 0),
+    (N'IMPRETQ', N'Impression d''Étiquettes', NULL, 1, 0),
+    (N'JOURNAL', N'Journal', NULL, 1, 0),
+    (N'LIVR', N'Livraison', NULL, 1, 0),
+    (N'MATRCOM', N'Matrice de Commandes Automatisées', NULL, 1, 0),
+    (N'RECETTECU', N'Recettes', NULL, 1, 0),
+    (N'GESTPERM', N'Utilisateurs et Permissions', NULL, 1, 0),
+    (N'GRAPH', N'Graphique', NULL, 1, 0),
+    (N'HORDAT', N'Horodateur', NULL, 1, 0),
+    (N'GESTRAPT', N'Gestion des Rapports', NULL, 1, 0),
+    (N'GESTPROD', N'Gestion des Produits', NULL, 1, 0),
+    (N'INSTALL', N'Installateur', NULL, 0, 0),
+    (N'SERVCENTR', N'Serveur Central', NULL, 0, 0),
+    (N'LANCEUR', N'Lanceur', NULL, 0, 0)
+GO
 CREATE TABLE [dbo].[BalanceLog] (
     [FK_BalanceID] uniqueidentifier NOT NULL,
     [Operateur] nvarchar(max) NOT NULL,
