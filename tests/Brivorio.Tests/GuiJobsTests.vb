@@ -158,12 +158,15 @@ Public Class GuiJobsTests
                 fournisseurs.SearchTextBox.Text = fo.Numero
                 Assert.Equal("Verger G8", fournisseurs.ListView.Items.Cast(Of ListViewItem).Single().SubItems(1).Text)
             End Using
-            ' The column's editor as the grid drives it (under Mono the grid puts its own text box in its place).
-            Using grid As New DataGridView, editor As New SearchableComboBoxEditingControl With {.EditingControlDataGridView = grid}
-                editor.Items.AddRange({New ListItem(Of Guid)(p.Nom, p.ProduitID), New ListItem(Of Guid)(fo.Nom, fo.FournisseurID)})
-                editor.EditingControlFormattedValue = fo.FournisseurID
-                Assert.Equal(fo.FournisseurID, editor.GetEditingControlFormattedValue(DataGridViewDataErrorContexts.Commit))
-                Assert.True(editor.EditingControlValueChanged)
+            Using grid As New DataGridView With {.AllowUserToAddRows = False}, f = Host(grid)
+                grid.Columns.Add(New SearchableComboBoxColumn)
+                grid.Rows.Add(p.ProduitID)
+                AddHandler grid.EditingControlShowing, Sub(s, e) DirectCast(e.Control, ComboBox).Items.AddRange({New ListItem(Of Guid)(p.Nom, p.ProduitID), New ListItem(Of Guid)(fo.Nom, fo.FournisseurID)})
+                grid.CurrentCell = grid.Rows(0).Cells(0)
+                Assert.True(grid.BeginEdit(True))
+                DirectCast(grid.EditingControl, SearchableComboBoxEditingControl).SelectedIndex = 1
+                Assert.True(grid.EndEdit())
+                Assert.Equal(fo.FournisseurID, grid.Rows(0).Cells(0).Value) ' the chosen supplier's ID, not its name
             End Using
         End Using
     End Sub

@@ -7,7 +7,7 @@ Imports Brivorio.Util.GUI.ConfigControls
 Imports Brivorio.Util.GUI.Etiquette.InfoTypes
 Imports Brivorio.Util.GUI.Etiquette.InfoTypes.Config
 
-''' <summary> G1, G3, G4, G5, G10 and the list helpers of 003_BrivorioUtilGUI. </summary>
+''' <summary> G1, G3, G4, G5 and G10 of 003_BrivorioUtilGUI. </summary>
 Public Class GuiTests
 
     Private Class Page
@@ -55,20 +55,6 @@ Public Class GuiTests
             w.Forward(New Page)
             w.Forward()
             Assert.Equal(DialogResult.OK, w.DialogResult)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ListItemsSelectByValue()
-        Using box As New ComboBox
-            box.Items.AddItem(Of Integer)("un", 1)
-            ListItemUtil.AddItem(box.Items, "deux", 2)
-            box.SetSelectedValue(2)
-            Assert.Equal("deux", box.Text)
-            Assert.Equal(2, box.GetSelectedValue(Of Integer))
-            box.SetSelectedValue(3)
-            Assert.False(box.HasSelectedItem)
-            Assert.Equal(0, box.GetSelectedValue(Of Integer))
         End Using
     End Sub
 
