@@ -49,4 +49,11 @@ Public Class TaskSchedulerTests
         Dim either = New DailyFrequency(TimeSpan.FromHours(23)) Or (New DailyFrequency(TimeSpan.Zero) + TimeSpan.FromHours(12))
         Assert.Equal(#2026-12-15 12:00:00#, either.GetNextExecutionTime(now))
     End Sub
+
+    <Fact>
+    Public Sub MonthlyTaskForADayTheMonthLacksRunsOnItsLastDay()
+        Dim on31st As New MonthlyFrequency(31, TimeSpan.FromHours(2))
+        Assert.Equal(#2026-11-30 02:00:00#, on31st.GetNextExecutionTime(#2026-11-15 10:00:00#))
+        Assert.Equal(#2026-12-31 02:00:00#, on31st.GetNextExecutionTime(#2026-11-30 03:00:00#))
+    End Sub
 End Class

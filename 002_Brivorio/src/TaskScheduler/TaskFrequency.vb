@@ -174,11 +174,11 @@ Namespace TaskScheduler
         End Sub
 
         Public Overrides Function GetNextExecutionTime(now As Date) As Date
-            Dim nextTime = New Date(now.Year, now.Month, DayOfMonth) + TimeOfDay
+            ' AddMonths from January clamps to the month's last day, so a 31st becomes the 30th in
+            ' a 30-day month.
+            Dim nextTime = New Date(now.Year, 1, DayOfMonth).AddMonths(now.Month - 1) + TimeOfDay
             If nextTime <= now Then
-                ' AddMonths clamps to the month's last day, so a 31st becomes the 30th in a 30-day
-                ' month.
-                nextTime = nextTime.AddMonths(1)
+                nextTime = New Date(now.Year, 1, DayOfMonth).AddMonths(now.Month) + TimeOfDay
             End If
             Return nextTime
         End Function
