@@ -43,7 +43,7 @@ Xvfb -displayfd 3 -ac -nolisten tcp -screen 0 1280x1024x24 3>"$RUN/display" >"$R
 for _ in $(seq 300); do [ -s "$RUN/display" ] && break; sleep 0.1; done
 export DISPLAY=:$(head -1 "$RUN/display")
 # A run that hangs prints every thread's stack (SIGQUIT) after 15 minutes, then stops.
-timeout -s QUIT -k 20 900 mono "$XUNIT" tests/Brivorio.Tests/bin/Debug/net48/Brivorio.Tests.dll -noshadow -xml "$RUN/results.xml" "$@"
+timeout -s QUIT -k 20 900 mono "$XUNIT" tests/Brivorio.Tests/bin/Debug/net48/Brivorio.Tests.exe -noshadow -xml "$RUN/results.xml" "$@"
 RC=$?
 if [ -f "$RUN/results.xml" ]; then
   python3 - "$RUN/results.xml" <<'PY'

@@ -9,15 +9,18 @@ Imports Xunit.Sdk
 ''' <summary>
 ''' Runs once before any test. Config keeps config.xml, logs and caches under the machine's shared
 ''' application data (/usr/share/Brivorio under Mono) and offers no setting for it, so its path
-''' fields are pointed at a fresh temporary folder. Tests run one at a time because they share
-''' that config.xml.
+''' fields are pointed at a fresh temporary folder (UseDataDir). Tests run one at a time because
+''' they share that config.xml.
 ''' </summary>
 Public Class TestSetup
     Inherits XunitTestFramework
 
     Public Sub New(sink As IMessageSink)
         MyBase.New(sink)
-        Dim dataDir = Path.Combine(Path.GetTempPath(), "brivorio-tests-" & Guid.NewGuid().ToString("N"))
+        UseDataDir(Path.Combine(Path.GetTempPath(), "brivorio-tests-" & Guid.NewGuid().ToString("N")))
+    End Sub
+
+    Friend Shared Sub UseDataDir(dataDir As String)
         Dim sharedDir = Config.BrivorioDataDir
         For Each field In GetType(Config).GetFields(BindingFlags.NonPublic Or BindingFlags.Static).Where(Function(f) f.FieldType Is GetType(String))
             Dim value = CStr(field.GetValue(Nothing))

@@ -91,4 +91,30 @@ Public Class UtilTests
             Assert.Throws(Of Exception)(Sub() manager.Release())
         End Using
     End Function
+
+    <Fact>
+    Public Async Function LocalResourceOfALiveProcessIsHandedOverOnlyWhenItGrants() As Task
+        Dim start As New ProcessStartInfo("mono", $"""{GetType(UtilTests).Assembly.Location}"" ""{Path.GetDirectoryName(Configuration.Config.LocalLogFile)}""") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using holder = Process.Start(start)
+            Assert.Equal("held", holder.StandardOutput.ReadLine())
+            Using manager As New LocalResourceManager("TEST_HELD")
+                Assert.True(Await manager.Claim(5000))
+            End Using
+            ' The holder ends once it has released the resource, which it does only when asked.
+            Assert.True(holder.WaitForExit(5000))
+        End Using
+    End Function
 End Class
+
+''' <summary> The tests' assembly run as a program: another process, that holds TEST_HELD until asked for it. </summary>
+Module OtherProcess
+    Sub Main(args As String())
+        TestSetup.UseDataDir(args(0))
+        Using holder As New LocalResourceManager("TEST_HELD")
+            AddHandler holder.Requested, Sub(sender As Object, ByRef granted As Boolean) granted = True
+            holder.Claim(0).Wait()
+            Console.WriteLine("held")
+            Threading.SpinWait.SpinUntil(Function() Not holder.Claimed, 20000)
+        End Using
+    End Sub
+End Module

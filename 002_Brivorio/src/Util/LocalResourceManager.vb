@@ -126,13 +126,15 @@ Public Class LocalResourceManager
     ''' <param name="target"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function GetPID(target As Process) As Long
+    Private Function GetPID(target As Process, Optional shift As Integer = 0) As Long
         ' The identifier combines the process Id with its start time, so a later process that
         ' reuses the same Id hashes differently. If the start time cannot be read, only the Id is
-        ' hashed.
+        ' hashed. Under Mono, the start time one process reads for another is a few ms off what
+        ' that process reads for itself, so the time is hashed in whole seconds, after moving it
+        ' by shift ms.
         Dim bytes As IEnumerable(Of Byte) = BitConverter.GetBytes(target.Id)
         Try
-            bytes = bytes.Concat(BitConverter.GetBytes(target.StartTime.ToBinary()))
+            bytes = bytes.Concat(BitConverter.GetBytes(target.StartTime.AddMilliseconds(shift).Ticks \ TimeSpan.TicksPerSecond))
         Catch ex As Win32Exception
             'Gracefully acknowledge exception
         End Try
@@ -150,8 +152,9 @@ Public Class LocalResourceManager
     Private Function PIDExists(pid As Long) As Boolean
         ' NoPID never matches a process, so an unclaimed resource counts as free.
         If pid = 0L Then Return False
-        ' This hashes every running process on each call.
-        Return Process.GetProcesses().Any(Function(p) GetPID(p) = pid)
+        ' This hashes every running process on each call, half a second before and after its
+        ' start time: one of the two whole seconds is the one the process hashed for itself.
+        Return Process.GetProcesses().Any(Function(p) GetPID(p, -500) = pid OrElse GetPID(p, 500) = pid)
     End Function
 
     ''' <summary>
