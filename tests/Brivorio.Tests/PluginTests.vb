@@ -92,10 +92,12 @@ Public Class PluginTests
     End Sub
 
     <Fact>
-    Public Sub TPVSQLWritesLotAndTransaction()
+    Public Sub TPVSQLWritesLotItsTotalsAndTransaction()
         Config.Hardware.TPVExtensionType.Value = Plugin("StandInTPV")
         Devices.InitHardware(HW.TPV)
         Dim transaction = Devices.TPV.Transaction(TransactionType.Sale, 12.5D, 20D)
+        Devices.TPV.Transaction(TransactionType.Refund, 2.5D)
+        Devices.TPV.Transaction(TransactionType.Void, 2D)
         ' The installer stores les3piliers as the catalog. SQL Server looks a table up in the connection's
         ' database only, so a table of that name there catches a row sent to the wrong database.
         Config.ConnectionString.InitialCatalog = "les3piliers"
@@ -104,13 +106,19 @@ Public Class PluginTests
         End Using
         Dim certificatID = TPVSQL.TransactionSQL(transaction).Result
         Dim lotID = Guid.NewGuid()
-        TPVSQL.LotSQL(lotID, Devices.TPV.CloseBatch())
+        Dim batch = Devices.TPV.CloseBatch()
+        TPVSQL.LotSQL(lotID, batch)
+        TPVSQL.TotauxLotSQL(lotID, New List(Of Lot) From {batch})
         Devices.CloseHardware(HW.TPV)
         Using Context.OpenBrivorioDB()
             Dim row = TPVTransaction.Table.Single(Function(t) t.CertificatID = certificatID)
             Assert.Equal({"1250", "2000", transaction.AuthorizationNumber}, {row.SPSI_AMOUNT1_01, row.SPSI_AMOUNT2_02, row.SPSI_AUTHOR_NUM_03})
             Dim lot = TPVInfoLot.Table.Single(Function(l) l.TPVLotID = lotID)
             Assert.Equal({"Lot en balance.", transaction.BatchNumber}, {lot.SPSI_BATCH_STATUS_04, lot.SPSI_BATCH_NUM_43})
+            ' One row per nonzero category: total, sale, refund, void, and cashback, which has no count.
+            Dim totals = TPVInfoLot_Totaux.Table.Where(Function(t) t.FK_TPVLotID = lotID).OrderBy(Function(t) t.ID).ToList()
+            Assert.Equal({"1 3", "1 1", "5 1", "6 1", "2 N/A"}, totals.Select(Function(t) t.TypeTransaction & " " & t.NombreTransaction))
+            Assert.Equal({8.0, 12.5, 2.5, 2.0, 20.0}, totals.Select(Function(t) t.MontantTotal.Value))
             BrivorioDB.ExecuteCommand("DROP TABLE les3piliers.dbo.TPVTransaction")
         End Using
     End Sub

@@ -1290,13 +1290,14 @@ CREATE TABLE [dbo].[TPVInfoLot] (
 )
 GO
 CREATE TABLE [dbo].[TPVInfoLot_Totaux] (
+    [ID] int IDENTITY(1,1) NOT NULL,
     [TPVTotauxID] uniqueidentifier NOT NULL,
     [FK_TPVLotID] uniqueidentifier NOT NULL,
     [TypeCarte] nvarchar(max) NULL,
     [TypeTransaction] tinyint NULL,
-    [NombreTransaction] int NULL,
+    [NombreTransaction] nvarchar(max) NULL,
     [MontantTotal] float NULL,
-    PRIMARY KEY ([TPVTotauxID])
+    PRIMARY KEY ([ID])
 )
 GO
 CREATE TABLE [dbo].[TPVTransaction] (

@@ -8,7 +8,13 @@ Namespace Database
 	<Table(Name:="dramefen.dbo.TPVInfoLot_Totaux")>
 	Public Class TPVInfoLot_Totaux
 
-		<Column(Name:="TPVTotauxID", Storage:="_TPVTotauxID", IsPrimaryKey:=True, CanBeNull:=False)>
+		<Column(Name:="ID", Storage:="_ID", CanBeNull:=False, IsPrimaryKey:=True, IsDbGenerated:=True)>
+		Public Property ID As Integer
+
+		''' <summary>
+		''' Shared by the rows of one card type's totals, one row per category.
+		''' </summary>
+		<Column(Name:="TPVTotauxID", Storage:="_TPVTotauxID", CanBeNull:=False)>
 		Public Property TPVTotauxID As Guid
 
 		''' <summary>
@@ -25,7 +31,8 @@ Namespace Database
 		Public Property TypeTransaction As Byte?
 
 		<Column(Name:="NombreTransaction", Storage:="_NombreTransaction", CanBeNull:=True)>
-		Public Property NombreTransaction As Integer?
+		<DisplayFormat(ConvertEmptyStringToNull:=False)>
+		Public Property NombreTransaction As String
 
 		<Column(Name:="MontantTotal", Storage:="_MontantTotal", CanBeNull:=True)>
 		Public Property MontantTotal As Double?
@@ -40,7 +47,7 @@ Namespace Database
 
 		Overloads Shared Function GetByTPVTotauxID(TPVTotauxID As Guid) As TPVInfoLot_Totaux
 
-			' Returns Nothing when no row has this key.
+			' Returns the first of the rows that share this ID, or Nothing when there is none.
 			Return Table.FirstOrDefault(Function(t) t.TPVTotauxID = TPVTotauxID)
 
 		End Function

@@ -76,14 +76,14 @@ Public Class TPVSQL
             End If
 
             If (Tots.SaleCount <> 0) Then
-                cmd.Parameters.AddWithValue("@TypeTransaction", "1")
-                cmd.Parameters.AddWithValue("@NombreTransaction", Tots.SaleCount)
-                cmd.Parameters.AddWithValue("@MontantTotal", Tots.SaleAmount)
+                ' Overwrites the parameters set above so the same command inserts the next row.
+                cmd.Parameters("@TypeTransaction") = New SqlParameter("@TypeTransaction", "1")
+                cmd.Parameters("@NombreTransaction") = New SqlParameter("@NombreTransaction", Tots.SaleCount)
+                cmd.Parameters("@MontantTotal") = New SqlParameter("@MontantTotal", Tots.SaleAmount)
                 cmd.ExecuteNonQuery()
             End If
 
             If (Tots.RefundCount <> 0) Then
-                ' Overwrites the parameters set above so the same command inserts the next row.
                 cmd.Parameters("@TypeTransaction") = New SqlParameter("@TypeTransaction", "5")
                 cmd.Parameters("@NombreTransaction") = New SqlParameter("@NombreTransaction", Tots.RefundCount)
                 cmd.Parameters("@MontantTotal") = New SqlParameter("@MontantTotal", Tots.RefundAmount)
