@@ -25,7 +25,7 @@ Module Tls
     Public Sub MakeCertificate()
         Dim rsa As New RSACryptoServiceProvider(2048)
         Dim builder As New Mono.Security.X509.X509CertificateBuilder(3) With {
-            .SerialNumber = Guid.NewGuid().ToByteArray(),
+            .SerialNumber = {CByte(1)}.Concat(Guid.NewGuid().ToByteArray()).ToArray(), ' a positive DER integer, its first byte 1
             .IssuerName = "CN=127.0.0.1",
             .SubjectName = "CN=127.0.0.1",
             .SubjectPublicKey = rsa,
