@@ -24,8 +24,9 @@ if [ -z "${BRIVORIO_NETNS:-}" ]; then
   exec env BRIVORIO_NETNS=1 unshare --net --mount bash "$0" "$@"
 fi
 ip link set lo up
-# The network scan walks an interface that is not loopback: a veth pair holding only 127.0.0.2/30, as in test.sh.
-mount -t sysfs sysfs /sys && ip link add brv0 type veth peer name brv1 && ip addr add 127.0.0.2/30 dev brv0 &&
+# The network scan walks an interface that is not loopback: a veth pair holding only 127.0.0.1/30, as in test.sh
+# (Mono resolves the machine's name to that interface's address).
+mount -t sysfs sysfs /sys && ip link add brv0 type veth peer name brv1 && ip addr add 127.0.0.1/30 dev brv0 &&
   ip link set brv0 up && ip link set brv1 up || true
 mkdir -p "$RUN/data" /usr/share/Brivorio
 mount --bind "$RUN/data" /usr/share/Brivorio

@@ -7,11 +7,12 @@ export MONO_IOMAP=all
 if [ -z "${BRIVORIO_NETNS:-}" ]; then
   dotnet build Brivorio.sln -nologo -v q || exit 1
   # The stand-ins and the tests run in a network namespace of their own that has only loopback: nothing leaves
-  # the machine, the fixed ports are free, and Mono resolves the machine's name to 127.0.0.1 there. A veth pair
-  # holding 127.0.0.2/30 is the local network that the network scan (ScanNetworkForCentralServerDialog) walks: an
-  # interface that is not loopback, with only loopback addresses; /sys is mounted again so Mono sees its state.
+  # the machine and the fixed ports are free. A veth pair holding 127.0.0.1/30 is the local network that the network
+  # scan (ScanNetworkForCentralServerDialog) walks: an interface that is not loopback, with only loopback addresses;
+  # Mono resolves the machine's name to that interface's address, 127.0.0.1, where the stand-ins listen. /sys is
+  # mounted again so Mono sees its state.
   exec env BRIVORIO_NETNS=1 unshare --net --mount bash -c 'ip link set lo up && mount -t sysfs sysfs /sys &&
-    { ip link add brv0 type veth peer name brv1 && ip addr add 127.0.0.2/30 dev brv0 && ip link set brv0 up && ip link set brv1 up; }
+    { ip link add brv0 type veth peer name brv1 && ip addr add 127.0.0.1/30 dev brv0 && ip link set brv0 up && ip link set brv1 up; }
     exec bash "$0" "$@"' "$0" "$@"
 fi
 RUN=$(mktemp -d /tmp/brivorio-run.XXXXXX)

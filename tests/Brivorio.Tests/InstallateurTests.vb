@@ -42,6 +42,29 @@ Public Class InstallateurTests
         Assert.Equal(expected, String.Join(" ", shown))
     End Sub
 
+    ''' <summary> I2: SelectSqlServer's connection test reaches the instance through the machine's name, as the panel names it. </summary>
+    <Theory>
+    <InlineData("SQL_CONNECTION_STRING", "Succès de la connexion! Cliquez sur Suivant.")>
+    <InlineData("SQL_LIMITED_CONNECTION_STRING", "Erreur: User is not a sysadmin")>
+    Public Sub SelectSqlServerTestsTheConnectionThroughTheMachineName(login As String, message As String)
+        SetState(True, False, False, False)
+        Dim builder As New SqlClient.SqlConnectionStringBuilder(Environment.GetEnvironmentVariable(login))
+        Using ui As New LoopContext(), wizard As New Wizard With {.First = New SelectSqlServer()}
+            wizard.Show()
+            Dim panel As SelectSqlServer = wizard.CurrentPanel
+            panel.SqlInstanceComboBox.SelectedItem = "BRIVORIO"
+            panel.UserIdTextBox.Text = builder.UserID
+            panel.PasswordTextBox.Text = builder.Password
+            panel.ConnecterButton.PerformClick()
+            Dim timeout = Date.Now.AddSeconds(30)
+            While panel.ConnectionMessage.Text = "" AndAlso Date.Now < timeout
+                Application.DoEvents()
+            End While
+            Assert.Equal(message, panel.ConnectionMessage.Text)
+            Assert.Equal(message.StartsWith("Succès"), wizard.NextButton.Enabled)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub LauncherInstallsAndUninstalls()
         SetState(False, True, False, False)
