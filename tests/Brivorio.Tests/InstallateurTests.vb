@@ -27,6 +27,34 @@ Public Class InstallateurTests
         InstallationConfig.InstallationLanceurVersion = If(hasLauncher, New Brivorio.Version("1.0.624"), Nothing)
     End Sub
 
+    ''' <summary>
+    ''' Starts Installateur.exe in its own process, as the system does, in a mount namespace where its data folder
+    ''' (/usr/share/Brivorio under Mono) is a fresh folder of its own, as scripts/start-installer.sh gives it one.
+    ''' </summary>
+    Private Shared Function StartInstaller(monoOptions As String, args As String) As Process
+        Dim data = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Return Process.Start(New ProcessStartInfo("unshare", $"--mount sh -c 'mkdir -p /usr/share/Brivorio && mount --bind ""$0"" /usr/share/Brivorio && exec mono {monoOptions} ""$1"" {args}' ""{data}"" ""{GetType(InstallUtil).Assembly.Location}""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+    End Function
+
+    ''' <summary> I1: Main's wizard reads the installation state (InstallationConfig.Init), then builds its first panel. </summary>
+    <Theory>
+    <InlineData("", "TypeInstallation")>
+    <InlineData("uninstall", "TypeDesinstallation")>
+    Public Sub WizardRunsInitThenOpensOnTypeInstallationOrToUninstallOnTypeDesinstallation(args As String, first As String)
+        Using installer = StartInstaller($"--trace=M:Installateur.InstallationConfig:Init,M:Installateur.{first}:.ctor", args)
+            Dim trace = Task.Run(Function()
+                                     Dim text = ""
+                                     Do Until text.Contains($"ENTER: Installateur.{first}:.ctor") OrElse installer.StandardOutput.EndOfStream
+                                         text &= installer.StandardOutput.ReadLine() & vbLf
+                                     Loop
+                                     Return text
+                                 End Function)
+            trace.Wait(60000)
+            installer.Kill()
+            Assert.Matches($"(?s)LEAVE: Installateur\.InstallationConfig:Init .*ENTER: Installateur\.{first}:\.ctor", trace.Result)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData(True, True, False, "TypeInstallation DossierInstallation SqlServer SelectSqlServer CompteBrivorio Utilisateur InfoCommerce ServeurToken Raccourcis Installation Installation BrivorioAJour")>
     <InlineData(True, True, True, "TypeInstallation Installation Installation BrivorioAJour")>
@@ -181,7 +209,7 @@ Public Class InstallateurTests
 
     <Fact>
     Public Sub AutomaticUpdateWithNothingInstalledExits1()
-        Using installer = Process.Start(New ProcessStartInfo("mono", $"""{GetType(InstallUtil).Assembly.Location}"" auto") With {.UseShellExecute = False})
+        Using installer = StartInstaller("", "auto")
             Assert.True(installer.WaitForExit(60000))
             Assert.Equal(1, installer.ExitCode)
         End Using
