@@ -423,10 +423,14 @@ Class Conn
             If depth = 0 AndAlso (t(e).U = "FROM" OrElse t(e).U = "INTO" OrElse t(e).U = "WHERE" OrElse t(e).U = "UNION" OrElse t(e).U = "ORDER") Then Exit While
             e += 1
         End While
-        ' Aliases of plain columns anywhere in the statement ([t0].[Prix] AS [value]) keep the column's type.
-        Dim aliases As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase), known As String = Nothing
+        ' Aliases of tables ([Stats_Produit] AS [t0] -> "t0."), then of plain columns anywhere in the statement
+        ' ([t0].[Prix] AS [value]), which keep the column's type.
+        Dim aliases As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         For k = 1 To t.Count - 2
-            If t(k).U = "AS" AndAlso t(k - 1).K = "q"c AndAlso ColumnTypes.TryGetValue(t(k - 1).T, known) Then aliases(t(k + 1).T) = known
+            If t(k).U = "AS" AndAlso t(k - 1).K = "q"c Then aliases(t(k + 1).T & ".") = t(k - 1).T
+        Next
+        For k = 1 To t.Count - 2
+            If t(k).U = "AS" AndAlso t(k - 1).K = "q"c AndAlso ColumnType(t, k - 1, aliases) IsNot Nothing Then aliases(t(k + 1).T) = ColumnType(t, k - 1, aliases)
         Next
         Dim res As New List(Of String)
         For Each item In SplitArgs(t, i, e)
@@ -450,8 +454,20 @@ Class Conn
                 Dim h = ItemHint(item.Skip(2).Take(item.Count - 3).ToList(), aliases, True)
                 Return If(f = "SUM" AndAlso {"bit", "tinyint", "smallint"}.Contains(TypeInfo(h)?.Kind), "int", h)
         End Select
-        If inAggregate AndAlso item.Count > 0 AndAlso item.All(Function(x) x.K = "q"c OrElse x.K = "i"c OrElse x.T = ".") AndAlso (aliases.TryGetValue(item.Last().T, known) OrElse ColumnTypes.TryGetValue(item.Last().T, known)) Then Return known
+        If inAggregate AndAlso item.Count > 0 AndAlso item.All(Function(x) x.K = "q"c OrElse x.K = "i"c OrElse x.T = ".") Then Return If(aliases.TryGetValue(item.Last().T, known), known, ColumnType(item, item.Count - 1, aliases))
+        ' Arithmetic over decimal columns (and integer ones) is decimal, by SQL Server's type precedence.
+        Dim kinds = Enumerable.Range(0, item.Count).Select(Function(k) TypeInfo(ColumnType(item, k, aliases))?.Kind).Where(Function(k) k IsNot Nothing).ToList()
+        If item.Any(Function(x) x.K = "o"c AndAlso "+-*/%".Contains(x.T)) AndAlso Not item.Any(Function(x) {"CASE", "CAST", "CONVERT"}.Contains(x.U)) AndAlso
+            kinds.Contains("decimal") AndAlso kinds.All(Function(k) k = "decimal" OrElse k.EndsWith("int")) Then Return "decimal(38,10)"
         Return Nothing
+    End Function
+
+    ''' <summary>The declared type of the column named at index k: its table's ([t0].[Ventes]) where it is qualified by a table alias, else its name's.</summary>
+    Shared Function ColumnType(t As List(Of Tok), k As Integer, aliases As Dictionary(Of String, String)) As String
+        Dim table As String = Nothing, known As String = Nothing
+        If t(k).K <> "q"c AndAlso t(k).K <> "i"c Then Return Nothing
+        If k > 1 AndAlso t(k - 1).T = "." AndAlso aliases.TryGetValue(t(k - 2).T & ".", table) AndAlso ColumnTypes.TryGetValue(table & "." & t(k).T, known) Then Return known
+        Return If(ColumnTypes.TryGetValue(t(k).T, known), known, Nothing)
     End Function
 
     ''' <summary>CAST/CONVERT to a T-SQL type, in SQLite's terms.</summary>
@@ -539,7 +555,7 @@ Class Conn
                         emit(CastTo(String.Concat(t.Skip(asIdx + 1).Take(close - asIdx - 1).Select(Function(x) x.T)), Translate(t, i + 2, asIdx, vars, sameDb)))
                     End If
                     i = close
-                Case "COLLATE" : emit("COLLATE NOCASE") : i += 1
+                Case "COLLATE" : emit("COLLATE SQL_Latin1_General_CP1_CI_AS") : i += 1
                 Case "WITH"
                     If nx = "(" AndAlso {"NOLOCK", "UPDLOCK", "ROWLOCK", "HOLDLOCK", "READPAST", "TABLOCK"}.Contains(t(i + 2).U) Then i = Closing(t, i + 1) Else emit(tk.T)
                 Case Else
@@ -576,8 +592,9 @@ Class Conn
             IdentityTypes(name) = type
             Return sb.Append("INTEGER PRIMARY KEY AUTOINCREMENT NOT NULL").ToString()
         End If
-        sb.Append(Regex.Replace(type, "\(max\)", ""))
-        If Regex.IsMatch(type, "char|text|sysname|uniqueidentifier|xml") Then sb.Append(" COLLATE NOCASE")
+        ' Decimal types take REAL affinity (NUMERIC would keep whole numbers as integers, divided as integers).
+        sb.Append(Regex.Replace(Regex.Replace(type, "\(max\)", ""), "^(decimal|numeric|money|smallmoney)", "real $1"))
+        If Regex.IsMatch(type, "char|text|sysname|uniqueidentifier|xml") Then sb.Append(" COLLATE SQL_Latin1_General_CP1_CI_AS")
         While j < d.Count
             Select Case d(j).U
                 Case "NOT" : sb.Append(" NOT NULL") : j += 2
@@ -622,6 +639,7 @@ Class Conn
         If pk IsNot Nothing AndAlso Not (identity.Count > 0 AndAlso pk.Count = 1 AndAlso pk(0).Equals(identity(0), StringComparison.OrdinalIgnoreCase)) Then
             cons.Add(If(identity.Count > 0, "UNIQUE", "PRIMARY KEY") & " (" & String.Join(", ", pk.Select(Function(x) """" & x & """")) & ")")
         End If
-        NonQuery($"CREATE TABLE {target} ({String.Join(", ", cols.Concat(cons))})")
+        Dim sql = $"CREATE TABLE {target} ({String.Join(", ", cols.Concat(cons))})"
+        NonQuery(sql) : LearnTypes(sql)
     End Sub
 End Class

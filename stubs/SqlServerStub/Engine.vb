@@ -37,7 +37,7 @@ End Class
 Module Engine
     Public Const Version As String = "10.50.1600.1"
     Public ReadOnly VersionParts As Integer() = {10, 50, 1600}
-    ''' <summary>Column name -> T-SQL type declared by the CREATE TABLE statements run (identity columns and aggregates use it).</summary>
+    ''' <summary>Column name, and table.column, -> T-SQL type declared by the CREATE TABLE statements run (identity columns and aggregates use it).</summary>
     Public ReadOnly ColumnTypes As New Concurrent.ConcurrentDictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
     ''' <summary>Identity columns (SQLite's INTEGER key) by name: their declared type, not hidden by a same-named column elsewhere.</summary>
     Public ReadOnly IdentityTypes As New Concurrent.ConcurrentDictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
@@ -56,7 +56,7 @@ Module Engine
     End Sub
 
     Sub Learn()
-        For Each t In {GetType(FnLen), GetType(FnCharIndex), GetType(FnLeft), GetType(FnRight), GetType(FnDateAdd), GetType(FnDateDiff), GetType(FnDatePart), GetType(FnFloor), GetType(FnCeiling), GetType(FnPower), GetType(FnSquare), GetType(FnYear), GetType(FnMonth), GetType(FnDay)}
+        For Each t In {GetType(FnLen), GetType(FnCharIndex), GetType(FnLeft), GetType(FnRight), GetType(FnDateAdd), GetType(FnDateDiff), GetType(FnDatePart), GetType(FnFloor), GetType(FnCeiling), GetType(FnPower), GetType(FnSquare), GetType(FnYear), GetType(FnMonth), GetType(FnDay), GetType(CollateCiAs)}
             SqliteFunction.RegisterFunction(t)
         Next
         ' Learn the declared column types of the databases already in the data folder.
@@ -74,8 +74,10 @@ Module Engine
 
     ''' <summary>Learns the declared column types that a table's SQLite definition keeps in comments (the known ones kept unless overwrite).</summary>
     Sub LearnTypes(tableSql As String, Optional overwrite As Boolean = True)
+        Dim table = Regex.Match(tableSql, """([^""]+)"" \(").Groups(1).Value
         For Each m As Match In Regex.Matches(tableSql, """([^""]+)"" /\*([^*]+)\*/")
             If overwrite OrElse Not ColumnTypes.ContainsKey(m.Groups(1).Value) Then ColumnTypes(m.Groups(1).Value) = m.Groups(2).Value
+            ColumnTypes(table & "." & m.Groups(1).Value) = m.Groups(2).Value
         Next
         For Each m As Match In Regex.Matches(tableSql, """([^""]+)"" /\*([^*]+)\*/ INTEGER PRIMARY KEY AUTOINCREMENT")
             If overwrite OrElse Not IdentityTypes.ContainsKey(m.Groups(1).Value) Then IdentityTypes(m.Groups(1).Value) = m.Groups(2).Value
@@ -234,9 +236,9 @@ Module Engine
         Return String.Join(" ", toks.Select(Function(t) t.Text()))
     End Function
 
-    ''' <summary>A T-SQL type name -> the column type sent to the client.</summary>
+    ''' <summary>A T-SQL type name, or a column's SQLite type ("real decimal(19,4)" for a decimal one) -> the column type sent to the client.</summary>
     Function TypeInfo(decl As String) As Col
-        Dim m = Regex.Match(If(decl, "").ToLowerInvariant(), "^\s*(\w+)\s*(?:\(\s*(\w+)\s*(?:,\s*(\d+))?\s*\))?")
+        Dim m = Regex.Match(If(decl, "").ToLowerInvariant(), "^\s*(?:real\s+)?(\w+)\s*(?:\(\s*(\w+)\s*(?:,\s*(\d+))?\s*\))?")
         Dim n = m.Groups(1).Value, a = m.Groups(2).Value, len = If(a = "" OrElse a = "max", -1, CInt(Val(a)))
         Select Case n
             Case "int", "integer" : Return New Col With {.Kind = "int", .Size = 4}

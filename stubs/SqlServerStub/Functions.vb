@@ -1,5 +1,6 @@
 ' A stand-in for SQL Server (not the real server): the T-SQL built-in functions that SQLite lacks, registered
-' as SQLite functions (DATEADD, DATEDIFF and DATEPART get their date part as a string).
+' as SQLite functions (DATEADD, DATEDIFF and DATEPART get their date part as a string), and SQL Server's default
+' collation.
 Imports Mono.Data.Sqlite
 
 Module Dates
@@ -179,5 +180,13 @@ End Class
 Class FnSquare : Inherits SqliteFunction
     Public Overrides Function Invoke(a As Object()) As Object
         Return If(Nul(a), Nothing, CObj(Convert.ToDouble(a(0)) ^ 2))
+    End Function
+End Class
+
+''' <summary>SQL_Latin1_General_CP1_CI_AS: case-insensitive, accented letters sorted with their base letter.</summary>
+<SqliteFunction(Name:="SQL_Latin1_General_CP1_CI_AS", FuncType:=FunctionType.Collation)>
+Class CollateCiAs : Inherits SqliteFunction
+    Public Overrides Function Compare(a As String, b As String) As Integer
+        Return Globalization.CultureInfo.InvariantCulture.CompareInfo.Compare(a, b, Globalization.CompareOptions.IgnoreCase)
     End Function
 End Class

@@ -13,16 +13,22 @@ Public Class DataStatsNutritionTests
     Public Sub CategoryStatisticsAccumulateByMonth()
         Dim n = Guid.NewGuid().ToString("N").Substring(0, 6)
         Using Context.OpenBrivorioDB()
-            For Each r In {("Conserves " & n, "Pâtes", #1/5/2026#, 4D), ("Conserves " & n, "Pâtes", #1/20/2026#, 6D), ("Vrac " & n, "Noix", #2/3/2026#, 10D)}
+            For Each r In {("Conserves " & n, "Pâtes", #1/5/2026#, 4D), ("Conserves " & n, "Pâtes", #1/20/2026#, 6D), ("Céréales " & n, "Noix", #2/3/2026#, 10D)}
                 BrivorioDB.ExecuteCommand("INSERT INTO dramefenBI.dbo.Stats_InvTransaction VALUES ({0}, {1}, '', 'P', {2}, 1, 0, 'A1', 1, {3}, '', 'Éco', 1, 1, 1, 'g', '', {4}, '', '', '', 1, 'Perte')",
                                           Guid.NewGuid(), r.Item3, r.Item4, r.Item1, r.Item2) ' no key mapped
+                BrivorioDB.ExecuteCommand("INSERT INTO dramefenBI.dbo.Stats_Produit VALUES ({0}, {1}, '', 'P', '', {2}, 1, 0, 0, 0, 0, 'A1', 1, {3}, '', 'Éco', 1, 1, 1, 'g', '', 0, 0, 0, 0, 0, 1, {4}, '', '', '')",
+                                          Guid.NewGuid(), r.Item3, r.Item4, r.Item1, r.Item2)
             Next
             Dim top As New El(GetType(Stats_InvTransaction), El.Catégories) With {.YProperty = YProperty.Stats_InvTransaction_Montant}
             Dim cats = top.Expand().Where(Function(e) e.Name.EndsWith(n)).ToList()
-            Assert.Equal({"Conserves " & n, "Vrac " & n}, cats.Select(Function(e) e.Name))
-            Dim conserves = cats(0)
+            Assert.Equal({"Céréales " & n, "Conserves " & n}, cats.Select(Function(e) e.Name)) ' as SQL Server's collation orders them
+            Dim conserves = cats(1)
             Assert.Equal("Ajustements d'inventaire en $ | Conserves " & n, conserves.getTitle())
             Assert.Equal("Pâtes", conserves.Expand().Single().Name)
+            Dim ventes As New El(ElType.Categorie, conserves.Name, GetType(Stats_Produit)) ' its sales summed in SQL by sub-category
+            Dim sums = Stats_Produit.Table.Where(CType(ventes.GetFilter(), Expression(Of Func(Of Stats_Produit, Boolean)))).
+                GroupBy(CType(ventes.GetKeySelector(), Expression(Of Func(Of Stats_Produit, String)))).Select(Function(g) g.Sum(Function(e) e.Ventes))
+            Assert.Equal({10D}, sums.ToList())
 
             Dim dateSel As Expression(Of Func(Of Stats_InvTransaction, Date)) = Function(e) e.Date
             Dim key = CType(conserves.GetKeySelector(dateSel, True), Expression(Of Func(Of Stats_InvTransaction, El.GroupKey))).Compile()
@@ -49,13 +55,16 @@ Public Class DataStatsNutritionTests
     Public Sub DailyRatiosSkipDaysWithoutProducts()
         Dim jour = New Date(2030, 1, 1).AddDays(New Random().Next(3000))
         Using Context.OpenBrivorioDB()
-            Call New Stats_Jour With {.Date = jour, .NbProduitRupture = 5, .NbProduitTotal = 20}.Insert()
+            Call New Stats_Jour With {.Date = jour, .NbProduitRupture = 5, .NbProduitTotal = 20, .TotalSalaires = 300, .VentesTotal = 1200}.Insert()
             Call New Stats_Jour With {.Date = jour, .NbProduitRupture = 3, .NbProduitTotal = 0}.Insert(True)
-            Dim p = YProperty.Stats_Jour_NbProduitRupture_Sur_NbProduitTotal
-            Dim values = Stats_Jour.Table.Where(Function(s) s.Date = jour).Where(CType(p.Filter, Expression(Of Func(Of Stats_Jour, Boolean)))).
-                Select(CType(p.Expression, Expression(Of Func(Of Stats_Jour, Double)))).ToList()
-            Assert.Equal({25.0}, values)
-            Assert.Equal("{0.0}%", p.LabelFormat.ToString(1))
+            ' Computed in SQL, the second over decimal columns holding whole numbers.
+            For Each p In {YProperty.Stats_Jour_NbProduitRupture_Sur_NbProduitTotal, YProperty.Stats_Jour_TotalSalaires_Sur_VentesTotal}
+                Dim values = Stats_Jour.Table.Where(Function(s) s.Date = jour).Where(CType(p.Filter, Expression(Of Func(Of Stats_Jour, Boolean)))).
+                    Select(CType(p.Expression, Expression(Of Func(Of Stats_Jour, Double)))).ToList()
+                Assert.Equal({25.0}, values)
+                Assert.Equal("{0.0}%", p.LabelFormat.ToString(1))
+            Next
+            Assert.Equal({0.25D}, BrivorioDB.ExecuteQuery(Of Decimal)("SELECT TotalSalaires / VentesTotal FROM dramefenBI.dbo.Stats_Jour WHERE Date = {0} AND VentesTotal <> 0", jour))
             Dim produit = Guid.NewGuid()
             Call New Ventes_12Mois With {.FK_ProduitID = produit, .Ventes = 1234.5}.Insert(True)
             Assert.Equal(1234.5, Ventes_12Mois.GetByFK_ProduitID(produit).Ventes)
