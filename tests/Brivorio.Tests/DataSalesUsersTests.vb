@@ -74,7 +74,7 @@ Public Class DataSalesUsersTests
     End Sub
 
     <Fact>
-    Public Sub LabelsFilesAndTheWorkstationLimit()
+    Public Sub LabelsTheirPrintsPhotosAndFileData()
         Using Context.OpenBrivorioDB()
             Dim p = T.NewProduit()
             For Each v In {(CByte(1), False, True), (CByte(0), True, False), (CByte(2), True, True)}

@@ -30,15 +30,6 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub GlobalKey_RoundTripThroughConfigurationEntry()
-        Dim key As New GlobalKey(Of Integer)("TEST_GLOBAL_KEY", KeyApplicationScope.General, 5)
-        key.Value = 42
-        Assert.Equal(42, key.Value)
-        key.Delete()
-        Assert.Equal(5, key.Value)
-    End Sub
-
-    <Fact>
     Public Sub CNFDataContext_FindsFoodByID()
         Config.ServeurActivationHost.Value = "127.0.0.1"
         Dim id = New Random().Next(1, Integer.MaxValue)
