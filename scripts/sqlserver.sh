@@ -1,9 +1,10 @@
 #!/usr/bin/env bash
 # Starts the SQL Server stand-in (stubs/SqlServerStub) in the foreground: instance BRIVORIO, reached as
-# 127.0.0.1\BRIVORIO or <hostname>\BRIVORIO (SQL Server Browser on UDP 1434), TCP 127.0.0.1:1433, and 1202 for the
-# CNF database. Data in $SQL_DATA (default .run/sqlserver); the installer's schema (001_Installateur/src/sql) is loaded
-# on the first start. Logins: $SQL_SYSADMIN (default sa:Brivorio-Sa1, a sysadmin), $SQL_LOGIN (default
-# caissier:Caissier1, not a sysadmin) and guest (no password, for CNF).
+# 127.0.0.1\BRIVORIO (SQL Server Browser on UDP 1434; Mono resolves the machine's name to its network interface, which
+# the stand-in does not listen on), TCP 127.0.0.1:1433, and 1202 for the CNF database. Data in $SQL_DATA (default
+# .run/sqlserver); the installer's schema (001_Installateur/src/sql) is loaded on the first start.
+# Logins: $SQL_SYSADMIN (default sa:Brivorio-Sa1, a sysadmin), $SQL_LOGIN (default caissier:Caissier1, not a sysadmin)
+# and guest (no password, for CNF).
 set -euo pipefail
 cd "$(dirname "$0")/.."
 DATA=${SQL_DATA:-$PWD/.run/sqlserver}
