@@ -429,8 +429,10 @@ Class Conn
         For k = 1 To t.Count - 2
             If t(k).U = "AS" AndAlso t(k - 1).K = "q"c Then aliases(t(k + 1).T & ".") = t(k - 1).T
         Next
+        Dim known As String
         For k = 1 To t.Count - 2
-            If t(k).U = "AS" AndAlso t(k - 1).K = "q"c AndAlso ColumnType(t, k - 1, aliases) IsNot Nothing Then aliases(t(k + 1).T) = ColumnType(t, k - 1, aliases)
+            known = If(t(k).U = "AS" AndAlso t(k - 1).K = "q"c, ColumnType(t, k - 1, aliases), Nothing)
+            If known IsNot Nothing Then aliases(t(k + 1).T) = known
         Next
         Dim res As New List(Of String)
         For Each item In SplitArgs(t, i, e)
@@ -456,10 +458,9 @@ Class Conn
         End Select
         If inAggregate AndAlso item.Count > 0 AndAlso item.All(Function(x) x.K = "q"c OrElse x.K = "i"c OrElse x.T = ".") Then Return If(aliases.TryGetValue(item.Last().T, known), known, ColumnType(item, item.Count - 1, aliases))
         ' Arithmetic over decimal columns (and integer ones) is decimal, by SQL Server's type precedence.
+        If Not item.Any(Function(x) x.K = "o"c AndAlso "+-*/%".Contains(x.T)) OrElse item.Any(Function(x) {"CASE", "CAST", "CONVERT"}.Contains(x.U)) Then Return Nothing
         Dim kinds = Enumerable.Range(0, item.Count).Select(Function(k) TypeInfo(ColumnType(item, k, aliases))?.Kind).Where(Function(k) k IsNot Nothing).ToList()
-        If item.Any(Function(x) x.K = "o"c AndAlso "+-*/%".Contains(x.T)) AndAlso Not item.Any(Function(x) {"CASE", "CAST", "CONVERT"}.Contains(x.U)) AndAlso
-            kinds.Contains("decimal") AndAlso kinds.All(Function(k) k = "decimal" OrElse k.EndsWith("int")) Then Return "decimal(38,10)"
-        Return Nothing
+        Return If(kinds.Contains("decimal") AndAlso kinds.All(Function(k) k = "decimal" OrElse k.EndsWith("int")), "decimal(38,10)", Nothing)
     End Function
 
     ''' <summary>The declared type of the column named at index k: its table's ([t0].[Ventes]) where it is qualified by a table alias, else its name's.</summary>

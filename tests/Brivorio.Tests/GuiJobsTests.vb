@@ -26,8 +26,8 @@ Public Class GuiJobsTests
         Return f
     End Function
 
-    Private Shared Sub WaitFor(condition As Func(Of Boolean))
-        Dim until = Date.Now.AddSeconds(10)
+    Friend Shared Sub WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 10)
+        Dim until = Date.Now.AddSeconds(seconds)
         While Not condition() AndAlso Date.Now < until
             WinForms.DoEvents()
             Threading.Thread.Sleep(20)

@@ -84,10 +84,7 @@ Public Class InstallateurTests
             panel.UserIdTextBox.Text = builder.UserID
             panel.PasswordTextBox.Text = builder.Password
             panel.ConnecterButton.PerformClick()
-            Dim timeout = Date.Now.AddSeconds(30)
-            While panel.ConnectionMessage.Text = "" AndAlso Date.Now < timeout
-                Application.DoEvents()
-            End While
+            GuiJobsTests.WaitFor(Function() panel.ConnectionMessage.Text <> "", 30)
             Assert.Equal(message, panel.ConnectionMessage.Text)
             Assert.Equal(message.StartsWith("Succès"), wizard.NextButton.Enabled)
         End Using
@@ -222,10 +219,7 @@ Public Class InstallateurTests
         ' The worker reports its end to the thread that started it, through that thread's message loop.
         Using ui As New LoopContext(), wizard As New Wizard With {.First = New Installation(Installation.Type.InstallLanceur)}
             wizard.Show()
-            Dim timeout = Date.Now.AddSeconds(30)
-            While Not TypeOf wizard.CurrentPanel Is InstallError AndAlso Date.Now < timeout
-                Application.DoEvents()
-            End While
+            GuiJobsTests.WaitFor(Function() TypeOf wizard.CurrentPanel Is InstallError, 30)
             Assert.IsType(Of InstallError)(wizard.CurrentPanel)
         End Using
     End Sub

@@ -176,9 +176,10 @@ Namespace TaskScheduler
         Public Overrides Function GetNextExecutionTime(now As Date) As Date
             ' AddMonths from January clamps to the month's last day, so a 31st becomes the 30th in
             ' a 30-day month.
-            Dim nextTime = New Date(now.Year, 1, DayOfMonth).AddMonths(now.Month - 1) + TimeOfDay
+            Dim january = New Date(now.Year, 1, DayOfMonth) + TimeOfDay
+            Dim nextTime = january.AddMonths(now.Month - 1)
             If nextTime <= now Then
-                nextTime = New Date(now.Year, 1, DayOfMonth).AddMonths(now.Month) + TimeOfDay
+                nextTime = january.AddMonths(now.Month)
             End If
             Return nextTime
         End Function
