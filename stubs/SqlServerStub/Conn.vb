@@ -491,7 +491,7 @@ Class Conn
         Dim sb As New StringBuilder, i = a, depth = 0
         Dim limits As New List(Of Tuple(Of Integer, String))
         Dim emit = Sub(s As String) sb.Append(s).Append(" "c)
-        Dim known As String = Nothing
+        Dim known As String = Nothing, collateAt As New HashSet(Of Integer) ' closing parentheses of text functions
         Dim isText = Function(k As Integer) k >= a AndAlso k < b AndAlso (t(k).K = "s"c AndAlso Not t(k).T.StartsWith("x") OrElse
             t(k).K = "v"c AndAlso vars IsNot Nothing AndAlso vars.ContainsKey(t(k).T) AndAlso TypeOf vars(t(k).T) Is String OrElse
             (t(k).K = "q"c OrElse t(k).K = "i"c) AndAlso (k + 1 >= b OrElse t(k + 1).T <> ".") AndAlso ColumnTypes.TryGetValue(t(k).T, known) AndAlso TypeInfo(known)?.Kind?.EndsWith("char") OrElse
@@ -513,6 +513,8 @@ Class Conn
                 i = chain.Item2 : Continue While
             End If
             Dim skipParens = nx = "(" AndAlso i + 2 < b AndAlso t(i + 2).T = ")"
+            ' SQLite gives a function's result no collation, SQL Server its database's: text functions get it explicitly.
+            If tk.K = "i"c AndAlso nx = "(" AndAlso {"LTRIM", "RTRIM", "UPPER", "LOWER", "SUBSTRING", "REPLACE", "LEFT", "RIGHT", "ISNULL", "COALESCE"}.Contains(u) Then collateAt.Add(Closing(t, i + 1))
             Select Case If(tk.K = "i"c OrElse tk.K = "v"c, tk.T.ToUpperInvariant(), "")
                 Case "SELECT"
                     emit("SELECT")
@@ -568,6 +570,7 @@ Class Conn
                         depth -= 1
                     End If
                     emit(If(tk.T = "+" AndAlso (isText(i - 1) OrElse rightText(i + 1)), "||", tk.Text()))
+                    If collateAt.Contains(i) Then emit("COLLATE SQL_Latin1_General_CP1_CI_AS")
             End Select
             i += 1
         End While

@@ -13,12 +13,14 @@ Public Class DataStatsNutritionTests
     Public Sub CategoryStatisticsAccumulateByMonth()
         Dim n = Guid.NewGuid().ToString("N").Substring(0, 6)
         Using Context.OpenBrivorioDB()
-            For Each r In {("Conserves " & n, "Pâtes", #1/5/2026#, 4D), ("Conserves " & n, "Pâtes", #1/20/2026#, 6D), ("Céréales " & n, "Noix", #2/3/2026#, 10D)}
+            For Each r In {("Conserves " & n, "Pâtes", #1/5/2026#, 4D, "Zèbre "), ("Conserves " & n, "Pâtes", #1/20/2026#, 6D, " abricot "), ("Céréales " & n, "Noix", #2/3/2026#, 10D, "Érable ")}
                 BrivorioDB.ExecuteCommand("INSERT INTO dramefenBI.dbo.Stats_InvTransaction VALUES ({0}, {1}, '', 'P', {2}, 1, 0, 'A1', 1, {3}, '', 'Éco', 1, 1, 1, 'g', '', {4}, '', '', '', 1, 'Perte')",
                                           Guid.NewGuid(), r.Item3, r.Item4, r.Item1, r.Item2) ' no key mapped
-                BrivorioDB.ExecuteCommand("INSERT INTO dramefenBI.dbo.Stats_Produit VALUES ({0}, {1}, '', 'P', '', {2}, 1, 0, 0, 0, 0, 'A1', 1, {3}, '', 'Éco', 1, 1, 1, 'g', '', 0, 0, 0, 0, 0, 1, {4}, '', '', '')",
-                                          Guid.NewGuid(), r.Item3, r.Item4, r.Item1, r.Item2)
+                BrivorioDB.ExecuteCommand("INSERT INTO dramefenBI.dbo.Stats_Produit VALUES ({0}, {1}, '', 'P', '', {2}, 1, 0, 0, 0, 0, 'A1', 1, {3}, '', {5}, 1, 1, 1, 'g', '', 0, 0, 0, 0, 0, 1, {4}, '', '', '')",
+                                          Guid.NewGuid(), r.Item3, r.Item4, r.Item1, r.Item2, r.Item5 & n)
             Next
+            ' The brands, trimmed, in SQL Server's order.
+            Assert.Equal({"abricot " & n, "Érable " & n, "Zèbre " & n}, New El(GetType(Stats_Produit), El.Marques).Expand().Select(Function(e) e.Name).Where(Function(m) m.EndsWith(n)))
             Dim top As New El(GetType(Stats_InvTransaction), El.Catégories) With {.YProperty = YProperty.Stats_InvTransaction_Montant}
             Dim cats = top.Expand().Where(Function(e) e.Name.EndsWith(n)).ToList()
             Assert.Equal({"Céréales " & n, "Conserves " & n}, cats.Select(Function(e) e.Name)) ' as SQL Server's collation orders them
