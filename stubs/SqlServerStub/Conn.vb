@@ -558,7 +558,7 @@ Class Conn
                         emit(CastTo(String.Concat(t.Skip(asIdx + 1).Take(close - asIdx - 1).Select(Function(x) x.T)), Translate(t, i + 2, asIdx, vars, sameDb)))
                     End If
                     i = close
-                Case "COLLATE" : emit("COLLATE SQL_Latin1_General_CP1_CI_AS") : i += 1
+                Case "COLLATE" : emit(CollateCiAs.Clause) : i += 1
                 Case "WITH"
                     If nx = "(" AndAlso {"NOLOCK", "UPDLOCK", "ROWLOCK", "HOLDLOCK", "READPAST", "TABLOCK"}.Contains(t(i + 2).U) Then i = Closing(t, i + 1) Else emit(tk.T)
                 Case Else
@@ -570,7 +570,7 @@ Class Conn
                         depth -= 1
                     End If
                     emit(If(tk.T = "+" AndAlso (isText(i - 1) OrElse rightText(i + 1)), "||", tk.Text()))
-                    If collateAt.Contains(i) Then emit("COLLATE SQL_Latin1_General_CP1_CI_AS")
+                    If collateAt.Contains(i) Then emit(CollateCiAs.Clause)
             End Select
             i += 1
         End While
@@ -598,7 +598,7 @@ Class Conn
         End If
         ' Decimal types take REAL affinity (NUMERIC would keep whole numbers as integers, divided as integers).
         sb.Append(Regex.Replace(Regex.Replace(type, "\(max\)", ""), "^(decimal|numeric|money|smallmoney)", "real $1"))
-        If Regex.IsMatch(type, "char|text|sysname|uniqueidentifier|xml") Then sb.Append(" COLLATE SQL_Latin1_General_CP1_CI_AS")
+        If Regex.IsMatch(type, "char|text|sysname|uniqueidentifier|xml") Then sb.Append(" " & CollateCiAs.Clause)
         While j < d.Count
             Select Case d(j).U
                 Case "NOT" : sb.Append(" NOT NULL") : j += 2

@@ -186,6 +186,8 @@ End Class
 ''' <summary>SQL_Latin1_General_CP1_CI_AS: case-insensitive, accented letters sorted with their base letter.</summary>
 <SqliteFunction(Name:="SQL_Latin1_General_CP1_CI_AS", FuncType:=FunctionType.Collation)>
 Class CollateCiAs : Inherits SqliteFunction
+    ''' <summary>The clause that gives a column or an expression this collation.</summary>
+    Public Const Clause As String = "COLLATE SQL_Latin1_General_CP1_CI_AS"
     Public Overrides Function Compare(a As String, b As String) As Integer
         Return Globalization.CultureInfo.InvariantCulture.CompareInfo.Compare(a, b, Globalization.CompareOptions.IgnoreCase)
     End Function
