@@ -17,12 +17,13 @@ Module Main
 
     Private Function LoadAssemblyFromResources(sender As Object, args As ResolveEventArgs) As Assembly
         Dim assemblySimpleName = "[Embedded]" + New AssemblyName(args.Name).Name
-        Dim assemblyStream As Stream = Assembly.GetExecutingAssembly.GetManifestResourceStream(assemblySimpleName)
-        If Not assemblyStream Is Nothing Then
-            Dim bytes(CInt(assemblyStream.Length - 1)) As Byte
-            assemblyStream.Read(bytes, 0, CInt(assemblyStream.Length))
-            Return Assembly.Load(bytes)
-        End If
+        Using assemblyStream As Stream = Assembly.GetExecutingAssembly.GetManifestResourceStream(assemblySimpleName)
+            If Not assemblyStream Is Nothing Then
+                Dim bytes(CInt(assemblyStream.Length - 1)) As Byte
+                assemblyStream.Read(bytes, 0, CInt(assemblyStream.Length))
+                Return Assembly.Load(bytes)
+            End If
+        End Using
 
         Return Nothing
     End Function
