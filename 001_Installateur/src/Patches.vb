@@ -12,16 +12,20 @@ Module Patches
 
         If oldFilePath.Exists Then
             Dim backups = StringUtil.DeserializeXml(Of List(Of Backup))(oldFilePath)
+            Dim allSaved = True
 
             For Each backup In backups
                 Try
                     backup.SaveMetadata()
                 Catch ex As Exception
                     Log.Warning(ex)
+                    allSaved = False
                 End Try
             Next
 
-            oldFilePath.Delete()
+            If allSaved Then
+                oldFilePath.Delete()
+            End If
         End If
     End Sub
 
