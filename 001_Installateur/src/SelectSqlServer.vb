@@ -105,8 +105,10 @@ Public Class SelectSqlServer
         Try
             Await TestConnection(connectionString)
 
-            ConnectionMessage.Text = "Succès de la connexion! Cliquez sur Suivant."
-            Assistant.NextButton.Enabled = True
+            If String.Equals(connectionString, GetConnectionString()) Then
+                ConnectionMessage.Text = "Succès de la connexion! Cliquez sur Suivant."
+                Assistant.NextButton.Enabled = True
+            End If
 
         Catch ex As Exception
             ConnectionMessage.Text = "Erreur: " + ex.Message
