@@ -66,12 +66,13 @@ Public Class ServeurCentral
     End Sub
 
     Private Sub ScanButton_Click(sender As Object, e As EventArgs) Handles ScanButton.Click
-        Dim scanDialog As New ScanNetworkForCentralServerDialog()
-        ' A dialog result of Nothing leaves the host unchanged; a found host is tested at once.
-        If scanDialog.ShowDialog() = DialogResult.OK AndAlso scanDialog.GetResult(Of String)() IsNot Nothing Then
-            HostTextBox.Text = scanDialog.GetResult(Of String)()
-            ConnecterButton_Click()
-        End If
+        Using scanDialog As New ScanNetworkForCentralServerDialog()
+            ' A dialog result of Nothing leaves the host unchanged; a found host is tested at once.
+            If scanDialog.ShowDialog() = DialogResult.OK AndAlso scanDialog.GetResult(Of String)() IsNot Nothing Then
+                HostTextBox.Text = scanDialog.GetResult(Of String)()
+                ConnecterButton_Click()
+            End If
+        End Using
     End Sub
 
     ''' <summary>
