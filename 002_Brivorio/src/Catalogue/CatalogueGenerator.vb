@@ -148,8 +148,8 @@ Public Class CatalogueGenerator
     End Sub
 
     Sub ExportCrystalReport(fileName As String)
-        ' Errors are shown in a message box, not rethrown, so the caller goes on to read whatever
-        ' file is at this path.
+        ' Errors are shown in a message box and then rethrown, so the caller does not go on to
+        ' read whatever file is at this path.
         Try
             Dim rDOpt As New DiskFileDestinationOptions()
             Dim rfOpt As New PdfRtfWordFormatOptions()
@@ -163,6 +163,7 @@ Public Class CatalogueGenerator
             MyRpt.Export()
         Catch ex As Exception
             MsgBox(ex.ToString)
+            Throw
         End Try
     End Sub
 
