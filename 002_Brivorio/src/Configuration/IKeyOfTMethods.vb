@@ -9,7 +9,10 @@ Public Module IKeyOfTMethods
     <Runtime.CompilerServices.Extension>
     Public Function TryGetValueOrDefault(Of T)(key As IKey(Of T), Optional ByRef ex As Exception = Nothing) As T
         ' The key's own DefaultValue is the fallback. The cast throws if DefaultValue is not a T.
-        Return TryGetValueOrDefault(Of T)(key, DirectCast(key.DefaultValue, T), ex)
+        ' A missing DefaultValue falls back to the type's default.
+        Dim fallback As T = Nothing
+        If key.DefaultValue IsNot Nothing Then fallback = DirectCast(key.DefaultValue, T)
+        Return TryGetValueOrDefault(Of T)(key, fallback, ex)
     End Function
 
     ''' <summary>
