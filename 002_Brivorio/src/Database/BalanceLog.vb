@@ -1,22 +1,22 @@
 Namespace Database
 
   ''' <summary>
-  ''' BalanceLog declares no primary key column; every other mapping is by the column name in the
-  ''' Name argument.
+  ''' BalanceLog declares all of its columns together as the primary key; every other mapping
+  ''' is by the column name in the Name argument.
   ''' </summary>
   <System.Data.Linq.Mapping.Table(Name:="dramefen.dbo.BalanceLog")>
   Public Class BalanceLog
 
-    <System.Data.Linq.Mapping.Column(Name:="FK_BalanceID", Storage:="_FK_BalanceID", CanBeNull:=False)>
+    <System.Data.Linq.Mapping.Column(Name:="FK_BalanceID", Storage:="_FK_BalanceID", CanBeNull:=False, IsPrimaryKey:=True)>
       Public Property FK_BalanceID As Guid
 
-    <System.Data.Linq.Mapping.Column(Name:="Operateur", CanBeNull:=False, Storage:="_Operateur"), System.ComponentModel.DataAnnotations.DisplayFormat(ConvertEmptyStringToNull:=False)>
+    <System.Data.Linq.Mapping.Column(Name:="Operateur", CanBeNull:=False, Storage:="_Operateur", IsPrimaryKey:=True), System.ComponentModel.DataAnnotations.DisplayFormat(ConvertEmptyStringToNull:=False)>
       Public Property Operateur As String
 
-    <System.Data.Linq.Mapping.Column(Name:="Statut", Storage:="_Statut", CanBeNull:=False)>
+    <System.Data.Linq.Mapping.Column(Name:="Statut", Storage:="_Statut", CanBeNull:=False, IsPrimaryKey:=True)>
       Public Property Statut As Byte
 
-    <System.Data.Linq.Mapping.Column(Name:="DateCreation", Storage:="_DateCreation", CanBeNull:=False)>
+    <System.Data.Linq.Mapping.Column(Name:="DateCreation", Storage:="_DateCreation", CanBeNull:=False, IsPrimaryKey:=True)>
       Public Property DateCreation As Date = SqlTypes.SqlDateTime.MinValue.Value
 
     Public Shared ReadOnly Property Table As System.Data.Linq.Table(Of BalanceLog)
