@@ -7,7 +7,7 @@ Namespace Database
     ''' Storage names the auto-property's hidden backing field, _Numero; renaming the property means
     ''' renaming Storage too.
     ''' </summary>
-    <System.Data.Linq.Mapping.Column(Name:="Numero", Storage:="_Numero", CanBeNull:=True), System.ComponentModel.DataAnnotations.DisplayFormat(ConvertEmptyStringToNull:=False)>
+    <System.Data.Linq.Mapping.Column(Name:="Numero", Storage:="_Numero", CanBeNull:=True, IsPrimaryKey:=True), System.ComponentModel.DataAnnotations.DisplayFormat(ConvertEmptyStringToNull:=False)>
       Public Property Numero As String
 
     Public Shared ReadOnly Property Table As System.Data.Linq.Table(Of Boites)
