@@ -100,12 +100,14 @@ Partial Public Class BrivorioDataContext
 	Private Shared Function GetStack() As Global.System.Collections.Generic.Stack(Of BrivorioDataContext)
 		Dim result As Global.System.Collections.Generic.Stack(Of BrivorioDataContext)
 		Dim threadId As Integer = Thread.CurrentThread.ManagedThreadId
-		If Map.ContainsKey(threadId) Then
-			result = Map(threadId)
-		Else
-			Map.Add(threadId, New Global.System.Collections.Generic.Stack(Of BrivorioDataContext)())
-			result = GetStack()
-		End If
+		SyncLock Map
+			If Map.ContainsKey(threadId) Then
+				result = Map(threadId)
+			Else
+				Map.Add(threadId, New Global.System.Collections.Generic.Stack(Of BrivorioDataContext)())
+				result = GetStack()
+			End If
+		End SyncLock
 		Return result
 	End Function
 	
