@@ -132,9 +132,10 @@ Namespace Database
             CommandeWebItemID = Guid.NewGuid
             FK_CommandeWebID = commandeWebID
             ' Next position is the highest Ordre already stored for this order plus one, and 1 for
-            ' an order with no lines. The query reads the database, so lines still waiting for
-            ' SubmitChanges are not counted.
-            Ordre = (From i In Table Where i.FK_CommandeWebID = commandeWebID Select i.Ordre).AsEnumerable.DefaultIfEmpty.Max() + 1
+            ' an order with no lines. Lines still waiting for SubmitChanges on the shared context
+            ' are counted as well.
+            Dim ordreEnAttente As Integer = Table.Context.GetChangeSet().Inserts.OfType(Of CommandeWebItem)().Where(Function(i) i.FK_CommandeWebID = commandeWebID).Select(Function(i) i.Ordre).DefaultIfEmpty.Max()
+            Ordre = Math.Max((From i In Table Where i.FK_CommandeWebID = commandeWebID Select i.Ordre).AsEnumerable.DefaultIfEmpty.Max(), ordreEnAttente) + 1
             With p
                 CodeBarres = p.Numero
                 FK_ProduitID = p.ProduitID
