@@ -6,7 +6,7 @@ Imports System.Web
 
 Namespace Database
 ''' <summary>
-''' No column carries IsPrimaryKey, so this class has no GetBy lookup, and rows are read by querying
+''' boxModel carries IsPrimaryKey, but this class has no GetBy lookup, and rows are read by querying
 ''' Table directly.
 ''' </summary>
 <Global.System.Data.Linq.Mapping.Table(Name:="dramefen.dbo.CommandeWebConfigBoite")> _
@@ -35,7 +35,7 @@ Public Class CommandeWebConfigBoite
     ''' <summary>
     ''' boxModel is non-null. Binding keeps an empty entry as "" rather than Nothing.
     ''' </summary>
-    <Global.System.Data.Linq.Mapping.ColumnAttribute(Name:="boxModel", Storage:="_boxModel", CanBeNull:=False), DisplayFormat(ConvertEmptyStringToNull:=False)> _
+    <Global.System.Data.Linq.Mapping.ColumnAttribute(Name:="boxModel", Storage:="_boxModel", CanBeNull:=False, IsPrimaryKey:=True), DisplayFormat(ConvertEmptyStringToNull:=False)> _
     Public Property boxModel() As String
         Get
             Return Me._boxModel
