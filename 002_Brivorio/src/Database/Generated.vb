@@ -416,8 +416,8 @@ Namespace Database
 #Region " Messages_ToProcess_temp - Table messages_ToProcess_temp "
 
     ''' <summary>
-    ''' Staging copy of Messages_ToProcess with the same columns. No column here is marked as
-    ''' primary key, so this class offers no lookup by key.
+    ''' Staging copy of Messages_ToProcess with the same columns. Only RowID is marked as
+    ''' primary key, so this class offers no lookup by MessageID.
     ''' </summary>
     <Table(Name:="dramefen.dbo.Messages_ToProcess_temp")>
     Public Class [Messages_ToProcess_temp]
@@ -485,7 +485,7 @@ Namespace Database
             End Set
         End Property
 
-        <Column(Name:="RowID", Storage:="_RowID", IsDbGenerated:=True, CanBeNull:=False)>
+        <Column(Name:="RowID", Storage:="_RowID", IsPrimaryKey:=True, IsDbGenerated:=True, CanBeNull:=False)>
         Public Property RowID As Int64
             Get
                 Return _RowID
