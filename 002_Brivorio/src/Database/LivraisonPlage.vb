@@ -14,7 +14,7 @@ Public Class LivraisonPlage
 
 #Region "JourSem"
 
-	<Column(Storage:="_JourSem", Name:="JourSem", CanBeNull:=False), DisplayFormat(ConvertEmptyStringToNull:=False)>
+	<Column(Storage:="_JourSem", Name:="JourSem", CanBeNull:=False, IsPrimaryKey:=True), DisplayFormat(ConvertEmptyStringToNull:=False)>
 	Public Property JourSem As String
 		Get
 			JourSem = _JourSem
@@ -31,7 +31,7 @@ Public Class LivraisonPlage
 
 #Region "HeureDebut"
 
-	<Column(Storage:="_HeureDebut", Name:="HeureDebut", CanBeNull:=False)>
+	<Column(Storage:="_HeureDebut", Name:="HeureDebut", CanBeNull:=False, IsPrimaryKey:=True)>
 	Public Property HeureDebut As Integer
 		Get
 			HeureDebut = _HeureDebut
@@ -48,7 +48,7 @@ Public Class LivraisonPlage
 
 #Region "HeureFin"
 
-	<Column(Storage:="_HeureFin", Name:="HeureFin", CanBeNull:=False)>
+	<Column(Storage:="_HeureFin", Name:="HeureFin", CanBeNull:=False, IsPrimaryKey:=True)>
 	Public Property HeureFin As Integer
 		Get
 			HeureFin = _HeureFin
