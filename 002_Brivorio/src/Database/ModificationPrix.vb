@@ -4,8 +4,8 @@ Imports System.Data.SqlTypes
 
 Namespace Database
 ''' <summary>
-''' Maps price-change rows. No column here is marked IsPrimaryKey, so LINQ to SQL has no key to
-''' identify a particular row by.
+''' Maps price-change rows. ProduitID and DateModification are marked IsPrimaryKey, so LINQ to SQL
+''' identifies a particular row by them together.
 ''' </summary>
 <Table(Name:="dramefen.dbo.ModificationPrix")>
 Public Class ModificationPrix
@@ -16,7 +16,7 @@ Public Class ModificationPrix
     DateModification = CType(SqlDateTime.MinValue, Date)
   End Sub
 
-  <Column(Name:="ProduitID", Storage:="_ProduitID", CanBeNull:=False)>
+  <Column(Name:="ProduitID", Storage:="_ProduitID", CanBeNull:=False, IsPrimaryKey:=True)>
   Public Property ProduitID As Guid
 
   <Column(Name:="FK_UtilisateurID", Storage:="_FK_UtilisateurID", CanBeNull:=True)>
@@ -67,7 +67,7 @@ Public Class ModificationPrix
   <Column(Name:="FK_LocalisationID", Storage:="_FK_LocalisationID", CanBeNull:=True)>
   Public Property FK_LocalisationID As Integer?
 
-  <Column(Name:="DateModification", Storage:="_DateModification", CanBeNull:=False)>
+  <Column(Name:="DateModification", Storage:="_DateModification", CanBeNull:=False, IsPrimaryKey:=True)>
   Public Property DateModification As Date
 
   Public Shared ReadOnly Property Table As Table(Of ModificationPrix)
