@@ -4,13 +4,12 @@ Imports System.Data.Linq.Mapping
 Imports System.ComponentModel.DataAnnotations
 Namespace Database
 ''' <summary>
-''' No column is marked as primary key, so unlike the other tables there is no key lookup; rows are
-''' found by querying Table.
+''' CodeCarte is marked as primary key; rows are found by querying Table.
 ''' </summary>
 <Table(Name:="dramefen.dbo.TypeCartes")> _
 Public Class TypeCartes
 
-    <Column(Name:="CodeCarte", Storage:="_CodeCarte", CanBeNull:=false)> _
+    <Column(Name:="CodeCarte", Storage:="_CodeCarte", CanBeNull:=false, IsPrimaryKey:=True)> _
     <DisplayFormat(ConvertEmptyStringToNull:=False)> _
     Public Property CodeCarte() As String
     <Column(Name:="NomCarte", Storage:="_NomCarte", CanBeNull:=true)> _
