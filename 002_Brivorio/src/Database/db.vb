@@ -76,7 +76,7 @@ Namespace Database
     End Class
 
     ''' <summary>
-    ''' No column here is marked as primary key, so the mapping does not make the pair of service
+    ''' The service and JourSem columns form the key, so the mapping makes the pair of service
     ''' and JourSem unique.
     ''' </summary>
     <Table(Name:="les3piliers.dbo.LivraisonServiceDispo")> _
@@ -93,7 +93,7 @@ Namespace Database
         ''' </summary>
         Private _MinuteMax As Nullable(Of Integer)
 
-        <Column(Name:="FK_CommandeWebServiceLivraisonID", Storage:="_FK_CommandeWebServiceLivraisonID", CanBeNull:=False)> _
+        <Column(Name:="FK_CommandeWebServiceLivraisonID", Storage:="_FK_CommandeWebServiceLivraisonID", IsPrimaryKey:=True, CanBeNull:=False)> _
         Public Property FK_CommandeWebServiceLivraisonID() As Guid
             Get
                 Return _FK_CommandeWebServiceLivraisonID
@@ -103,7 +103,7 @@ Namespace Database
             End Set
         End Property
 
-        <Column(Name:="JourSem", Storage:="_JourSem", CanBeNull:=False)> _
+        <Column(Name:="JourSem", Storage:="_JourSem", IsPrimaryKey:=True, CanBeNull:=False)> _
         <DisplayFormat(ConvertEmptyStringToNull:=False)> _
         Public Property JourSem() As String
             Get
