@@ -168,7 +168,12 @@ Namespace Hardware
                 ' Reached only after an interrupt.
                 capture.Release()
                 Resource.Reset()
+            Else
+                ' The device did not open, so the claim is given back and capture reads as disabled.
+                If captureThread Is Thread.CurrentThread Then captureThread = Nothing
+                Resource.Reset()
             End If
+            mat.Dispose()
         End Sub
 
         Sub Start()
@@ -179,7 +184,11 @@ Namespace Hardware
         End Sub
 
         Sub Dispose() Implements IDisposable.Dispose
+            Dim runningThread = captureThread
             Enabled = False
+            If runningThread IsNot Nothing AndAlso runningThread IsNot Thread.CurrentThread Then runningThread.Join()
+            capture.Dispose()
+            _CurrentFrame?.Dispose()
             Resource.Dispose()
             GC.SuppressFinalize(Me)
         End Sub
