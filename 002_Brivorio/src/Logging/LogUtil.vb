@@ -80,7 +80,7 @@ Public Module LogUtil
         msg.AppendLine(e.Exception.GetType().Name() & ": " & e.Exception.Message)
         msg.AppendLine()
         msg.AppendLine("Fermer l'application?")
-        Dim rep = MsgBox(msg.ToString(), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question)
+        Dim rep = MsgBox(msg.ToString(), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical)
         Log.Debug("Selected " & rep.ToString())
         ' Yes exits with code 1. No lets the application keep running.
         If (rep = MsgBoxResult.Yes) Then
