@@ -26,7 +26,8 @@ Public Module DtoConversion
             .CueilletteMagasin = source.CueilletteMagasin,
             .Commentaire = source.Commentaire,
             .MessageLivreur = source.MessageLivreur,
-            .Pourboire = source.Pourboire
+            .Pourboire = source.Pourboire,
+            .ChargerCompte = source.ChargerCompte
         }
     End Function
 
@@ -50,6 +51,7 @@ Public Module DtoConversion
         source.Commentaire = dto.Commentaire
         source.MessageLivreur = dto.MessageLivreur
         source.Pourboire = dto.Pourboire
+        source.ChargerCompte = dto.ChargerCompte
     End Sub
 
     <System.Runtime.CompilerServices.Extension>
