@@ -11,7 +11,7 @@ Partial Public Class ServeurCentralClient
             ' The whole body is buffered in memory before the certificate is built from its bytes.
             Dim ms As New MemoryStream()
             Await stream.CopyToAsync(ms)
-            Return New X509Certificate(ms.GetBuffer())
+            Return New X509Certificate(ms.ToArray())
         End Using
     End Function
 
