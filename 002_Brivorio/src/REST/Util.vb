@@ -123,9 +123,14 @@ Namespace REST
             ' Downloading to a temporary file means the target is replaced only after the whole
             ' body has been copied.
             Dim partialFile As New FileInfo(Path.GetTempFileName())
-            Using tempStream As FileStream = partialFile.Create
-                Await GetAsyncToStream(client, query, tempStream, progress)
-            End Using
+            Try
+                Using tempStream As FileStream = partialFile.Create
+                    Await GetAsyncToStream(client, query, tempStream, progress)
+                End Using
+            Catch
+                partialFile.Delete()
+                Throw
+            End Try
             ' Refresh so Exists reflects the disk now rather than when the FileInfo was created.
             file.Refresh()
             file.Directory.Create()
