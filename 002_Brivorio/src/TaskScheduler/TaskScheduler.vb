@@ -26,7 +26,10 @@ Public Class TaskScheduler
     End Sub
 
     Public Sub AddTask(task As ITask)
-        Tasks.Add(New TaskDateTuple(task, GetNextExecutionTime(task, DateTime.Now)))
+        Dim entry As New TaskDateTuple(task, GetNextExecutionTime(task, DateTime.Now))
+        SyncLock Tasks
+            Tasks.Add(entry)
+        End SyncLock
     End Sub
 
     Private Function GetNextExecutionTime(task As ITask, now As Date) As Date
@@ -42,11 +45,15 @@ Public Class TaskScheduler
     Public Function RemoveTask(task As ITask) As Boolean
         ' Matches by reference and removes every entry for that task. Returns True if any were
         ' removed.
-        Return Tasks.RemoveAll(Function(t) t.Task Is task) > 0
+        SyncLock Tasks
+            Return Tasks.RemoveAll(Function(t) t.Task Is task) > 0
+        End SyncLock
     End Function
 
     Public Sub ClearTasks()
-        Tasks.Clear()
+        SyncLock Tasks
+            Tasks.Clear()
+        End SyncLock
     End Sub
 
     Public Overloads Sub Start()
@@ -61,12 +68,14 @@ Public Class TaskScheduler
 
         ' Due tasks are collected first, so a Run that adds or removes tasks does not change Tasks
         ' during this loop.
-        For Each t In Tasks
-            If t.NextDate <= d Then
-                list.Add(t.Task)
-            End If
-            t.NextDate = GetNextExecutionTime(t.Task, d)
-        Next
+        SyncLock Tasks
+            For Each t In Tasks
+                If t.NextDate <= d Then
+                    list.Add(t.Task)
+                End If
+                t.NextDate = GetNextExecutionTime(t.Task, d)
+            Next
+        End SyncLock
 
         For Each t In list
             Try
