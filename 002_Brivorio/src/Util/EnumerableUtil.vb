@@ -52,7 +52,9 @@ Public Module EnumerableUtil
   <Extension()>
   Function IsEmpty(Of T)(ByVal source As IEnumerable(Of T)) As Boolean
     ' Advances a fresh enumerator once, so a lazy source produces at most its first item.
-    Return Not source.GetEnumerator().MoveNext
+    Using enumerator = source.GetEnumerator()
+      Return Not enumerator.MoveNext
+    End Using
   End Function
 
   <Extension()>
@@ -167,20 +169,21 @@ Public Module EnumerableUtil
 
   <Extension()>
   Iterator Function [Catch](Of T, E As Exception)(ByVal source As IEnumerable(Of T), ByVal handler As Action(Of E)) As IEnumerable(Of T)
-    Dim enumerator = source.GetEnumerator()
-    While True
-      Dim result As Boolean
-      Try
-        ' If MoveNext throws E, the handler runs and MoveNext is retried once; a second failure in
-        ' a row reaches the caller.
-        result = enumerator.MoveNext()
-      Catch ex As E
-        handler(ex)
-        result = enumerator.MoveNext()
-      End Try
-      If Not result Then Exit While
-      Yield enumerator.Current
-    End While
+    Using enumerator = source.GetEnumerator()
+      While True
+        Dim result As Boolean
+        Try
+          ' If MoveNext throws E, the handler runs and MoveNext is retried once; a second failure in
+          ' a row reaches the caller.
+          result = enumerator.MoveNext()
+        Catch ex As E
+          handler(ex)
+          result = enumerator.MoveNext()
+        End Try
+        If Not result Then Exit While
+        Yield enumerator.Current
+      End While
+    End Using
   End Function
 
   <Extension()>
