@@ -15,8 +15,8 @@ Public Module LauncherUtil
         Dim cs As String = AsyncUtil.AwaitSync(AddressOf ServeurCentralClient.I.GetConnectionString)
         Dim builder = New SqlConnectionStringBuilder(cs)
         Dim dataSource As String = builder.DataSource
-        Dim serverName As String = dataSource.Substring(dataSource.IndexOf("\"c) + 1)
-        builder.DataSource = Config.CentralServerHost.Value & "\" & serverName
+        Dim serverName As String = If(dataSource.IndexOf("\"c) >= 0, dataSource.Substring(dataSource.IndexOf("\"c) + 1), Nothing)
+        builder.DataSource = Config.CentralServerHost.Value & If(serverName Is Nothing, "", "\" & serverName)
         Return builder.ToString()
     End Function
     Public Sub CreateShortcut(targetDirectory As String)
