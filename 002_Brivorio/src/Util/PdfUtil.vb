@@ -92,6 +92,7 @@ Public Module PdfUtil
         Dim memStream As New System.IO.MemoryStream()
         ' PNG keeps the pixels lossless.
         image.Save(memStream, Imaging.ImageFormat.Png)
+        memStream.Position = 0
         Dim pdfImage = XImage.FromStream(memStream)
         ' Point size follows the image resolution. An image 960 px wide at 96 dpi gives a page 720
         ' pt wide.
