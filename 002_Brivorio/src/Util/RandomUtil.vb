@@ -43,7 +43,7 @@ Public Module RandomUtil
         Do
             Generator.GetBytes(buffer)
             value = System.BitConverter.ToInt32(buffer, 0) And Integer.MaxValue
-        Loop While value >= max * (Integer.MaxValue / max)
+        Loop While value >= max * (Integer.MaxValue \ max)
 
         Return value Mod max
     End Function
