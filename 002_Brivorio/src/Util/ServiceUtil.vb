@@ -55,17 +55,21 @@ Public Module ServiceUtil
         ' Because of &&, net start runs only after net stop succeeds. A failure makes cmd exit
         ' with a nonzero code, and that code is raised as an exception.
         LauncherUtil.SetArguments(cmdInfo, {"/c", String.Format("{0} && {1}", Util.GetCommandLine(stopInfo), Util.GetCommandLine(startInfo))})
-        Dim cmdExecution = Util.StartProcess(cmdInfo)
-        cmdExecution.WaitForExit()
-        If cmdExecution.ExitCode <> 0 Then
-            Throw New Exception(String.Format("{0} exited with code {1}", Util.GetCommandLine(cmdExecution.StartInfo), cmdExecution.ExitCode))
-        End If
+        Using cmdExecution = Util.StartProcess(cmdInfo)
+            cmdExecution.WaitForExit()
+            If cmdExecution.ExitCode <> 0 Then
+                Throw New Exception(String.Format("{0} exited with code {1}", Util.GetCommandLine(cmdExecution.StartInfo), cmdExecution.ExitCode))
+            End If
+        End Using
     End Sub
 
     Public Function GetImagePath(service As ServiceProcess.ServiceController) As String
         ' Reads the 64-bit registry view, so the service key is found even from a 32-bit process.
-        Dim registryRoot = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
-        Return registryRoot.OpenSubKey(String.Format("SYSTEM\CurrentControlSet\Services\{0}", service.ServiceName)).GetValue("ImagePath", String.Empty).ToString()
+        Using registryRoot = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
+            Using serviceKey = registryRoot.OpenSubKey(String.Format("SYSTEM\CurrentControlSet\Services\{0}", service.ServiceName))
+                Return serviceKey.GetValue("ImagePath", String.Empty).ToString()
+            End Using
+        End Using
     End Function
 End Module
 End Namespace
