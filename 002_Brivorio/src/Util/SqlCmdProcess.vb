@@ -70,12 +70,14 @@ Namespace Util
 
         Public Shared Sub RefreshPathEnvironmentVariable()
             ' Explanation: https://stackoverflow.com/a/4988878
-            Dim lm = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
-            Dim appEnvironmentKey = lm.OpenSubKey("SYSTEM\CurrentControlSet\Control\Session Manager\Environment")
-            ' This replaces the process's PATH with the machine-wide value, dropping user entries.
-            ' Processes started later, such as sqlcmd, inherit it.
-            Dim path As String = CStr(appEnvironmentKey.GetValue("Path"))
-            Environment.SetEnvironmentVariable("PATH", path)
+            Using lm = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
+                Using appEnvironmentKey = lm.OpenSubKey("SYSTEM\CurrentControlSet\Control\Session Manager\Environment")
+                    ' This replaces the process's PATH with the machine-wide value, dropping user entries.
+                    ' Processes started later, such as sqlcmd, inherit it.
+                    Dim path As String = CStr(appEnvironmentKey.GetValue("Path"))
+                    Environment.SetEnvironmentVariable("PATH", path)
+                End Using
+            End Using
         End Sub
 
         Public Async Function GetSqlServerInstances() As Task(Of String())
