@@ -174,7 +174,7 @@ Namespace Util
                     result = volInSourceUnit * unit.Convert(sourceUnit, unitTo)
                     Return True
                 Case brivorio.database.unit.UnitType.Unit
-                    Dim unitOfMeasure_m As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(desc, "^([0-9]+)(/([0-9]+))?(?!\.) ?(\w*)\b")
+                    Dim unitOfMeasure_m As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(desc, "^(?>([0-9]+)(/([0-9]+))?)(?!\.) ?(\w*)\b")
                     If (unitOfMeasure_m.Success = False) Then
                         ' With no leading count, the result is a weight, else a volume, in the
                         ' default unit; if neither parses, the portion counts as 1.
