@@ -31,8 +31,10 @@ Namespace Util
             steps = steps.Concat(converter.GetBytes(time))
 
             'Byte配列をHash値に変換
-            Dim sha1 As HashAlgorithm = System.Security.Cryptography.HashAlgorithm.Create(HashAlgorithm)
-            Dim hash As Byte() = sha1.ComputeHash(steps.ToArray)
+            Dim hash As Byte()
+            Using sha1 As HashAlgorithm = System.Security.Cryptography.HashAlgorithm.Create(HashAlgorithm)
+                hash = sha1.ComputeHash(steps.ToArray)
+            End Using
 
             'Hash値の1バイト目の1ビット目は必ず0になる
             hash(0) = hash(0) And Not CByte(128)
