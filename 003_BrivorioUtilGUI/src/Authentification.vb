@@ -87,7 +87,7 @@ Public Class Authentification
             errormessage = ex.Message
         End Try
 
-        If MsgBox(String.Format("{0}{1}{2}Authentifier un autre utilisateur?", errormessage, vbNewLine, vbNewLine), CType(MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, MsgBoxStyle)) <> MsgBoxResult.Yes Then
+        If MsgBox(String.Format("{0}{1}{2}Authentifier un autre utilisateur?", errormessage, vbNewLine, vbNewLine), CType(MsgBoxStyle.YesNo Or MsgBoxStyle.Question, MsgBoxStyle)) <> MsgBoxResult.Yes Then
             Return False
         End If
 
@@ -102,6 +102,7 @@ Public Class Authentification
         ' utilisateur is filled only by the success event, so it stays Nothing when this window is
         ' cancelled.
         Dim result = authwindow.ShowDialog()
+        authwindow.Dispose()
         utilisateur = authentifie
         Return result = DialogResult.OK
     End Function
