@@ -9,6 +9,7 @@ Public Class ColorPicker
     ' Private properties
     Private _InitialColor As Color
     Private _Color As Color
+    Private _OpacityFont As Font
 
 #End Region
 
@@ -120,7 +121,12 @@ Public Class ColorPicker
             Dim fontSize As Double = (Me.ResetButton.Height - 7.3) / 1.15
 
             ' Set the opacity numeric up/down.
-            Me.OpacityNum.Font = New Font(Me.OpacityNum.Font.FontFamily, fontSize, FontStyle.Regular, GraphicsUnit.Pixel)
+            If fontSize > 0 Then
+                Dim oldFont As Font = _OpacityFont
+                _OpacityFont = New Font(Me.OpacityNum.Font.FontFamily, fontSize, FontStyle.Regular, GraphicsUnit.Pixel)
+                Me.OpacityNum.Font = _OpacityFont
+                If oldFont IsNot Nothing Then oldFont.Dispose()
+            End If
             ' The font is set first because the up/down's height follows its font, and the width
             ' is derived from that height.
             Me.OpacityNum.Width = Me.OpacityNum.Height * 2
