@@ -150,7 +150,7 @@ Public Class ComboBoxButton
 
         ' If it doesn't fit below, put it above.
         ' Note: This is a little touchy since different screens can have different DPI in Windows.
-        If dropDownLocation.Y + Me.DropDownForm.Size.Height > currentScreen.Bounds.Height Then
+        If dropDownLocation.Y + Me.DropDownForm.Size.Height > currentScreen.Bounds.Bottom Then
             ' When flipped, the form's bottom edge meets the button's top edge.
             dropDownLocation.Y = topLeft.Y - Me.DropDownForm.Size.Height
         End If
