@@ -101,9 +101,8 @@ Partial Public Class RechercheProduit
         Using Database.Context.OpenBrivorioDB(False)
             ' The whole table is read in name order and filtered here, row by row.
             For Each prod In From p In Produit.Table Order By p.Nom
-                ' The number is compared as stored against the uppercased text, while the name is
-                ' uppercased on both sides.
-                Dim hasProduitNumero As Boolean = prod.Numero.Contains(Me.SearchTextBox.Text.ToUpper)
+                ' The number and the name are both uppercased on both sides.
+                Dim hasProduitNumero As Boolean = prod.Numero.ToUpper.Contains(Me.SearchTextBox.Text.ToUpper)
                 If (Not prod.Nom.ToUpper.Contains(Me.SearchTextBox.Text.ToUpper) And Not hasProduitNumero) Then
                     Continue For
                 End If
