@@ -26,7 +26,7 @@ Public Class ConfigKeyListBox
                 Dim item = DirectCast(Me.CheckedListBox.Items(i), ListItem)
                 ' An item is checked only if the given list holds an equal value, so items missing
                 ' from the list get unchecked.
-                Me.CheckedListBox.SetItemChecked(i, list.Cast(Of Object).Any(Function(o) o.Equals(item.Value)))
+                Me.CheckedListBox.SetItemChecked(i, list IsNot Nothing AndAlso list.Cast(Of Object).Any(Function(o) o.Equals(item.Value)))
             Next
         End Set
     End Property
