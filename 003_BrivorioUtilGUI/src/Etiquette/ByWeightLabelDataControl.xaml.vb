@@ -12,8 +12,11 @@ Partial Public Class ByWeightLabelDataControl
     Private _DisplayName As String = "Données au poids",
             _AllowAutoSize As Boolean = False
 
+    Private _MeilleurAvantLabelText As String
+
     Public Sub New()
         Me.InitializeComponent()
+        Me._MeilleurAvantLabelText = Me.MeilleurAvantLabel.Text
     End Sub
 
     Public WriteOnly Property EtiquetteInfo As EtiquetteInfo Implements IEtiquetteComponent.EtiquetteInfo
@@ -30,6 +33,7 @@ Partial Public Class ByWeightLabelDataControl
                 ' days and no expiry, best-before is ten days after packing. With neither, the
                 ' line and its label are blanked.
                 If value.DateExpiration IsNot Nothing OrElse produit.JoursMeilleurAvant <> 0 Then
+                    Me.MeilleurAvantLabel.Text = Me._MeilleurAvantLabelText
                     Me.MeilleurAvant.Text = If(
                         value.DateExpiration,
                         today.AddDays(produit.JoursMeilleurAvant)).ToString("yyyy-MM-dd")
