@@ -129,8 +129,32 @@ Public Class EtiquetteComponentLayout
         Y = 0
 
         ' Fires for every position change, including those made by the drag code below.
-        DependencyPropertyDescriptor.FromProperty(Canvas.LeftProperty, Me.GetType).AddValueChanged(Me, Sub() RaiseEvent PositionChanged())
-        DependencyPropertyDescriptor.FromProperty(Canvas.TopProperty, Me.GetType).AddValueChanged(Me, Sub() RaiseEvent PositionChanged())
+        SetPositionHandlers(True)
+    End Sub
+
+    Private _PositionHandlersAttached As Boolean = False
+
+    Private Sub OnCanvasPositionChanged(sender As Object, e As EventArgs)
+        RaiseEvent PositionChanged()
+    End Sub
+
+    Private Sub SetPositionHandlers(attach As Boolean)
+        If attach = _PositionHandlersAttached Then Exit Sub
+        Dim leftDescriptor = DependencyPropertyDescriptor.FromProperty(Canvas.LeftProperty, Me.GetType)
+        Dim topDescriptor = DependencyPropertyDescriptor.FromProperty(Canvas.TopProperty, Me.GetType)
+        If attach Then
+            leftDescriptor.AddValueChanged(Me, AddressOf OnCanvasPositionChanged)
+            topDescriptor.AddValueChanged(Me, AddressOf OnCanvasPositionChanged)
+        Else
+            leftDescriptor.RemoveValueChanged(Me, AddressOf OnCanvasPositionChanged)
+            topDescriptor.RemoveValueChanged(Me, AddressOf OnCanvasPositionChanged)
+        End If
+        _PositionHandlersAttached = attach
+    End Sub
+
+    Protected Overrides Sub OnVisualParentChanged(oldParent As DependencyObject)
+        MyBase.OnVisualParentChanged(oldParent)
+        SetPositionHandlers(VisualTreeHelper.GetParent(Me) IsNot Nothing)
     End Sub
 
     Public Sub OnMouseMove(sender As Object, e As MouseEventArgs) Handles _EtiquettePage.MouseMove
