@@ -143,7 +143,7 @@ Partial Public Class EtiquetteEditor
 
     Private Sub RemoveButton_Click(sender As Object, e As EventArgs) Handles RemoveButton.Click
         If MsgBox(String.Format("Supprimer la page '{0}'?", PagesListBox.SelectedItem),
-                  MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question
+                  MsgBoxStyle.YesNo + MsgBoxStyle.Question
                   ) = MsgBoxResult.Yes Then
             Me.Etiquette.Pages.RemoveAt(PagesListBox.SelectedIndex)
         End If
