@@ -57,6 +57,7 @@ Namespace Etiquette
         End Property
 
         Private _Image As Drawing.Image = Nothing
+        Private _LoadedImage As Drawing.Image = Nothing
         Public Property Image As Drawing.Image
             Get
                 Return _Image
@@ -129,7 +130,10 @@ Namespace Etiquette
                         End If
                         ' The stream is left open because GDI+ reads from it for the image's
                         ' lifetime.
-                        Me.Image = System.Drawing.Image.FromStream(New MemoryStream(pic.Data.ToArray))
+                        Dim previous As Drawing.Image = _LoadedImage
+                        _LoadedImage = System.Drawing.Image.FromStream(New MemoryStream(pic.Data.ToArray))
+                        Me.Image = _LoadedImage
+                        If previous IsNot Nothing Then previous.Dispose()
                     End Using
                 End If
             End Set
