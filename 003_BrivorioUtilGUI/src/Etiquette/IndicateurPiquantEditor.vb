@@ -62,7 +62,7 @@ Public Class IndicateurPiquantEditor
         Try
             ' FileOk fires only on confirmation; if loading fails, the component keeps its current
             ' image.
-            Me.IndicateurPiquantComponent.Image = Image.FromFile(BrowseImageDialog.FileName)
+            Me.IndicateurPiquantComponent.Image = Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(BrowseImageDialog.FileName)))
         Catch exception As Exception
             MsgBox("Erreur: impossible d'ouvrir l'image spécifiée: " & exception.Message, MsgBoxStyle.Exclamation)
         End Try
