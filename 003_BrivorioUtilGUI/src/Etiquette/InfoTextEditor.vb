@@ -54,7 +54,7 @@ Namespace Etiquette
 		End Sub
 
 		Private Sub InfoTypeComboBox_SelectedIndexChanged() Handles InfoTypeComboBox.SelectedItemChanged
-			TableLayoutPanel1.Controls.Clear()
+			ClearConfigControls()
 
 			If InfoTypeComboBox.SelectedItem Is Nothing Then Return
 
@@ -72,8 +72,18 @@ Namespace Etiquette
 			RefreshConfigControls()
 		End Sub
 
-		Private Sub RefreshConfigControls()
+		Private Sub ClearConfigControls()
+			' The labels in column 0 belong to this editor; the config controls are kept.
+			Dim oldControls(TableLayoutPanel1.Controls.Count - 1) As Control
+			TableLayoutPanel1.Controls.CopyTo(oldControls, 0)
+			For Each ctrl In oldControls
+				If TableLayoutPanel1.GetColumn(ctrl) = 0 Then ctrl.Dispose()
+			Next
 			TableLayoutPanel1.Controls.Clear()
+		End Sub
+
+		Private Sub RefreshConfigControls()
+			ClearConfigControls()
 
 			TableLayoutPanel1.RowCount = 1
 			TableLayoutPanel1.RowStyles.Clear()
