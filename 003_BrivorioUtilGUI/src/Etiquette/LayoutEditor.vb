@@ -93,13 +93,18 @@ Public Class LayoutEditor
     End Sub
 
     Private Sub _ComponentLayout_SizeChanged() Handles _ComponentLayout.SizeChanged
+        ' The layout's size is read first, because toggling a check box writes the field back to it.
+        Dim layoutHeight As Double = Me.ComponentLayout.Height
+        Dim layoutWidth As Double = Me.ComponentLayout.Width
+        Dim layoutActualHeight As Double = Me.ComponentLayout.ActualHeight
+        Dim layoutActualWidth As Double = Me.ComponentLayout.ActualWidth
         If Me.ComponentLayout.ChildEtiquetteComponent.AllowAutoSize Then
-            Me.AutoHeightCheckBox.Checked = Double.IsNaN(Me.ComponentLayout.Height)
-            Me.AutoWidthCheckBox.Checked = Double.IsNaN(Me.ComponentLayout.Width)
+            Me.AutoHeightCheckBox.Checked = Double.IsNaN(layoutHeight)
+            Me.AutoWidthCheckBox.Checked = Double.IsNaN(layoutWidth)
         End If
         ' ActualHeight is shown because Height may be NaN, which CDec cannot convert.
-        Me.HeightNum.Value = CDec(Me.ComponentLayout.ActualHeight)
-        Me.WidthNum.Value = CDec(Me.ComponentLayout.ActualWidth)
+        Me.HeightNum.Value = CDec(layoutActualHeight)
+        Me.WidthNum.Value = CDec(layoutActualWidth)
     End Sub
 
     Private Sub _ComponentLayout_RotationChanged() Handles _ComponentLayout.RotationChanged
