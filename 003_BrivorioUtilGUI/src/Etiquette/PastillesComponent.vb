@@ -114,12 +114,13 @@ Public Class PastillesComponent
 
             ' HexColour is read as an HTML colour string, such as "#FF0000".
             Dim recetteColor = System.Drawing.ColorTranslator.FromHtml(pastille.HexColour)
-            Dim cirlceImage = New System.Drawing.Bitmap(100, 100)
-            Using g = System.Drawing.Graphics.FromImage(cirlceImage)
-                g.FillCircle(New System.Drawing.SolidBrush(recetteColor), 50, 50, 40)
-            End Using
+            Using cirlceImage = New System.Drawing.Bitmap(100, 100)
+                Using g = System.Drawing.Graphics.FromImage(cirlceImage), brush = New System.Drawing.SolidBrush(recetteColor)
+                    g.FillCircle(brush, 50, 50, 40)
+                End Using
 
-            pic.Source = WPFUtil.ToSource(cirlceImage)
+                pic.Source = WPFUtil.ToSource(cirlceImage)
+            End Using
 
             Grid.SetRow(pic, 0)
             Grid.SetColumn(pic, row)
@@ -149,7 +150,7 @@ Public Class PastillesComponent
             oldParent, AddressOf Me.RefreshWidths
         )
         MyBase.OnVisualParentChanged(oldParent)
-        prop.AddValueChanged(Me.Parent, AddressOf Me.RefreshWidths)
+        If Me.Parent IsNot Nothing Then prop.AddValueChanged(Me.Parent, AddressOf Me.RefreshWidths)
     End Sub
 
     Private Sub RefreshWidths()
