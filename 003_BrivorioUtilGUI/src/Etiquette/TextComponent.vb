@@ -21,11 +21,12 @@ Public MustInherit Class TextComponent
         LineStackingStrategy = LineStackingStrategy.BlockLineHeight
 
         ' Text and style changes alter the rendered height, so each one triggers a refit.
-        DependencyPropertyDescriptor.FromProperty(TextBlock.TextProperty, GetType(TextBlock)).AddValueChanged(Me, Sub() RefreshFontSize())
+        _RefreshHandler = Sub(sender As Object, e As EventArgs) RefreshFontSize()
+        DependencyPropertyDescriptor.FromProperty(TextBlock.TextProperty, GetType(TextBlock)).AddValueChanged(Me, _RefreshHandler)
 
-        DependencyPropertyDescriptor.FromProperty(TextBlock.FontStyleProperty, GetType(TextBlock)).AddValueChanged(Me, Sub() RefreshFontSize())
-        DependencyPropertyDescriptor.FromProperty(TextBlock.FontWeightProperty, GetType(TextBlock)).AddValueChanged(Me, Sub() RefreshFontSize())
-        DependencyPropertyDescriptor.FromProperty(TextBlock.TextAlignmentProperty, GetType(TextBlock)).AddValueChanged(Me, Sub() RefreshFontSize())
+        DependencyPropertyDescriptor.FromProperty(TextBlock.FontStyleProperty, GetType(TextBlock)).AddValueChanged(Me, _RefreshHandler)
+        DependencyPropertyDescriptor.FromProperty(TextBlock.FontWeightProperty, GetType(TextBlock)).AddValueChanged(Me, _RefreshHandler)
+        DependencyPropertyDescriptor.FromProperty(TextBlock.TextAlignmentProperty, GetType(TextBlock)).AddValueChanged(Me, _RefreshHandler)
 
         FontSize = 20
     End Sub
@@ -41,7 +42,7 @@ Public MustInherit Class TextComponent
             _Text = value
             ' The base TextBlock shows the cased text while _Text keeps the text as given, so
             ' turning AllCaps off brings back the original case.
-            MyBase.Text = If(AllCaps, Text.ToUpper(), Text)
+            MyBase.Text = If(AllCaps AndAlso Text IsNot Nothing, Text.ToUpper(), Text)
 
         End Set
     End Property
@@ -141,6 +142,23 @@ Public MustInherit Class TextComponent
 
     Private WithEvents ParentLayout As EtiquetteComponentLayout = Nothing
 
+    Private _RefreshHandler As EventHandler
+    Private _Tracking As Boolean = True
+    Private Shared ReadOnly TrackedProperties As DependencyProperty() = {TextBlock.TextProperty, TextBlock.FontStyleProperty, TextBlock.FontWeightProperty, TextBlock.TextAlignmentProperty}
+
+    Private Sub SetTracking(enable As Boolean)
+        If enable = _Tracking Then Return
+        _Tracking = enable
+        For Each prop As DependencyProperty In TrackedProperties
+            Dim descriptor = DependencyPropertyDescriptor.FromProperty(prop, GetType(TextBlock))
+            If enable Then
+                descriptor.AddValueChanged(Me, _RefreshHandler)
+            Else
+                descriptor.RemoveValueChanged(Me, _RefreshHandler)
+            End If
+        Next
+    End Sub
+
     Private Sub On_ParentLayoutSizeChanged() Handles ParentLayout.SizeChanged
         RefreshFontSize()
     End Sub
@@ -150,6 +168,7 @@ Public MustInherit Class TextComponent
         ' Assigning a WithEvents field moves the SizeChanged handler from the old parent to the
         ' new one.
         ParentLayout = Me.VisualParent
+        SetTracking(Me.VisualParent IsNot Nothing)
         RefreshFontSize()
     End Sub
 
