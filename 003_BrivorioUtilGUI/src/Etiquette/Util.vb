@@ -24,10 +24,10 @@ Public Module Util
     ''' </summary>
     <Runtime.CompilerServices.Extension()> Friend Function ImageFromBase64String(source As String) As Drawing.Image
         ' Text that is not valid Base64 raises a FormatException here.
-        Using ms As New MemoryStream(Convert.FromBase64String(source))
-            Dim img As Drawing.Image = Drawing.Image.FromStream(ms)
-            Return img
-        End Using
+        ' The stream must stay open for the lifetime of the returned image.
+        Dim ms As New MemoryStream(Convert.FromBase64String(source))
+        Dim img As Drawing.Image = Drawing.Image.FromStream(ms)
+        Return img
     End Function
 
     ''' <summary>
