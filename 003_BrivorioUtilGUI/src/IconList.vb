@@ -37,7 +37,9 @@ Public Class IconList
         Icons.ForEach(Sub(i)
                           ' Each icon is rebuilt at the image list's size. Entries that share
                           ' a name all get the first match's icon.
-                          imageList.Images.Add(i.Name, New System.Drawing.Icon(GetIcon(i.Name), imageList.ImageSize))
+                          Using sized As New System.Drawing.Icon(GetIcon(i.Name), imageList.ImageSize)
+                              imageList.Images.Add(i.Name, sized)
+                          End Using
                       End Sub)
     End Sub
 End Class
