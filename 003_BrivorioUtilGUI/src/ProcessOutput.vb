@@ -65,7 +65,11 @@ Public Class ProcessOutput
 
         If result <> DialogResult.None Then
             ' Exited also runs off the UI thread; setting DialogResult closes the modal form.
-            Me.BeginInvoke(Sub() Me.DialogResult = result)
+            Try
+                Me.BeginInvoke(Sub() Me.DialogResult = result)
+            Catch ex As ObjectDisposedException
+            Catch ex As InvalidOperationException
+            End Try
         End If
     End Sub
 
