@@ -20,7 +20,7 @@ Public Module RectangleUtil
 
     <Runtime.CompilerServices.Extension()>
     Public Function Scale(rect As RectangleF, size As SizeF) As RectangleF
-        Return New Rectangle(rect.X * size.Width, rect.Y * size.Height, rect.Width * size.Width, rect.Height * size.Height)
+        Return New RectangleF(rect.X * size.Width, rect.Y * size.Height, rect.Width * size.Width, rect.Height * size.Height)
     End Function
 
     ''' <summary>
