@@ -72,6 +72,10 @@ Public Class ScanNetworkForCentralServerDialog : Inherits CancellableTaskProgres
     ''' </summary>
     Private Async Function ScanNetworkTask() As Task(Of String)
         Dim ip = GetLocalIPAddressInfo()
+        If ip Is Nothing Then
+            MsgBox("Aucune interface réseau IPv4 active!", MsgBoxStyle.Exclamation)
+            Return Nothing
+        End If
         Dim goodServerAddress As IPAddress = Nothing
 
         Text = "Balayage du réseau local..."
