@@ -20,6 +20,7 @@ Public Class ValeurNutritiveDialogCheckMeasure
 
         ' Reset on every selection so a factor entered for an earlier incompatible portion is
         ' not saved with a later one that converts directly.
+        If fcdialog IsNot Nothing Then fcdialog.Dispose()
         fcdialog = Nothing
 
         Try
@@ -31,7 +32,7 @@ Public Class ValeurNutritiveDialogCheckMeasure
             If MsgBox(
                     "La portion '" & data.Measure.DescriptionFR & "' n'est pas compatible" & " avec l'unité '" & UnitéCible.ToString() & "'." & Environment.NewLine & Environment.NewLine &
                 "Vous devez sélectionner une autre portion ou entrer un facteur de conversion." & Environment.NewLine & Environment.NewLine &
-                "Entrer un facteur de conversion?", vbQuestion Or vbCritical Or vbYesNo, "Erreur") = vbNo Then cancel = True : Return
+                "Entrer un facteur de conversion?", vbQuestion Or vbYesNo, "Erreur") = vbNo Then cancel = True : Return
             'ask for conversion factor
             Using Context.OpenBrivorioDB(False)
                 fcdialog = New ValeurNutritiveDialogSelectConversionFactor(data.Measure, UnitéCible, Produit.GetByProduitID(Me.ProduitID).Nom)
