@@ -55,6 +55,7 @@ Public Module WPFUtil
         bitmapEncoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(renderTarget))
         Dim memoryStream As New MemoryStream
         bitmapEncoder.Save(memoryStream)
+        memoryStream.Seek(0, SeekOrigin.Begin)
 
         ' GDI+ needs the stream kept open for the image's lifetime, so it is not disposed.
         Return Image.FromStream(memoryStream)
@@ -65,9 +66,10 @@ Public Module WPFUtil
     ''' </summary>
     Public ReadOnly Property DIPToPixels As SizeF
         Get
-            Dim graphics As Graphics = (New Label()).CreateGraphics()
-            ' At 144 DPI this gives 1.5.
-            Return New SizeF(graphics.DpiX / 96, graphics.DpiY / 96)
+            Using label As New Label(), graphics As Graphics = label.CreateGraphics()
+                ' At 144 DPI this gives 1.5.
+                Return New SizeF(graphics.DpiX / 96, graphics.DpiY / 96)
+            End Using
         End Get
     End Property
 
@@ -76,9 +78,10 @@ Public Module WPFUtil
     ''' </summary>
     Public ReadOnly Property PixelsToDIP As SizeF
         Get
-            Dim graphics As Graphics = (New Label()).CreateGraphics()
-            ' At 144 DPI this gives about 0.667.
-            Return New SizeF(96 / graphics.DpiX, 96 / graphics.DpiY)
+            Using label As New Label(), graphics As Graphics = label.CreateGraphics()
+                ' At 144 DPI this gives about 0.667.
+                Return New SizeF(96 / graphics.DpiX, 96 / graphics.DpiY)
+            End Using
         End Get
     End Property
 
