@@ -25,8 +25,10 @@ Public Class WrapperDialog
     End Sub
 
     Public Shared Sub ShowNew(ByVal control As Control, Optional ByVal margin As Integer = 0)
-        Dim Dialog As New WrapperDialog(control, margin)
-        Dialog.ShowDialog()
+        Using Dialog As New WrapperDialog(control, margin)
+            Dialog.ShowDialog()
+            Dialog.Controls.Remove(control)
+        End Using
     End Sub
 
 End Class
