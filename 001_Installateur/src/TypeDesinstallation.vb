@@ -44,9 +44,9 @@ Public Class TypeDesinstallation
         txt.AppendLine()
         toUninstall.ForEach(Sub(x) txt.AppendLine(x))
 
-        If MsgBox(txt.ToString(), MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+        If MsgBox(txt.ToString(), MsgBoxStyle.Critical Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If RemoveDataCheckBox.Checked Then
-                If MsgBox("Êtes vous sûr de vouloir supprimer la base de données de Brivorio?", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.Yes Then
+                If MsgBox("Êtes vous sûr de vouloir supprimer la base de données de Brivorio?", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then
                     ' Refusing the database deletion cancels the whole step, not just the data
                     ' removal, and nothing is written to the config.
                     Exit Sub

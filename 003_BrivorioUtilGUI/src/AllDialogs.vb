@@ -164,9 +164,7 @@ Public Class CheckPasswordInputDialog
         If PasswordHash.SequenceEqual(CorrectPasswordHash) Then
             DialogResult = DialogResult.OK
         Else
-            If MsgBox("Mot de passe incorrect. Réessayer?", CType(MsgBoxStyle.YesNo +
-                                                                          MsgBoxStyle.Critical +
-                                                                          MsgBoxStyle.Question, MsgBoxStyle)) <> vbYes Then
+            If MsgBox("Mot de passe incorrect. Réessayer?", MsgBoxStyle.YesNo Or MsgBoxStyle.Critical) <> vbYes Then
                 DialogResult = DialogResult.Cancel
 
             End If

@@ -248,7 +248,7 @@ Public Class ValeurNutritiveDialog
         Handles ValeurNutritivePreview.TryValueChange
         ' Values not linked to a CNF food are edited without asking.
         If FoodListBox.SelectedItem Is Nothing Then Exit Sub
-        If MsgBox("Changer une valeur dans la table de valeur nutritive rompra le lien avec l'item dans la base de données CNF. Voulez-vous continuer?", vbCritical Or vbYesNo Or vbQuestion, "Attention") = vbNo Then
+        If MsgBox("Changer une valeur dans la table de valeur nutritive rompra le lien avec l'item dans la base de données CNF. Voulez-vous continuer?", vbCritical Or vbYesNo, "Attention") = vbNo Then
             cancel = True
         Else
             ' Confirming clears the food, so the saved table has no CNF link. The restored measure

@@ -82,7 +82,7 @@ Public Module LauncherUtil
                         Return True
                     Else
                         Log.Warning("Certificate sent by {0} does not match saved certificate", New String() {hostName})
-                        If MsgBox(String.Format("Le certificat envoyé par {0} ne correspond pas au certificat sauvegardé sur ce poste. Faire confiance au nouveau certificat?", hostName), MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical) <> MsgBoxResult.Yes Then
+                        If MsgBox(String.Format("Le certificat envoyé par {0} ne correspond pas au certificat sauvegardé sur ce poste. Faire confiance au nouveau certificat?", hostName), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical) <> MsgBoxResult.Yes Then
                             Return False
                         Else
                             Log.Information("Replacing old certificate with new certificate")

@@ -70,7 +70,7 @@ Namespace Etiquette
                 Return True
             Catch ex As NoValeurNutritiveException
                 If MsgBox("Aucune table de valeur nutritive n'est associée au produit sélectionné. Sélectionner une table de valeur nutritive maintenant?",
-                          MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical) <> MsgBoxResult.Yes Then
+                          MsgBoxStyle.YesNo Or MsgBoxStyle.Critical) <> MsgBoxResult.Yes Then
                     Return False
                 ElseIf Brivorio.Util.Util.Eval(New ValeurNutritiveDialog(ex.ProduitID)).ShowDialog = DialogResult.OK Then
                     ' Renders again after the user picks a table. This repeats for as long as the
