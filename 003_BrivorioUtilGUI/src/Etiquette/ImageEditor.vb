@@ -56,8 +56,7 @@ Namespace Etiquette
 
         Private Sub BrowseImageDialog_FileOk(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles BrowseImageDialog.FileOk
             Try
-                ' Drawing.Image.FromFile keeps the file locked while the image lives.
-                Me.ImageComponent.Image = Drawing.Image.FromFile(Me.BrowseImageDialog.FileName)
+                Me.ImageComponent.Image = Drawing.Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(Me.BrowseImageDialog.FileName)))
                 Me.RefreshControls()
             Catch ex As Exception
                 ' On failure, the previous image stays.
