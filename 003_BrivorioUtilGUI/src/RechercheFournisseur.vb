@@ -68,9 +68,7 @@ Partial Public Class RechercheFournisseur
         If SearchTextBox.Text.Length < 2 Then Exit Sub
         Using Database.Context.OpenBrivorioDB(False)
             For Each fournisseur In Database.Fournisseur.Table
-                ' The upper-cased search text is compared with the number as stored, not
-                ' upper-cased.
-                Dim lackNumerp As Boolean = Not fournisseur.Numero.Contains(SearchTextBox.Text.ToUpper())
+                Dim lackNumerp As Boolean = Not fournisseur.Numero.ToUpper.Contains(SearchTextBox.Text.ToUpper())
                 ' A supplier is listed when its name or its number contains the search text.
                 If (Not fournisseur.Nom.ToUpper().Contains(SearchTextBox.Text.ToUpper())) And lackNumerp Then Continue For
                 Dim newitem As New ListViewItem()

@@ -51,9 +51,8 @@ Public Class RechercheMembre
 		If Me.SearchTextBox.Text.Length >= 2 Then
 			Using Context.OpenBrivorioDB(False)
 				For Each m In Membre.Table
-					' The name match uppercases both sides, while the number is compared against
-					' the uppercased query only.
-					Dim membreByNum As Boolean = m.Numero.Contains(Me.SearchTextBox.Text.ToUpper())
+					' The name and the number are both uppercased on both sides.
+					Dim membreByNum As Boolean = m.Numero.ToUpper.Contains(Me.SearchTextBox.Text.ToUpper())
 
 					If m.Nom.ToUpper.Contains(Me.SearchTextBox.Text.ToUpper()) = False And membreByNum = False Then
 						Continue For
