@@ -16,10 +16,11 @@ Public MustInherit Class AuthenticationFilter
         ' A user with no stored password passes without a prompt.
         If utilisateur.MotDePasse IsNot Nothing Then
 
-            Dim d = New CheckPasswordInputDialog(utilisateur.MotDePasse.ToArray())
-            If d.ShowDialog() <> DialogResult.OK Then
-                Throw New AuthenticationCancelledException()
-            End If
+            Using d = New CheckPasswordInputDialog(utilisateur.MotDePasse.ToArray())
+                If d.ShowDialog() <> DialogResult.OK Then
+                    Throw New AuthenticationCancelledException()
+                End If
+            End Using
         End If
     End Sub
 

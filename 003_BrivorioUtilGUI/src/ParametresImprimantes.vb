@@ -70,6 +70,8 @@ Public Class ParametresImprimantes
     End Sub
 
     Private Sub ConfigPosPrinterButton_Click(sender As Object, e As EventArgs) Handles ConfigPosPrinterButton.Click
-        Brivorio.Util.Util.Eval(Of ConfigPosPrinter)(New ConfigPosPrinter()).ShowDialog(Me)
+        Using configDialog As New ConfigPosPrinter()
+            configDialog.ShowDialog(Me)
+        End Using
     End Sub
 End Class

@@ -72,12 +72,13 @@ Namespace Etiquette
                 If MsgBox("Aucune table de valeur nutritive n'est associée au produit sélectionné. Sélectionner une table de valeur nutritive maintenant?",
                           MsgBoxStyle.YesNo Or MsgBoxStyle.Critical) <> MsgBoxResult.Yes Then
                     Return False
-                ElseIf Brivorio.Util.Util.Eval(New ValeurNutritiveDialog(ex.ProduitID)).ShowDialog = DialogResult.OK Then
-                    ' Renders again after the user picks a table. This repeats for as long as the
-                    ' product still has no table and the user keeps agreeing.
-                    Return TryRender(infos, result)
-                Else : Return False
                 End If
+                Using dialog As New ValeurNutritiveDialog(ex.ProduitID)
+                    If dialog.ShowDialog <> DialogResult.OK Then Return False
+                End Using
+                ' Renders again after the user picks a table. This repeats for as long as the
+                ' product still has no table and the user keeps agreeing.
+                Return TryRender(infos, result)
             Catch ex As EtiquetteInfoLoadException
                 MsgBox("Erreur de la création de l'étiquette: " & ex.Message, MsgBoxStyle.Critical)
                 Return False
