@@ -21,7 +21,10 @@ Public Module ChecksumUtil
 
     Function GetChecksum(source As Stream) As String
         Dim toreturn = String.Empty
-        Dim hashBytes = HashAlgorithm.Create(HashAlgorithmName).ComputeHash(source)
+        Dim hashBytes As Byte()
+        Using hash = HashAlgorithm.Create(HashAlgorithmName)
+            hashBytes = hash.ComputeHash(source)
+        End Using
         Return String.Join(toreturn, hashBytes.Select(Function(b) b.ToString("x2")))
     End Function
 
@@ -41,8 +44,9 @@ Public Module ChecksumUtil
     End Function
 
     Function GetPasswordHash(source As String) As Byte()
-        Dim hash = HashAlgorithm.Create(SecureHashAlgorithmName)
-        Return hash.ComputeHash(Encoding.Unicode.GetBytes(source))
+        Using hash = HashAlgorithm.Create(SecureHashAlgorithmName)
+            Return hash.ComputeHash(Encoding.Unicode.GetBytes(source))
+        End Using
     End Function
 
     Function CheckPasswordHash(source As String, passwordHash As Byte()) As Boolean

@@ -138,7 +138,9 @@ Public Class LocalResourceManager
         Catch ex As Win32Exception
             'Gracefully acknowledge exception
         End Try
-        bytes = HashAlgorithm.Create("MD5").ComputeHash(New System.IO.MemoryStream(bytes.ToArray()))
+        Using md5 = HashAlgorithm.Create("MD5")
+            bytes = md5.ComputeHash(New System.IO.MemoryStream(bytes.ToArray()))
+        End Using
         ' Only the first 8 of the 16 MD5 bytes are kept, to fit a Long.
         Return BitConverter.ToInt64(bytes.Take(8).ToArray(), 0)
     End Function
