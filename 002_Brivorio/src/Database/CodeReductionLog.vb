@@ -29,7 +29,7 @@ Public Class CodeReductionLog
 #Region "Colonnes"
 
 
-    <Column(Name:="FK_CodeReductionID", Storage:="_FK_CodeReductionID", CanBeNull:=False)>
+    <Column(Name:="FK_CodeReductionID", Storage:="_FK_CodeReductionID", CanBeNull:=False, IsPrimaryKey:=True)>
     Public Property FK_CodeReductionID() As Guid
         Get
             Return _FK_CodeReductionID
@@ -42,7 +42,7 @@ Public Class CodeReductionLog
     ''' <summary>
     ''' Non-nullable column: assign a value, even an empty string, before submitting.
     ''' </summary>
-    <Column(Name:="Operateur", Storage:="_Operateur", CanBeNull:=False)>
+    <Column(Name:="Operateur", Storage:="_Operateur", CanBeNull:=False, IsPrimaryKey:=True)>
     <DisplayFormat(ConvertEmptyStringToNull:=False)>
     Public Property Operateur() As String
         Get
@@ -53,7 +53,7 @@ Public Class CodeReductionLog
         End Set
     End Property
 
-    <Column(Name:="Statut", Storage:="_Statut", CanBeNull:=False)>
+    <Column(Name:="Statut", Storage:="_Statut", CanBeNull:=False, IsPrimaryKey:=True)>
     Public Property Statut() As Integer
         Get
             Return _Statut
@@ -63,7 +63,7 @@ Public Class CodeReductionLog
         End Set
     End Property
 
-    <Column(Name:="DateCreation", Storage:="_DateCreation", CanBeNull:=False)>
+    <Column(Name:="DateCreation", Storage:="_DateCreation", CanBeNull:=False, IsPrimaryKey:=True)>
     Public Property DateCreation() As Date
         Get
             Return _DateCreation

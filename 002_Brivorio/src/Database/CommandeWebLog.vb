@@ -19,7 +19,7 @@ Public Class CommandeWebLog
 
     Private _DateCreation As System.Nullable(Of Date)
 
-    <Column(Name:="FK_CommandeWebID", Storage:="_FK_CommandeWebID", CanBeNull:=False)> _
+    <Column(Name:="FK_CommandeWebID", Storage:="_FK_CommandeWebID", CanBeNull:=False, IsPrimaryKey:=True)> _
     Public Property FK_CommandeWebID() As System.Guid
         Get
             Return Me._FK_CommandeWebID
@@ -29,7 +29,7 @@ Public Class CommandeWebLog
         End Set
     End Property
 
-    <Column(Name:="Operateur", Storage:="_Operateur", CanBeNull:=True)> _
+    <Column(Name:="Operateur", Storage:="_Operateur", CanBeNull:=True, IsPrimaryKey:=True)> _
     <DisplayFormat(ConvertEmptyStringToNull:=False)> _
     Public Property Operateur() As String
         Get
@@ -40,7 +40,7 @@ Public Class CommandeWebLog
         End Set
     End Property
 
-    <Column(Name:="Statut", Storage:="_Statut", CanBeNull:=True)> _
+    <Column(Name:="Statut", Storage:="_Statut", CanBeNull:=True, IsPrimaryKey:=True)> _
     Public Property Statut() As System.Nullable(Of Integer)
         Get
             Return Me._Statut
@@ -50,7 +50,7 @@ Public Class CommandeWebLog
         End Set
     End Property
 
-    <Column(Name:="DateCreation", Storage:="_DateCreation", CanBeNull:=True)> _
+    <Column(Name:="DateCreation", Storage:="_DateCreation", CanBeNull:=True, IsPrimaryKey:=True)> _
     Public Property DateCreation() As System.Nullable(Of Date)
         Get
             Return Me._DateCreation

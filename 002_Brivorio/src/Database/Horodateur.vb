@@ -94,21 +94,21 @@ Namespace Database
 
     <Table(Name:="dramefen.dbo.HorodateurLog")> _
     Public Class HorodateurLog
-        <Column(Name:="FK_HorodateurID", CanBeNull:=False, Storage:="_FK_HorodateurID")> _
+        <Column(Name:="FK_HorodateurID", CanBeNull:=False, Storage:="_FK_HorodateurID", IsPrimaryKey:=True)> _
         Public Property FK_HorodateurID As Guid
 
-        <Column(Name:="Operateur", CanBeNull:=False, Storage:="_Operateur")> _
+        <Column(Name:="Operateur", CanBeNull:=False, Storage:="_Operateur", IsPrimaryKey:=True)> _
         <DisplayFormat(ConvertEmptyStringToNull:=False)> _
         Public Property Operateur As String
 
-        <Column(Name:="Description", CanBeNull:=False, Storage:="_Description")> _
+        <Column(Name:="Description", CanBeNull:=False, Storage:="_Description", IsPrimaryKey:=True)> _
         <DisplayFormat(ConvertEmptyStringToNull:=False)> _
         Public Property Description As String
 
         ''' <summary>
         ''' Same lower bound as DateDebut, for the same reason.
         ''' </summary>
-        <Column(Name:="DateCreation", CanBeNull:=False, Storage:="_DateCreation")> _
+        <Column(Name:="DateCreation", CanBeNull:=False, Storage:="_DateCreation", IsPrimaryKey:=True)> _
         Public Property DateCreation As Date = CType(SqlDateTime.MinValue, Date)
 
         Shared ReadOnly Property Table As System.Data.Linq.Table(Of HorodateurLog)

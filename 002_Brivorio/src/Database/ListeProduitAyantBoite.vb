@@ -11,7 +11,7 @@ Partial Public Class ListeProduitAyantBoite
 	''' Numero may be null, and an empty number stays an empty string instead of being shown as
 	''' null.
 	''' </summary>
-	<Column(Name:="Numero", Storage:="_Numero", CanBeNull:=True)> _
+	<Column(Name:="Numero", Storage:="_Numero", CanBeNull:=True, IsPrimaryKey:=True)> _
 	<DisplayFormat(ConvertEmptyStringToNull:=False)> _
 	Public Property Numero As String
 		Get

@@ -20,7 +20,7 @@ Public Class LivraisonLog
 
 #Region "FK_LivraisonID"
 
-	<Column(Storage:="_FK_LivraisonID", Name:="FK_LivraisonID", CanBeNull:=False)>
+	<Column(Storage:="_FK_LivraisonID", Name:="FK_LivraisonID", CanBeNull:=False, IsPrimaryKey:=True)>
 	Public Property FK_LivraisonID As System.Guid
 		Get
 			FK_LivraisonID = _FK_LivraisonID
@@ -40,7 +40,7 @@ Public Class LivraisonLog
 	''' <summary>
 	''' Byte column, so values range from 0 to 255.
 	''' </summary>
-	<Column(Storage:="_Statut", Name:="Statut", CanBeNull:=False)>
+	<Column(Storage:="_Statut", Name:="Statut", CanBeNull:=False, IsPrimaryKey:=True)>
 	Public Property Statut As Byte
 		Get
 			Statut = _Statut
@@ -60,7 +60,7 @@ Public Class LivraisonLog
 	''' <summary>
 	''' Empty operator names stay empty rather than Nothing; the column refuses null.
 	''' </summary>
-	<Column(Storage:="_Operateur", Name:="Operateur", CanBeNull:=False), DisplayFormat(ConvertEmptyStringToNull:=False)>
+	<Column(Storage:="_Operateur", Name:="Operateur", CanBeNull:=False, IsPrimaryKey:=True), DisplayFormat(ConvertEmptyStringToNull:=False)>
 	Public Property Operateur As String
 		Get
 			Operateur = _Operateur
@@ -77,7 +77,7 @@ Public Class LivraisonLog
 
 #Region "DateCreation"
 
-	<Column(Storage:="_DateCreation", Name:="DateCreation", CanBeNull:=False)>
+	<Column(Storage:="_DateCreation", Name:="DateCreation", CanBeNull:=False, IsPrimaryKey:=True)>
 	Public Property DateCreation As System.DateTime
 		Get
 			DateCreation = _DateCreation

@@ -78,10 +78,10 @@ Namespace Database
 	End Class
 	<Table(Name:="dramefen.dbo.InvTransLog")>
 	Public Class InvTransLog
-		<Column(Name:="FK_TransactionID", Storage:="_FK_TransactionID", CanBeNull:=False)> Public Property FK_TransactionID As Guid
-		<Column(Name:="Operateur", Storage:="_Operateur", CanBeNull:=True), DisplayFormat(ConvertEmptyStringToNull:=False)> Public Property Operateur As String
-		<Column(Name:="Statut", Storage:="_Statut", CanBeNull:=True)> Public Property Statut As Nullable(Of Integer)
-		<Column(Name:="DateCreation", Storage:="_DateCreation", CanBeNull:=True)> Public Property DateCreation As Nullable(Of Date)
+		<Column(Name:="FK_TransactionID", Storage:="_FK_TransactionID", CanBeNull:=False, IsPrimaryKey:=True)> Public Property FK_TransactionID As Guid
+		<Column(Name:="Operateur", Storage:="_Operateur", CanBeNull:=True, IsPrimaryKey:=True), DisplayFormat(ConvertEmptyStringToNull:=False)> Public Property Operateur As String
+		<Column(Name:="Statut", Storage:="_Statut", CanBeNull:=True, IsPrimaryKey:=True)> Public Property Statut As Nullable(Of Integer)
+		<Column(Name:="DateCreation", Storage:="_DateCreation", CanBeNull:=True, IsPrimaryKey:=True)> Public Property DateCreation As Nullable(Of Date)
 		Public Shared ReadOnly Property Table As System.Data.Linq.Table(Of InvTransLog)
 			Get
 				Return BrivorioDataContext.I.GetTable(Of InvTransLog)

@@ -6,9 +6,9 @@ Namespace Database
 Public Class Numbers
 
   ''' <summary>
-  ''' n is the only mapped column, and it is nullable. No column is marked as primary key.
+  ''' n is the only mapped column, and it is nullable. It is marked as the primary key.
   ''' </summary>
-  <Column(Name:="n", Storage:="_n", CanBeNull:=True)>
+  <Column(Name:="n", Storage:="_n", CanBeNull:=True, IsPrimaryKey:=True)>
   Public Property n As Integer?
 
   Public Shared ReadOnly Property Table As Table(Of Numbers)

@@ -11,17 +11,17 @@ Public Class RemboursementDepenseLog
 
 	#Region "Columns"
 
-	<Column(Name:="FK_TransactionID", Storage:="_FK_TransactionID", CanBeNull:=False)>
+	<Column(Name:="FK_TransactionID", Storage:="_FK_TransactionID", CanBeNull:=False, IsPrimaryKey:=True)>
 	Public Property FK_TransactionID As Long
 
 	''' <summary>
 	''' Empty operator names are stored as empty strings, not null, matching the non-null column.
 	''' </summary>
-	<Column(Name:="Operateur", Storage:="_Operateur", CanBeNull:=False)>
+	<Column(Name:="Operateur", Storage:="_Operateur", CanBeNull:=False, IsPrimaryKey:=True)>
 	<DisplayFormat(ConvertEmptyStringToNull:=False)>
 	Public Property Operateur As String
 
-	<Column(Name:="Description", Storage:="_Description", CanBeNull:=False)>
+	<Column(Name:="Description", Storage:="_Description", CanBeNull:=False, IsPrimaryKey:=True)>
 	<DisplayFormat(ConvertEmptyStringToNull:=False)>
 	Public Property Description As String
 
@@ -29,7 +29,7 @@ Public Class RemboursementDepenseLog
 	''' DateTime's default lies below the SQL datetime range; starting at SqlDateTime.MinValue keeps
 	''' an unset DateCreation submittable.
 	''' </summary>
-	<Column(Name:="DateCreation", Storage:="_DateCreation", CanBeNull:=False)>
+	<Column(Name:="DateCreation", Storage:="_DateCreation", CanBeNull:=False, IsPrimaryKey:=True)>
 	Public Property DateCreation As DateTime = SqlTypes.SqlDateTime.MinValue
 
 	#End Region
