@@ -40,6 +40,7 @@ Public Class ConfigurationTests
             key.Value = 2
             Config.CurrentApplicationID = "A"
             Assert.Equal(1, key.Value)
+            Assert.Equal(1, key.TryGetValueOrDefault()) ' no default value given
         Finally
             Config.CurrentApplicationID = Nothing
         End Try

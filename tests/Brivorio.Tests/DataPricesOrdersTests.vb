@@ -119,6 +119,8 @@ Public Class DataPricesOrdersTests
             Call Filled(New ProduitFournisseur With {.ProduitFournisseurID = Guid.NewGuid(), .FK_ProduitID = p.ProduitID, .FK_FournisseurID = Guid.NewGuid(), .ParDefaut = True}).Insert(True)
             Dim item As New CommandeWebItem(Guid.NewGuid(), p.ProduitID, LivraisonBoutonMode.Vente)
             Assert.Equal({"1", "10", "500 g", "Pâtes", "Pasta", "Épicerie"}, {CStr(item.Qte), CStr(item.Prix), item.FormatVente, item.SousCategorie, item.SubCategory, item.Categorie})
+            item.Insert()
+            Assert.Equal(2, New CommandeWebItem(item.FK_CommandeWebID, p.ProduitID, LivraisonBoutonMode.Vente).Ordre) ' the first line is not submitted yet
         End Using
     End Sub
 
@@ -130,7 +132,7 @@ Public Class DataPricesOrdersTests
             For Each s In {(10, -2), (40, -1), (20, 0)}
                 Call New Livraison With {.LivraisonID = Guid.NewGuid(), .FK_CommandeID = cw.CommandeWebID, .Statut = CByte(s.Item1), .DateCreation = Date.Now.AddDays(s.Item2), .Transporteur = "T" & s.Item1}.Insert()
             Next
-            BrivorioDB.ExecuteCommand("INSERT INTO LivraisonPlage (JourSem, HeureDebut, HeureFin, MaxParPlage) VALUES ({0}, 9, 12, 4)", "LUN") ' no key mapped
+            Call New LivraisonPlage With {.JourSem = "LUN", .HeureDebut = 9, .HeureFin = 12, .MaxParPlage = 4}.Insert()
             Call New LivraisonCustomAddress With {.AddressLine = "2 rue " & cw.CommandeWebID.ToString()}.Insert()
             Call New LivraisonBouton With {.Ordre = 1, .Nom = "Frais " & cw.CommandeWebID.ToString(), .FK_ProduitID = cw.CommandeWebID, .Mode = 1}.Insert()
             Call New LivraisonRouteItem With {.FK_UtilisateurID = 7, .Type = 2, .String = cw.CommandeWebID.ToString()}.Insert()
@@ -148,6 +150,10 @@ Public Class DataPricesOrdersTests
             Assert.NotEqual(0, LivraisonCustomAddress.GetByAddressLine("2 rue " & cw.CommandeWebID.ToString()).ID)
             Assert.Equal(1, LivraisonBouton.Table.Single(Function(b) b.FK_ProduitID = cw.CommandeWebID).Mode)
             Assert.Equal(2, LivraisonRouteItem.Table.Single(Function(r) r.String = cw.CommandeWebID.ToString()).Type)
+            cmd.ChargerCompte = 1
+            Dim recue As New CommandeWeb
+            Brivorio.REST.ServeurCentral.Dto.DtoConversion.FromDto(recue, Brivorio.REST.ServeurCentral.Dto.DtoConversion.ToDto(cmd))
+            Assert.Equal(1, recue.ChargerCompte) ' the account charge goes to the central server and back
         End Using
     End Sub
 End Class

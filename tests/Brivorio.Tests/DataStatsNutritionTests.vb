@@ -95,6 +95,9 @@ Public Class DataStatsNutritionTests
             Assert.Equal(10D, items(Nutriment.Sodium.ID))
             Assert.Equal(0D, items(Nutriment.Fer.ID))
             Assert.Equal("50", Nutriment.Calories.RoundValue(items(Nutriment.Calories.ID))) ' 48 kcal: below 50, to the nearest 5
+            Dim portion As Double
+            Assert.True(Util.ValeurNutritiveUtil.TryConvertFromPortion(New Util.ValeurNutritiveMeasure With {.DescriptionFR = "12.5 g"}, Unit.Un, portion))
+            Assert.Equal(12.5, portion) ' a decimal amount with a unit is not a count of 1
         End Using
     End Sub
 End Class
