@@ -68,9 +68,9 @@ Partial Public Class RechercheFournisseur
         If SearchTextBox.Text.Length < 2 Then Exit Sub
         Using Database.Context.OpenBrivorioDB(False)
             For Each fournisseur In Database.Fournisseur.Table
-                Dim lackNumerp As Boolean = Not fournisseur.Numero.ToUpper.Contains(SearchTextBox.Text.ToUpper())
+                Dim lackNumero As Boolean = Not fournisseur.Numero.ToUpper.Contains(SearchTextBox.Text.ToUpper())
                 ' A supplier is listed when its name or its number contains the search text.
-                If (Not fournisseur.Nom.ToUpper().Contains(SearchTextBox.Text.ToUpper())) And lackNumerp Then Continue For
+                If (Not fournisseur.Nom.ToUpper().Contains(SearchTextBox.Text.ToUpper())) And lackNumero Then Continue For
                 Dim newitem As New ListViewItem()
                 ' ID in the Tag
                 newitem.Tag = fournisseur.FournisseurID

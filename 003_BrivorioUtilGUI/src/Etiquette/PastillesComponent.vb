@@ -114,12 +114,12 @@ Public Class PastillesComponent
 
             ' HexColour is read as an HTML colour string, such as "#FF0000".
             Dim recetteColor = System.Drawing.ColorTranslator.FromHtml(pastille.HexColour)
-            Using cirlceImage = New System.Drawing.Bitmap(100, 100)
-                Using g = System.Drawing.Graphics.FromImage(cirlceImage), brush = New System.Drawing.SolidBrush(recetteColor)
+            Using circleImage = New System.Drawing.Bitmap(100, 100)
+                Using g = System.Drawing.Graphics.FromImage(circleImage), brush = New System.Drawing.SolidBrush(recetteColor)
                     g.FillCircle(brush, 50, 50, 40)
                 End Using
 
-                pic.Source = WPFUtil.ToSource(cirlceImage)
+                pic.Source = WPFUtil.ToSource(circleImage)
             End Using
 
             Grid.SetRow(pic, 0)
