@@ -87,7 +87,7 @@ Public Class Authentification
             errormessage = ex.Message
         End Try
 
-        If MsgBox(String.Format("{0}{1}{2}Authentifier un autre utilisateur?", errormessage, vbNewLine, vbNewLine), CType(MsgBoxStyle.YesNo Or MsgBoxStyle.Question, MsgBoxStyle)) <> MsgBoxResult.Yes Then
+        If MsgBox(String.Format("{0}{1}{2}Authentifier un autre utilisateur?", errormessage, vbNewLine, vbNewLine), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.Yes Then
             Return False
         End If
 
