@@ -4,7 +4,7 @@ Imports Brivorio.Database
 Imports PdfSharp.Pdf
 Imports PdfSharp.Pdf.IO
 
-''' <summary> B8: the catalogue, from the product table to a PDF. </summary>
+''' <summary> The catalogue, from the product table to a PDF. </summary>
 Public Class CatalogueTests
     Public Sub New()
         Configuration.Config.ConnectionString.Value = Environment.GetEnvironmentVariable("SQL_CONNECTION_STRING")

@@ -1,7 +1,7 @@
 Imports Brivorio.Configuration
 Imports Brivorio.Serialization.Serialization
 
-''' <summary> B1: local keys stored in config.xml. </summary>
+''' <summary> Local keys stored in config.xml. </summary>
 Public Class ConfigurationTests
 
     <Fact>

@@ -2,7 +2,7 @@ Imports Brivorio.Configuration
 Imports Brivorio.Database
 Imports T = Brivorio.Tests.DataPricesOrdersTests
 
-''' <summary> B13 on the SQL stand-in: members and cards, suppliers and purchasing, recipes and inventory. </summary>
+''' <summary> Members and cards, suppliers and purchasing, recipes and inventory, on the SQL stand-in. </summary>
 Public Class DataPeopleStockTests
     Public Sub New()
         Config.ConnectionString.Value = Environment.GetEnvironmentVariable("SQL_CONNECTION_STRING")

@@ -1,7 +1,7 @@
 Imports Brivorio.Configuration
 Imports Brivorio.Database
 
-''' <summary> B13 on the SQL stand-in: prices and price changes, web orders, deliveries. </summary>
+''' <summary> Prices and price changes, web orders, deliveries, on the SQL stand-in. </summary>
 Public Class DataPricesOrdersTests
     Public Sub New()
         Config.ConnectionString.Value = Environment.GetEnvironmentVariable("SQL_CONNECTION_STRING")

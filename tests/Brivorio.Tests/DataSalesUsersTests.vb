@@ -2,7 +2,7 @@ Imports Brivorio.Configuration
 Imports Brivorio.Database
 Imports T = Brivorio.Tests.DataPricesOrdersTests
 
-''' <summary> B13 on the SQL stand-in: sales and cash, users and permissions, labels, files and workstations. </summary>
+''' <summary> Sales and cash, users and permissions, labels, files and workstations, on the SQL stand-in. </summary>
 Public Class DataSalesUsersTests
     Public Sub New()
         Config.ConnectionString.Value = Environment.GetEnvironmentVariable("SQL_CONNECTION_STRING")

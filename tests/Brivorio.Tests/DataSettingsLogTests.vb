@@ -2,7 +2,7 @@ Imports Brivorio.Configuration
 Imports Brivorio.Database
 Imports Brivorio.Logging
 
-''' <summary> B1 and B2 on the SQL stand-in: cached global keys, the database log and the activity log. </summary>
+''' <summary> Cached global keys, the database log and the activity log, on the SQL stand-in. </summary>
 Public Class DataSettingsLogTests
     Public Sub New()
         Config.ConnectionString.Value = Environment.GetEnvironmentVariable("SQL_CONNECTION_STRING")

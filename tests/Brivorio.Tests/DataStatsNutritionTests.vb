@@ -3,7 +3,7 @@ Imports Brivorio.Configuration
 Imports Brivorio.Database
 Imports Brivorio.Graphique
 
-''' <summary> B9 and B13 on the SQL stand-in: the statistics model over dramefenBI, nutrition data from the CNF database. </summary>
+''' <summary> The statistics model over dramefenBI, nutrition data from the CNF database, on the SQL stand-in. </summary>
 Public Class DataStatsNutritionTests
     Public Sub New()
         Config.ConnectionString.Value = Environment.GetEnvironmentVariable("SQL_CONNECTION_STRING")

@@ -11,7 +11,7 @@ Imports T = Brivorio.Tests.DataPricesOrdersTests
 Imports App = Brivorio.Database.Application
 Imports WinForms = System.Windows.Forms.Application
 
-''' <summary> G2, G6, G7, G8 and G9 of 003_BrivorioUtilGUI under Mono and Xvfb, the database ones on the SQL stand-in. </summary>
+''' <summary> 003_BrivorioUtilGUI's windows under Mono and Xvfb, the database ones on the SQL stand-in. </summary>
 Public Class GuiJobsTests
     Public Sub New()
         Config.ConnectionString.Value = Environment.GetEnvironmentVariable("SQL_CONNECTION_STRING")

@@ -7,7 +7,7 @@ Imports Brivorio.Util.GUI.ConfigControls
 Imports Brivorio.Util.GUI.Etiquette.InfoTypes
 Imports Brivorio.Util.GUI.Etiquette.InfoTypes.Config
 
-''' <summary> G1, G3, G4, G5 and G10 of 003_BrivorioUtilGUI. </summary>
+''' <summary> 003_BrivorioUtilGUI's wizard, config controls, image tools, labels and permissions. </summary>
 Public Class GuiTests
 
     Private Class Page

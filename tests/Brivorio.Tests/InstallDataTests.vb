@@ -1,7 +1,7 @@
 Imports Brivorio.Installateur
 Imports Brivorio.Util
 
-''' <summary> B14: InstallData load/save and InstallerProcess, and the Version rules they rest on. </summary>
+''' <summary> InstallData load/save and InstallerProcess, and the Version rules they rest on. </summary>
 Public Class InstallDataTests
 
     <Fact>

@@ -4,7 +4,7 @@ Imports Brivorio.Util
 Imports Brivorio.Util.GUI
 Imports Installateur
 
-''' <summary> I1-I7: the installer's wizard and its install steps. </summary>
+''' <summary> The installer's wizard and its install steps. </summary>
 Public Class InstallateurTests
 
     Private Class Wizard
@@ -36,7 +36,7 @@ Public Class InstallateurTests
         Return Process.Start(New ProcessStartInfo("unshare", $"--mount sh -c 'mkdir -p /usr/share/Brivorio && mount --bind ""$0"" /usr/share/Brivorio && exec mono {monoOptions} ""$1"" {args}' ""{data}"" ""{GetType(InstallUtil).Assembly.Location}""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
     End Function
 
-    ''' <summary> I1: Main's wizard reads the installation state (InstallationConfig.Init), then builds its first panel. </summary>
+    ''' <summary> Main's wizard reads the installation state (InstallationConfig.Init), then builds its first panel. </summary>
     <Theory>
     <InlineData("", "TypeInstallation")>
     <InlineData("uninstall", "TypeDesinstallation")>
@@ -70,7 +70,7 @@ Public Class InstallateurTests
         Assert.Equal(expected, String.Join(" ", shown))
     End Sub
 
-    ''' <summary> I2: SelectSqlServer's connection test reaches the instance through the machine's name, as the panel names it. </summary>
+    ''' <summary> SelectSqlServer's connection test reaches the instance through the machine's name, as the panel names it. </summary>
     <Theory>
     <InlineData("SQL_CONNECTION_STRING", "Succès de la connexion! Cliquez sur Suivant.")>
     <InlineData("SQL_LIMITED_CONNECTION_STRING", "Erreur: User is not a sysadmin")>

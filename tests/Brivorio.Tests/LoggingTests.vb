@@ -1,6 +1,6 @@
 Imports Brivorio.Logging
 
-''' <summary> B2's local loggers: console, rotating files (over FileLog). </summary>
+''' <summary> Local loggers: console, rotating files (over FileLog). </summary>
 Public Class LoggingTests
 
     <Fact>

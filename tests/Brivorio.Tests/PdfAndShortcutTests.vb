@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports Brivorio.Configuration
 Imports Brivorio.Util
 
-''' <summary> B12: the PDF helpers (image to PDF page, PDF page to image) and the launcher shortcut. </summary>
+''' <summary> The PDF helpers (image to PDF page, PDF page to image) and the launcher shortcut. </summary>
 Public Class PdfAndShortcutTests
 
     <Fact>

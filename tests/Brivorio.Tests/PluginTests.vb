@@ -6,7 +6,7 @@ Imports Brivorio.Extensions.Hardware
 Imports Brivorio.Hardware
 Imports Devices = Brivorio.Hardware.Hardware
 
-''' <summary> B10 and B11: the stand-in plug-in assembly (stubs/DevicePlugins) stored in ExtensionAssembly and loaded from there. </summary>
+''' <summary> The stand-in plug-in assembly (stubs/DevicePlugins) stored in ExtensionAssembly and loaded from there. </summary>
 Public Class PluginTests
     Public Sub New()
         Config.ConnectionString.Value = Environment.GetEnvironmentVariable("SQL_CONNECTION_STRING")

@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports Brivorio.Configuration
 Imports Brivorio.Serialization
 
-''' <summary> B3: BrivorioSerializer, ToStringSerializer, EncryptedSerializer. </summary>
+''' <summary> BrivorioSerializer, ToStringSerializer, EncryptedSerializer. </summary>
 Public Class SerializationTests
     Private ReadOnly Serializer As New BrivorioSerializer()
 

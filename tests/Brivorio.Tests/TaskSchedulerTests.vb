@@ -1,7 +1,7 @@
 Imports System.Threading
 Imports Brivorio.TaskScheduler
 
-''' <summary> B7: the task scheduler and its frequencies. </summary>
+''' <summary> The task scheduler and its frequencies. </summary>
 Public Class TaskSchedulerTests
 
     Private Class CountingTask

@@ -1,7 +1,7 @@
 Imports System.Text
 Imports Brivorio.Util
 
-''' <summary> B12: utilities, and the Patchwork rules the installer and labels rest on. </summary>
+''' <summary> Utilities, and the Patchwork rules the installer and labels rest on. </summary>
 Public Class UtilTests
 
     <Fact>
