@@ -22,11 +22,7 @@ Public MustInherit Class TextComponent
 
         ' Text and style changes alter the rendered height, so each one triggers a refit.
         _RefreshHandler = Sub(sender As Object, e As EventArgs) RefreshFontSize()
-        DependencyPropertyDescriptor.FromProperty(TextBlock.TextProperty, GetType(TextBlock)).AddValueChanged(Me, _RefreshHandler)
-
-        DependencyPropertyDescriptor.FromProperty(TextBlock.FontStyleProperty, GetType(TextBlock)).AddValueChanged(Me, _RefreshHandler)
-        DependencyPropertyDescriptor.FromProperty(TextBlock.FontWeightProperty, GetType(TextBlock)).AddValueChanged(Me, _RefreshHandler)
-        DependencyPropertyDescriptor.FromProperty(TextBlock.TextAlignmentProperty, GetType(TextBlock)).AddValueChanged(Me, _RefreshHandler)
+        SetTracking(True)
 
         FontSize = 20
     End Sub
@@ -143,7 +139,7 @@ Public MustInherit Class TextComponent
     Private WithEvents ParentLayout As EtiquetteComponentLayout = Nothing
 
     Private _RefreshHandler As EventHandler
-    Private _Tracking As Boolean = True
+    Private _Tracking As Boolean = False
     Private Shared ReadOnly TrackedProperties As DependencyProperty() = {TextBlock.TextProperty, TextBlock.FontStyleProperty, TextBlock.FontWeightProperty, TextBlock.TextAlignmentProperty}
 
     Private Sub SetTracking(enable As Boolean)
