@@ -134,8 +134,8 @@ Namespace Database
             ' Next position is the highest Ordre already stored for this order plus one, and 1 for
             ' an order with no lines. Lines still waiting for SubmitChanges on the shared context
             ' are counted as well.
-            Dim ordreEnAttente As Integer = Table.Context.GetChangeSet().Inserts.OfType(Of CommandeWebItem)().Where(Function(i) i.FK_CommandeWebID = commandeWebID).Select(Function(i) i.Ordre).DefaultIfEmpty.Max()
-            Ordre = Math.Max((From i In Table Where i.FK_CommandeWebID = commandeWebID Select i.Ordre).AsEnumerable.DefaultIfEmpty.Max(), ordreEnAttente) + 1
+            Dim ordresEnAttente = Table.Context.GetChangeSet().Inserts.OfType(Of CommandeWebItem)().Where(Function(i) i.FK_CommandeWebID = commandeWebID).Select(Function(i) i.Ordre)
+            Ordre = (From i In Table Where i.FK_CommandeWebID = commandeWebID Select i.Ordre).AsEnumerable.Concat(ordresEnAttente).DefaultIfEmpty.Max() + 1
             With p
                 CodeBarres = p.Numero
                 FK_ProduitID = p.ProduitID
