@@ -15,8 +15,9 @@ Public Module LauncherUtil
         Dim cs As String = AsyncUtil.AwaitSync(AddressOf ServeurCentralClient.I.GetConnectionString)
         Dim builder = New SqlConnectionStringBuilder(cs)
         Dim dataSource As String = builder.DataSource
-        Dim serverName As String = If(dataSource.IndexOf("\"c) >= 0, dataSource.Substring(dataSource.IndexOf("\"c) + 1), Nothing)
-        builder.DataSource = Config.CentralServerHost.Value & If(serverName Is Nothing, "", "\" & serverName)
+        Dim instanceStart As Integer = dataSource.IndexOf("\"c)
+        ' The instance part, backslash included, is kept; a default instance has none.
+        builder.DataSource = Config.CentralServerHost.Value & If(instanceStart >= 0, dataSource.Substring(instanceStart), "")
         Return builder.ToString()
     End Function
     Public Sub CreateShortcut(targetDirectory As String)
