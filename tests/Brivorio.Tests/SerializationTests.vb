@@ -14,6 +14,8 @@ Public Class SerializationTests
         Dim back = Serializer.Deserialize(Of Dictionary(Of String, List(Of Tuple(Of Integer, String))))(text)
         Assert.Equal(value.Single().Value, back("a:b/c\"))
         Assert.Equal("#FFFF0000", Serializer.Serialize(Color.Red))
+        Dim eight = Tuple.Create(1, 2, 3, 4, 5, 6, 7, 8)
+        Assert.Equal(eight, Serializer.Deserialize(Of Tuple(Of Integer, Integer, Integer, Integer, Integer, Integer, Integer, Tuple(Of Integer)))(Serializer.Serialize(eight)))
 
         Dim encrypted As New EncryptedSerializer(Serialization.Serialization.ConfigKeySerializer)
         Dim cipher = encrypted.Serialize(Of Size)(New Size(3, 4))

@@ -478,9 +478,10 @@ Public Class BrivorioSerializer : Inherits Serializer(Of String)
     End Function
 
     Private Function SerializeTuple(source As Object, types As Type()) As String
-        ' Reads Item1..ItemN by name, in order of types.
+        ' Reads Item1..ItemN by name, in order of types. An eighth component is the nested tuple
+        ' Rest.
         Dim getItem = Function(index As Integer) _
-            source.GetType.GetProperty("Item" & index).GetValue(source)
+            source.GetType.GetProperty(If(index = 8, "Rest", "Item" & index)).GetValue(source)
         Dim items As IEnumerable(Of String) = From i In Enumerable.Range(1, _
             types.Length) Select Serialize(getItem(i), types(i - 1))
         ' E.g. Tuple(1, "a") -> 1,a with no trailing comma.
