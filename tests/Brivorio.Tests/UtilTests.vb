@@ -6,7 +6,7 @@ Public Class UtilTests
 
     <Fact>
     Public Sub CsvBarcodesChecksumsAndCodes()
-        Dim rows = {New String() {"a,b", "say ""hi""", ""}, New String() {"1", "2", "3"}}
+        Dim rows = {New String() {"a,b", "say ""hi""", ""}, New String() {"1", "two" & vbCrLf & "lines", "3"}}
         Dim csv = CSVUtil.ToCSV(rows)
         Assert.Equal(rows, csv.FromCSV().Select(Function(r) r.ToArray()).ToArray())
 

@@ -31,12 +31,12 @@ Public Module CSVUtil
         Return builder.ToString
     End Function
 
-    ' Escape quotes and surround whole string with boundary quotes if comma found
+    ' Escape quotes and surround whole string with boundary quotes if a comma or line break found
     Private Function ItemToCSV(ByVal item As String) As String
         ' Quotes are doubled even when the field is not wrapped, and ItemFromCSV reads a doubled
         ' quote back as one. For example, a"b becomes a""b, and a,b becomes "a,b".
         item = item.Replace($"{Quote}", $"{Quote}{Quote}")
-        If Not item.Contains(Comma) Then
+        If item.IndexOfAny({Comma, ControlChars.Cr, ControlChars.Lf}) < 0 Then
             Return item
         End If
         Return $"{Quote}{item}{Quote}"
@@ -148,11 +148,17 @@ Public Module CSVUtil
     <Runtime.CompilerServices.Extension()> _
     Public Iterator Function FromCSV(ByVal source As String) As IEnumerable(Of IEnumerable(Of String))
         ' Each row must end in CRLF. Text after the last CRLF is not returned, and an empty source
-        ' yields no rows.
+        ' yields no rows. A CRLF inside quotes belongs to the field: pieces are joined back until
+        ' the quotes balance.
         Dim lines = source.Split(New String() {NewLine}, StringSplitOptions.None)
         Dim lastnullindex As Int32 = lines.Length - 1
+        Dim pending As String = Nothing
         For Each line_raw In lines.Take(lastnullindex)
-            Yield LineFromCSV(line_raw)
+            pending = If(pending Is Nothing, line_raw, pending & NewLine & line_raw)
+            If pending.Count(Function(c) c = Quote) Mod 2 = 0 Then
+                Yield LineFromCSV(pending)
+                pending = Nothing
+            End If
         Next
     End Function
 
