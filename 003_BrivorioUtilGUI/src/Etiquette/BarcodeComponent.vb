@@ -230,15 +230,16 @@ Partial Public Class BarcodeComponent : Implements IEtiquetteComponent
         Dim img As Image
 
         ' Branch order matters: 8 digits starting with 0 or 1 give UPC-E, 13 digits give EAN-13,
-        ' fewer than 12 characters give Code 128B, more than 13 digits give Interleaved 2 of 5 at
-        ' a fixed size, and the rest give Code 128B sized by CalculOptimalSize.
+        ' fewer than 12 characters give Code 128B, an even count of more than 13 digits gives
+        ' Interleaved 2 of 5 at a fixed size, and the rest give Code 128B sized by
+        ' CalculOptimalSize.
         If code.Length = 8 AndAlso IsNumeric(code) And {"0"c, "1"c}.Contains(code(0)) Then
             img = BarcodeLib.Barcode.DoEncode(BarcodeLib.TYPE.UPCE, code)
         ElseIf code.Length = 13 And IsNumeric(code) Then
             img = BarcodeLib.Barcode.DoEncode(BarcodeLib.TYPE.EAN13, code)
         ElseIf code.Length < 12 Then
             img = BarcodeLib.Barcode.DoEncode(BarcodeLib.TYPE.CODE128B, code, False, width, height)
-        ElseIf code.Length > 13 And IsNumeric(code) Then
+        ElseIf code.Length > 13 And IsNumeric(code) And code.Length Mod 2 = 0 Then
             img = BarcodeLib.Barcode.DoEncode(BarcodeLib.TYPE.Interleaved2of5, code, False, 282, 51)
         ElseIf code.Length >= 12 Then
             CalculOptimalSize(actuCbWid, actuCbHei, code.Length, width, height)
